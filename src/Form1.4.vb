@@ -406,7 +406,7 @@ Partial Public Class Form1
                     FilePut(filnum, outdata1, , False)
 
 
-                    filelen = FileLen(ItemsPath & FileName)
+                    filelen = VB.FileLen(ItemsPath & FileName)
                     FilePut(filnum, filelen)
                     ' FileGet fills exactly as many characters as the buffer holds, so the buffer
                     ' is sized to the file length first.

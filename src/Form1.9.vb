@@ -449,5 +449,47 @@ Partial Public Class Form1
         UndoFlag = False
         DoGoleft()
     End Sub
+    Private Sub DoGoleft()
+        If BvbLeft.Visible Then
+            ' Pages go back two at a time; from 2 the previous position is page 1, which stands
+            ' alone, as InitMain shows it.
+            Seite = Seite - 2
+            If Seite < 2 Then
+                InitMain()
+            Else
+                CanM0.Visible = True
+                CanM1.Visible = True
+                Rec0.Visible = True
+                Rec1.Visible = True
+                BvbLeft.Visible = True
+                BvbLeftMin.Visible = True
+                BvbRight.Visible = True
+                BvbRightMax.Visible = True
+                StTSeit0.Text = nthfield(LangRef(21), Sprooch + 1) + Str$(Seite)
+                StTSeit1.Text = nthfield(LangRef(21), Sprooch + 1) + Str$(Seite + 1)
+                MainAffichePages()
+                ShowHideTeo(SelectedIndex())
+            End If
+        End If
+    End Sub
+    ' The Teo button stands above the page of canvas Index when that page holds Teo sounds; the
+    ' pop-up is closed either way.
+    Public Sub ShowHideTeo(ByVal Index As Integer)
+        Dim Page, Obj As Integer
+        Dim Canvas As PictureBox
+        Page = Seite + Index - 1
+        If Seite = 1 Then Page = 0
+        If Index = 0 Then Canvas = CanM0 Else Canvas = CanM1
+        PBoxTeoPopUp.Visible = False
+        BvbLaunchTeo.Visible = False
+        For Obj = 0 To 99
+            If ObjIs(Page, Obj) = 14 Then
+                BvbLaunchTeo.Left = Canvas.Left + Canvas.Width - BvbLaunchTeo.Width
+                BvbLaunchTeo.Top = 2
+                BvbLaunchTeo.Visible = True
+                Exit For
+            End If
+        Next
+    End Sub
 
 End Class

@@ -15,8 +15,8 @@ Public Class FrmInput
     End Sub
 
     Private Sub FrmInput_Activated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        Stt1.Text = nthfield(LangRef.Item(204), Sprooch + 1)
-        Me.Text = nthfield(LangRef.Item(203), Sprooch + 1)
+        Stt1.Text = nthfield(LangRef(204), Sprooch + 1)
+        Me.Text = nthfield(LangRef(203), Sprooch + 1)
     End Sub
 
     Private Sub Ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

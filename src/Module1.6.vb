@@ -59,13 +59,13 @@ Partial Module Module1
                     ' the pen and shrunk by a whole pen to keep the stroke inside r. With r.Width
                     ' 100 and PenSize 4 it is drawn at r.X + 2 with width 96, and the stroke
                     ' covers r.X to r.X + 100.
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb, pb)
                     ' The text and font come from MainForm.EdFM, and r acts as the layout box, so
                     ' lines wrap inside it. Glyphs are coloured by where they fall in the
                     ' gradient.
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb, r.X, r.Y, r.Width, r.Height)
                     ' pPoly is shared module state, so the polygon is drawn from its own points.
                     ' The gradient still spans r, which should therefore bound pPoly.
@@ -89,10 +89,10 @@ Partial Module Module1
                     cs1(1) = c1
                     pgb1.SurroundColors = cs1
                     If typ = 0 Then g.DrawLine(New Pen(pgb1, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb1, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb1, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb1, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb1, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb1, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb1, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb1, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb1, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb1, pPoly)
@@ -105,10 +105,10 @@ Partial Module Module1
                 Case 2
                     Dim lgb2 As New Drawing2D.LinearGradientBrush(r, c2, c1, Drawing2D.LinearGradientMode.Vertical)
                     If typ = 0 Then g.DrawLine(New Pen(lgb2, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(lgb2, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(lgb2, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillRectangle(lgb2, r)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, lgb2, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(lgb2, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(lgb2, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(lgb2, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(lgb2, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(lgb2, pPoly)
@@ -120,10 +120,10 @@ Partial Module Module1
                 Case 3
                     Dim lgb3 As New Drawing2D.LinearGradientBrush(r, c1, c2, Drawing2D.LinearGradientMode.Vertical)
                     If typ = 0 Then g.DrawLine(New Pen(lgb3, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(lgb3, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(lgb3, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillRectangle(lgb3, r)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, lgb3, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(lgb3, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(lgb3, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(lgb3, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(lgb3, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(lgb3, pPoly)
@@ -151,10 +151,10 @@ Partial Module Module1
                     cs4(1) = c1
                     pgb4.SurroundColors = cs4
                     If typ = 0 Then g.DrawLine(New Pen(pgb4, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb4, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb4, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb4, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb4, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb4, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb4, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb4, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb4, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb4, pPoly)
@@ -175,10 +175,10 @@ Partial Module Module1
                     cs5(1) = c1
                     pgc5.SurroundColors = cs5
                     If typ = 0 Then g.DrawLine(New Pen(pgc5, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgc5, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgc5, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgc5, pc)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgc5, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgc5, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgc5, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgc5, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgc5, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgc5, pPoly)
@@ -205,10 +205,10 @@ Partial Module Module1
                     cs6(1) = c2
                     pgb6.SurroundColors = cs6
                     If typ = 0 Then g.DrawLine(New Pen(pgb6, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb6, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb6, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb6, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb6, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb6, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb6, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb6, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb6, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb6, pPoly)
@@ -228,10 +228,10 @@ Partial Module Module1
                     cs66(1) = c2
                     pgc6.SurroundColors = cs66
                     If typ = 0 Then g.DrawLine(New Pen(pgc6, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgc6, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgc6, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgc6, pc)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgc6, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgc6, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgc6, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgc6, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgc6, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgc6, pPoly)
@@ -243,10 +243,10 @@ Partial Module Module1
                 Case 7
                     Dim lgb7 As New Drawing2D.LinearGradientBrush(r, c2, c1, Drawing2D.LinearGradientMode.ForwardDiagonal)
                     If typ = 0 Then g.DrawLine(New Pen(lgb7, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(lgb7, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(lgb7, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillRectangle(lgb7, r)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, lgb7, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(lgb7, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(lgb7, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(lgb7, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(lgb7, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(lgb7, pPoly)
@@ -258,10 +258,10 @@ Partial Module Module1
                 Case 8
                     Dim lgb8 As New Drawing2D.LinearGradientBrush(r, c2, c1, Drawing2D.LinearGradientMode.BackwardDiagonal)
                     If typ = 0 Then g.DrawLine(New Pen(lgb8, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(lgb8, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(lgb8, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillRectangle(lgb8, r)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, lgb8, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(lgb8, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(lgb8, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(lgb8, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(lgb8, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(lgb8, pPoly)
@@ -293,10 +293,10 @@ Partial Module Module1
                     cs9(1) = c1
                     pgb9.SurroundColors = cs9
                     If typ = 0 Then g.DrawLine(New Pen(pgb9, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb9, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb9, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb9, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb9, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb9, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb9, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb9, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb9, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb9, pPoly)
@@ -325,10 +325,10 @@ Partial Module Module1
                     cs10(1) = c1
                     pgb10.SurroundColors = cs10
                     If typ = 0 Then g.DrawLine(New Pen(pgb10, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb10, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb10, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb10, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb10, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb10, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb10, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb10, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb10, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb10, pPoly)
@@ -351,10 +351,10 @@ Partial Module Module1
                     cs11(1) = c1
                     pgb11.SurroundColors = cs11
                     If typ = 0 Then g.DrawLine(New Pen(pgb11, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb11, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb11, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb11, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb11, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb11, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb11, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb11, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb11, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb11, pPoly)
@@ -376,10 +376,10 @@ Partial Module Module1
                     cs12(1) = c1
                     pgb12.SurroundColors = cs12
                     If typ = 0 Then g.DrawLine(New Pen(pgb12, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb12, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb12, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb12, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb12, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb12, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb12, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb12, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb12, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb12, pPoly)
@@ -405,10 +405,10 @@ Partial Module Module1
                     cs13(1) = c1
                     pgb13.SurroundColors = cs13
                     If typ = 0 Then g.DrawLine(New Pen(pgb13, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb13, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb13, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb13, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb13, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb13, pPoly)
@@ -429,10 +429,10 @@ Partial Module Module1
                     cs131(1) = c1
                     pgc13.SurroundColors = cs131
                     If typ = 0 Then g.DrawLine(New Pen(pgc13, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgc13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgc13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgc13, pc)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgc13, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgc13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgc13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgc13, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgc13, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgc13, pPoly)
@@ -454,10 +454,10 @@ Partial Module Module1
                     cs132(1) = c1
                     pgd13.SurroundColors = cs132
                     If typ = 0 Then g.DrawLine(New Pen(pgd13, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgd13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgd13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgd13, pd)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgd13, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgd13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgd13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgd13, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgd13, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgd13, pPoly)
@@ -478,10 +478,10 @@ Partial Module Module1
                     cs133(1) = c1
                     pge13.SurroundColors = cs133
                     If typ = 0 Then g.DrawLine(New Pen(pge13, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pge13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pge13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pge13, pe)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pge13, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pge13, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pge13, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pge13, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pge13, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pge13, pPoly)
@@ -493,10 +493,10 @@ Partial Module Module1
                 Case 14
                     Dim lgb14 As New Drawing2D.LinearGradientBrush(r, c1, c2, Drawing2D.LinearGradientMode.BackwardDiagonal)
                     If typ = 0 Then g.DrawLine(New Pen(lgb14, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(lgb14, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(lgb14, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillRectangle(lgb14, r)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, lgb14, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(lgb14, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(lgb14, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(lgb14, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(lgb14, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(lgb14, pPoly)
@@ -508,10 +508,10 @@ Partial Module Module1
                 Case 15
                     Dim lgb15 As New Drawing2D.LinearGradientBrush(r, c1, c2, Drawing2D.LinearGradientMode.ForwardDiagonal)
                     If typ = 0 Then g.DrawLine(New Pen(lgb15, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(lgb15, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(lgb15, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillRectangle(lgb15, r)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, lgb15, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(lgb15, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(lgb15, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(lgb15, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(lgb15, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(lgb15, pPoly)
@@ -541,10 +541,10 @@ Partial Module Module1
                     cs16(1) = c1
                     pgb16.SurroundColors = cs16
                     If typ = 0 Then g.DrawLine(New Pen(pgb16, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb16, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb16, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb16, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb16, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb16, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb16, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb16, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb16, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb16, pPoly)
@@ -571,10 +571,10 @@ Partial Module Module1
                     cs17(1) = c1
                     pgb17.SurroundColors = cs17
                     If typ = 0 Then g.DrawLine(New Pen(pgb17, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb17, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb17, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb17, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb17, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb17, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb17, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb17, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb17, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb17, pPoly)
@@ -609,10 +609,10 @@ Partial Module Module1
                     cs(7) = c2
                     pgb.SurroundColors = cs
                     If typ = 0 Then g.DrawLine(New Pen(pgb, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb, pPoly)
@@ -639,10 +639,10 @@ Partial Module Module1
                     cs(4) = c2
                     pgb.SurroundColors = cs
                     If typ = 0 Then g.DrawLine(New Pen(pgb, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb, pPoly)
@@ -673,10 +673,10 @@ Partial Module Module1
                     cs19(1) = c1
                     pgb19.SurroundColors = cs19
                     If typ = 0 Then g.DrawLine(New Pen(pgb19, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb19, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb19, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb19, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb19, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb19, pPoly)
@@ -703,10 +703,10 @@ Partial Module Module1
                     cs191(1) = c1
                     pgc19.SurroundColors = cs191
                     If typ = 0 Then g.DrawLine(New Pen(pgc19, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgc19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgc19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgc19, pc)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgc19, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgc19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgc19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgc19, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgc19, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgc19, pPoly)
@@ -734,10 +734,10 @@ Partial Module Module1
                     cs192(1) = c1
                     pgd19.SurroundColors = cs192
                     If typ = 0 Then g.DrawLine(New Pen(pgd19, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgd19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgd19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgd19, pd)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgd19, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgd19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgd19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgd19, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgd19, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgd19, pPoly)
@@ -764,10 +764,10 @@ Partial Module Module1
                     cs193(1) = c1
                     pge19.SurroundColors = cs193
                     If typ = 0 Then g.DrawLine(New Pen(pge19, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pge19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pge19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pge19, pe)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pge19, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pge19, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pge19, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pge19, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pge19, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pge19, pPoly)
@@ -789,10 +789,10 @@ Partial Module Module1
                     cs(0) = c1
                     pgb.SurroundColors = cs
                     If typ = 0 Then g.DrawLine(New Pen(pgb, PenSize), r.X, r.Y, r.X + r.Width, r.Y + r.Height)
-                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 1 Then g.DrawRectangle(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 10 Then g.FillPath(pgb, pb)
                     If typ = 12 Then g.DrawString(MainForm.EdFM.Text, MainForm.EdFM.Font, pgb, r)
-                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize / 2, r.Y + PenSize / 2, r.Width - PenSize, r.Height - PenSize)
+                    If typ = 2 Then g.DrawEllipse(New Pen(pgb, PenSize), r.X + PenSize \ 2, r.Y + PenSize \ 2, r.Width - PenSize, r.Height - PenSize)
                     If typ = 20 Then g.FillEllipse(pgb, r.X, r.Y, r.Width, r.Height)
                     If typ = 9 Then g.DrawPolygon(New Pen(pgb, PenSize), pPoly)
                     If typ = 90 Then g.FillPolygon(pgb, pPoly)

@@ -1,0 +1,4 @@
+Public Class FrmHF
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class FrmIlink
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,41 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class FrmPageVue
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents ScB As System.Windows.Forms.HScrollBar
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.ScB = New System.Windows.Forms.HScrollBar
+        Me.SuspendLayout()
+        '
+        'ScB
+        '
+        Me.ScB.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.ScB.LargeChange = 1
+        Me.ScB.Maximum = 0
+        Me.ScB.Name = "ScB"
+        Me.ScB.TabIndex = 0
+        '
+        'FrmPageVue
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(600, 500)
+        Me.Controls.Add(Me.ScB)
+        Me.Name = "FrmPageVue"
+        Me.Text = "MiniBook"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

@@ -1,0 +1,4 @@
+Public Class FrmWait
+    Inherits System.Windows.Forms.Form
+
+End Class
