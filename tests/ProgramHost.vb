@@ -1,0 +1,71 @@
+Imports System.Runtime.InteropServices
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Starts WinMB once per test run as its user does: WinMB.exe's own entry point (Module1.Main) on
+' an STA thread, with the (temporary) home folder the test command gives, so that Form1_Load finds WinMB as
+' the entry assembly. Test steps then run on the program's UI thread.
+Public Module ProgramHost
+    Private MainThread As Thread
+    Private MainFailure As Exception
+
+    ' Mono keeps the test host's arguments for Command(); the program is started without any.
+    <DllImport("__Internal")>
+    Private Function mono_runtime_set_main_args(ByVal argc As Integer, <MarshalAs(UnmanagedType.LPArray, ArraySubType:=UnmanagedType.LPStr)> ByVal argv As String()) As Integer
+    End Function
+
+    Public ReadOnly Property Home As String
+        Get
+            Return Environment.GetEnvironmentVariable("HOME")
+        End Get
+    End Property
+
+    Public Sub Start()
+        If MainThread IsNot Nothing Then Return
+        Dim Exe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WinMB.exe")
+        mono_runtime_set_main_args(1, New String() {Exe})
+        MainThread = New Thread(Sub()
+                                    Try
+                                        AppDomain.CurrentDomain.ExecuteAssembly(Exe)
+                                    Catch ex As Exception
+                                        MainFailure = ex
+                                    End Try
+                                End Sub)
+        MainThread.SetApartmentState(ApartmentState.STA)
+        MainThread.IsBackground = True
+        MainThread.Start()
+        WaitUntil(Function() MainFailure IsNot Nothing OrElse (Module1.MainForm.IsHandleCreated AndAlso Module1.MainForm.Visible))
+        If MainFailure IsNot Nothing Then Throw New Exception("WinMB did not start", MainFailure)
+    End Sub
+
+    Public Sub WaitUntil(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 30)
+        Dim Deadline As Date = Date.Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Date.Now > Deadline Then Throw New TimeoutException("Condition not reached")
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ' Runs a step on the UI thread and waits for it.
+    Public Sub Ui(ByVal Work As Action)
+        Start()
+        Module1.MainForm.Invoke(Work)
+    End Sub
+
+    Public Function Ui(Of T)(ByVal Work As Func(Of T)) As T
+        Start()
+        Return CType(Module1.MainForm.Invoke(Work), T)
+    End Function
+
+    ' Starts a step that opens a modal dialog; the test answers the dialog, then waits for the
+    ' step with the returned handle.
+    Public Function UiBegin(ByVal Work As Action) As IAsyncResult
+        Start()
+        Return Module1.MainForm.BeginInvoke(Work)
+    End Function
+
+    Public Sub UiEnd(ByVal Step_ As IAsyncResult)
+        Module1.MainForm.EndInvoke(Step_)
+    End Sub
+End Module
