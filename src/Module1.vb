@@ -322,6 +322,8 @@ Partial Module Module1
             SavePath = DesktopFolderPath + GlobalTitle
             UndoFlag = False
             ModuleInit.InitMain()
+            ' Mono leaves the other windows disabled after a dialog that ends by hiding itself.
+            ModalDialogs.Install()
             ' Blocks until MainForm closes, so all setup above must be complete first.
             Application.Run(MainForm)
 

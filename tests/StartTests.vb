@@ -55,4 +55,19 @@ Public Class StartTests
                Assert.Equal("", MainForm.StTSeit1.Text)
            End Sub)
     End Sub
+
+    <Fact>
+    Public Sub MainWindowWorksAgainAfterADialogHidesItself()
+        Dim Step_ As IAsyncResult = UiBegin(Sub() DlgAlert.ShowDialog())
+        WaitUntil(Function() Ui(Function() DlgAlert.Visible))
+        Assert.False(Ui(Function() MainForm.Enabled))
+        Ui(Sub() DlgAlert.Button1.PerformClick())
+        UiEnd(Step_)
+        WaitUntil(Function() Ui(Function() MainForm.Enabled))
+        Ui(Sub()
+               ModuleInit.InitMain()
+               MainForm.BvbRight.PerformClick()
+               Assert.Equal(2, Module1.Seite)
+           End Sub)
+    End Sub
 End Class
