@@ -65,7 +65,10 @@ Public Module ProgramHost
         Return Module1.MainForm.BeginInvoke(Work)
     End Function
 
+    ' Waits for the step, then until the windows a dialog disabled are enabled again, as they are
+    ' for the user's next click.
     Public Sub UiEnd(ByVal Step_ As IAsyncResult)
         Module1.MainForm.EndInvoke(Step_)
+        WaitUntil(Function() Ui(Function() Application.OpenForms.Cast(Of Form)().All(Function(Window) Window.Enabled)))
     End Sub
 End Module

@@ -63,7 +63,6 @@ Public Class StartTests
         Assert.False(Ui(Function() MainForm.Enabled))
         Ui(Sub() DlgAlert.Button1.PerformClick())
         UiEnd(Step_)
-        WaitUntil(Function() Ui(Function() MainForm.Enabled))
         Ui(Sub()
                ModuleInit.InitMain()
                MainForm.BvbRight.PerformClick()
