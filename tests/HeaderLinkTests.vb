@@ -33,7 +33,6 @@ Public Class HeaderLinkTests
     Public Sub HeaderWithPageNumberGoesToAllButTheFrontPageAndIsSaved()
         ClearHeadersAndFooters()
         OpenEditor(3)
-        Console.WriteLine("DBG0 " & Ui(Function() DlgEdit.Pub1.Enabled & " " & Module1.TextIsEdited))
         Answer(DlgHF, Sub() DlgEdit.mnuHeader.PerformClick(),
                Sub()
                    DlgHF.EdfKf.Text = "Chapter "
@@ -41,11 +40,9 @@ Public Class HeaderLinkTests
                    DlgHF.Cmd2.PerformClick()
                    DlgHF.RobF0.Checked = True
                    DlgHF.RobSec1.Checked = True
-                   Console.WriteLine("DBG1 " & DlgEdit.Pub1.Enabled)
                    DlgHF.Ok.PerformClick()
                End Sub)
         Ui(Sub()
-               Console.WriteLine("DBG " & String.Join("|", Header) & " sel=" & SelPage & " max=" & MaxPage & " r1=" & DlgHF.RobSec1.Checked)
                Assert.Equal("", Header(0))
                For i As Integer = 1 To MaxPage - 1
                    Assert.Equal("Chapter #", Header(i))
@@ -53,10 +50,9 @@ Public Class HeaderLinkTests
                Next
                Assert.Equal("", Header(MaxPage))
                Assert.Equal("Chapter  3", PageNumber(Header(2), 3))
-               Application.DoEvents()
-               Console.WriteLine("DBG vis=" & DlgEdit.Visible & " pub=" & DlgEdit.Pub1.Visible & DlgEdit.Pub1.Enabled & " form=" & DlgEdit.Enabled & " main=" & MainForm.Enabled & " panel=" & DlgEdit.Pub1.Parent.Name & DlgEdit.Pub1.Parent.Enabled)
-               DlgEdit.Pub1.PerformClick()
-               Console.WriteLine("DBG2 vis=" & DlgEdit.Visible)
+           End Sub)
+        Ui(Sub() DlgEdit.Pub1.PerformClick())
+        Ui(Sub()
                For i As Integer = 0 To 23 : Header(i) = "" : HeaderF(i) = 0 : Next
                GetDataArrays(ItemsPath, 0)
                Assert.Equal("Chapter #", Header(5))
@@ -157,3 +153,4 @@ Public Class HeaderLinkTests
            End Sub)
     End Sub
 End Class
+
