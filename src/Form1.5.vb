@@ -228,6 +228,46 @@ Partial Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' Each PrintDoc.Print() prints sheet ActivePrintPage: its front side, then its back side,
+    ''' scaled to the margins, the pages in the cells FrmPageVue.SheetCell gives them.
+    ''' </summary>
+    Private PrintBack As Boolean
+    Private Sub PrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage
+        Dim c, col, row, page, ob, xx, yy, x0, y0, First As Integer
+        Dim Rows As Integer = FrmPageVue.SheetRows(WhatMiniBook)
+        Dim k As Single = Math.Min(e.MarginBounds.Width / (2 * MaxPrWidth), e.MarginBounds.Height / (Rows * MaxPrHeight))
+        Dim g As Graphics = e.Graphics
+        g.TranslateTransform(e.MarginBounds.Left, e.MarginBounds.Top)
+        g.ScaleTransform(k, k)
+        ' The back side holds the second half of the sheet's cells.
+        If PrintBack Then First = 2 * Rows
+        For c = First To First + 2 * Rows - 1
+            FrmPageVue.SheetCell(WhatMiniBook, c, col, row)
+            x0 = (col Mod 2) * MaxPrWidth : y0 = row * MaxPrHeight
+            ' Zero-based page index; pages past MaxPage stay blank.
+            page = ActivePrintPage * 4 * Rows + c
+            If page < MaxPage Then
+                g.SetClip(New Rectangle(x0, y0, MaxPrWidth, MaxPrHeight))
+                ' As Draw2Pict: background, objects in slot order, then header and footer.
+                If DrawBackground Then
+                    LoadBackgroundPattern()
+                    For yy = 0 To MaxPrHeight - 4 Step BackgroundPattern.Height
+                        For xx = 0 To MaxPrWidth Step BackgroundPattern.Width
+                            g.DrawImage(BackgroundPattern, x0 + xx, y0 + yy, BackgroundPattern.Width, BackgroundPattern.Height)
+                        Next xx
+                    Next yy
+                End If
+                For ob = 0 To 99
+                    If ObjIs(page, ob) <> 0 Then Drawobject(g, x0, y0, page, ob)
+                Next ob
+                DrawHF(g, x0, y0, page)
+            End If
+        Next c
+        PrintBack = Not PrintBack
+        e.HasMorePages = PrintBack
+    End Sub
+
     Private Sub mnuNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNew.Click
         DoMenuNew()
     End Sub
@@ -311,6 +351,34 @@ Partial Public Class Form1
 
     Private Sub mnuPrintVue_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPrintVue.Click
         DoMenuVuePrint()
+    End Sub
+
+    Private Sub mnuNormal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNormal.Click
+        ' Back to the two-page view from the view WhichWindow names.
+        If WhichWindow = 1 Then
+            F0GlobalVue.Hide()
+            F1GlobalVue.Hide()
+            F2GlobalVue.Hide()
+            F3GlobalVue.Hide()
+            F4GlobalVue.Hide()
+        End If
+        If WhichWindow = 2 Then
+            F0PrintVue.Hide()
+            F1PrintVue.Hide()
+            F2PrintVue.Hide()
+            F3PrintVue.Hide()
+            F4PrintVue.Hide()
+        End If
+        If WhichWindow = 3 Then
+            F0A4Vue.Hide()
+            F1A4Vue.Hide()
+            F2A4Vue.Hide()
+            F3A4Vue.Hide()
+            F4A4Vue.Hide()
+        End If
+        MainAffichePages()
+        Show()
+        WhichWindow = 0
     End Sub
 
     Private Sub DoMenuVuePrint()

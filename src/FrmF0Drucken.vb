@@ -276,8 +276,12 @@ Public Class FrmF0Drucken
     End Sub
 
     Private Sub BvBFeuille_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BvBFeuille.SelectedIndexChanged
+        ' Button1_Click reads the entry's index: entry k prints sheet k alone, the last entry
+        ' ("1 - N") all sheets.
+        MyFeuilles = BvBFeuille.SelectedIndex
     End Sub
 
     Private Sub BvBChoice_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BvBChoice.SelectedIndexChanged
+        MyChoice = BvBChoice.SelectedIndex
     End Sub
 End Class
