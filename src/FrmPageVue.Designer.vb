@@ -40,7 +40,7 @@
         'FrmPageVue
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(600, 500)
+        Me.ClientSize = New System.Drawing.Size(792, 693)
         Me.Controls.Add(Me.CanV)
         Me.Controls.Add(Me.ScB)
         Me.Name = "FrmPageVue"

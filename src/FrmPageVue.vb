@@ -62,12 +62,11 @@ Partial Public Class FrmPageVue
         Dim Rows As Integer = N \ 4
         Dim c, col, row As Integer
         Dim Top0 As Integer = 8
+        Dim SideGap As Integer = 0
         Dim HPic As Image
         Dim f As New Font("Arial", 8)
-        ' The view takes the main window's menu, so View > normal and the other views are at hand.
-        Menu = MainForm.MainMenu1.CloneMenu()
         Text = nthfield(LangRef(Choose(VueKind + 1, 101, 127, 87)), Sprooch + 1) + ": " + GlobalTitle
-        If VueKind = 1 Then Top0 = 40
+        If VueKind = 1 Then Top0 = 40 : SideGap = 24
         ' Four cells a row with 12 px between them (24 more between the sides of a sheet) and
         ' 20 px under each row for its labels.
         Dim k As Single = Math.Min((CanV.Width - 76) / (4 * MaxPrWidth), (CanV.Height - Top0 - 20 * Rows) / (Rows * MaxPrHeight))
@@ -88,7 +87,7 @@ Partial Public Class FrmPageVue
                 Else
                     col = c Mod 4 : row = c \ 4
                 End If
-                CellRect(c) = New Rectangle(8 + col * (cw + 12) + (col \ 2) * 24, Top0 + row * (ch + 20), cw, ch)
+                CellRect(c) = New Rectangle(8 + col * (cw + 12) + (col \ 2) * SideGap, Top0 + row * (ch + 20), cw, ch)
                 If VueKind = 1 And row = 0 And col Mod 2 = 0 Then
                     Grf.DrawString(nthfield(LangRef(6 + col \ 2), Sprooch + 1), f, Brushes.Black, CellRect(c).Left, Top0 - 16)
                 End If
@@ -140,6 +139,15 @@ Partial Public Class FrmPageVue
             InitDlgEdit(Top, Left, Width, Height)
             Hide()
         End If
+    End Sub
+
+    Private Sub FrmPageVue_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.VisibleChanged
+        ' The view takes the main window's menu, so View > normal and the other views are at hand.
+        If Visible Then Menu = MainForm.MainMenu1.CloneMenu()
+    End Sub
+
+    Private Sub CanV_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles CanV.Resize
+        If Visible Then AffichePages()
     End Sub
 
     Private Sub ScB_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScB.ValueChanged
