@@ -152,4 +152,86 @@ Public Class ViewsAndPrintTests
                Assert.False(F2A4Vue.Visible)
            End Sub)
     End Sub
+
+    ' File > Print with the dialog answered by Answer; returns the printed pages (front and back
+    ' of each sheet, in order) from a PreviewPrintController.
+    Private Shared Function PrintPages(ByVal Answer As Action) As List(Of Bitmap)
+        Dim Pages As New List(Of Bitmap)
+        Dim Controller As New PreviewPrintController
+        Dim Keep As PrintEventHandler = Sub(s, e)
+                                            For Each Info As PreviewPageInfo In Controller.GetPreviewPageInfo()
+                                                Pages.Add(New Bitmap(Info.Image))
+                                            Next
+                                        End Sub
+        Dim Margins As PrintPageEventHandler = Sub(s, e) PrintedMargins = e.MarginBounds
+        Ui(Sub()
+               MainForm.PrintDoc.PrintController = Controller
+               AddHandler MainForm.PrintDoc.EndPrint, Keep
+               AddHandler MainForm.PrintDoc.PrintPage, Margins
+           End Sub)
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuPrint.PerformClick())
+        WaitUntil(Function() Ui(Function() DlgDruckenF0.Visible))
+        ' Xvfb has no window manager to activate the dialog; raise Activated as focusing it does.
+        Ui(Sub() GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(DlgDruckenF0, New Object() {EventArgs.Empty}))
+        Ui(Answer)
+        UiEnd(Step_)
+        Ui(Sub()
+               RemoveHandler MainForm.PrintDoc.EndPrint, Keep
+               RemoveHandler MainForm.PrintDoc.PrintPage, Margins
+           End Sub)
+        Return Pages
+    End Function
+
+    Private Shared PrintedMargins As Rectangle
+
+    ' Colour at the centre of the sheet-side cell (col 0-1, row) of an F0 printed page.
+    Private Shared Function SideColor(ByVal Page As Bitmap, ByVal col As Integer, ByVal row As Integer) As Color
+        Dim mb As Rectangle = PrintedMargins
+        Dim k As Single = Math.Min(mb.Width / 540, mb.Height / 729)
+        Return Page.GetPixel(CInt(mb.Left + k * (col * 270 + 135)), CInt(mb.Top + k * (row * 243 + 121)))
+    End Function
+
+    <Fact>
+    Public Sub PrintingAllSheetsPutsEachPageInItsCellFrontAndBack()
+        MakeBook(0, 20, 1, 6, 7, 12, 13, 20)
+        Dim Pages As List(Of Bitmap) = PrintPages(Sub()
+                                                      DlgDruckenF0.EdfCopies.Text = "1"
+                                                      Assert.Equal(3, DlgDruckenF0.BvBFeuille.Items.Count)
+                                                      DlgDruckenF0.BvBFeuille.SelectedIndex = 2
+                                                      DlgDruckenF0.CmdOk.PerformClick()
+                                                  End Sub)
+        Assert.Equal(4, Pages.Count)
+        AssertColor(Color.Red, SideColor(Pages(0), 0, 0), "sheet 1 front, page 1")
+        AssertColor(Color.White, SideColor(Pages(0), 1, 0), "sheet 1 front, page 2")
+        AssertColor(Color.Lime, SideColor(Pages(0), 1, 2), "sheet 1 front, page 6")
+        AssertColor(Color.Blue, SideColor(Pages(1), 0, 0), "sheet 1 back, page 7")
+        AssertColor(Color.Yellow, SideColor(Pages(1), 1, 2), "sheet 1 back, page 12")
+        AssertColor(Color.Magenta, SideColor(Pages(2), 0, 0), "sheet 2 front, page 13")
+        AssertColor(Color.Cyan, SideColor(Pages(3), 1, 0), "sheet 2 back, page 20")
+        ' Pages 21-24 are past MaxPage: their cells stay blank.
+        AssertColor(Color.White, SideColor(Pages(3), 0, 1), "page 21")
+        AssertColor(Color.White, SideColor(Pages(3), 1, 2), "page 24")
+    End Sub
+
+    <Fact>
+    Public Sub SheetChoiceCopiesAndCancel()
+        MakeBook(0, 20, 1, 13)
+        Dim Pages As List(Of Bitmap) = PrintPages(Sub()
+                                                      DlgDruckenF0.BvBFeuille.SelectedIndex = 1
+                                                      DlgDruckenF0.EdfCopies.Text = "2"
+                                                      DlgDruckenF0.CmdOk.PerformClick()
+                                                  End Sub)
+        Assert.Equal(4, Pages.Count)
+        AssertColor(Color.Lime, SideColor(Pages(0), 0, 0), "copy 1, page 13")
+        AssertColor(Color.Lime, SideColor(Pages(2), 0, 0), "copy 2, page 13")
+        Pages = PrintPages(Sub()
+                               DlgDruckenF0.EdfCopies.Text = "1"
+                               DlgDruckenF0.BvBFeuille.SelectedIndex = 0
+                               DlgDruckenF0.CmdOk.PerformClick()
+                           End Sub)
+        Assert.Equal(2, Pages.Count)
+        AssertColor(Color.Red, SideColor(Pages(0), 0, 0), "page 1")
+        Pages = PrintPages(Sub() DlgDruckenF0.PuB1.PerformClick())
+        Assert.Empty(Pages)
+    End Sub
 End Class
