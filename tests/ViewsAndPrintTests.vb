@@ -194,6 +194,10 @@ Public Class ViewsAndPrintTests
     <Fact>
     Public Sub PrintingAllSheetsPutsEachPageInItsCellFrontAndBack()
         MakeBook(0, 20, 1, 6, 7, 12, 13, 20)
+        Ui(Sub()
+               Footer(1) = "MiniBook #"
+               FooterF(1) = 1
+           End Sub)
         Dim Pages As List(Of Bitmap) = PrintPages(Sub()
                                                       DlgDruckenF0.EdfCopies.Text = "1"
                                                       Assert.Equal(3, DlgDruckenF0.BvBFeuille.Items.Count)
@@ -204,6 +208,15 @@ Public Class ViewsAndPrintTests
         AssertColor(Color.Red, SideColor(Pages(0), 0, 0), "sheet 1 front, page 1")
         AssertColor(Color.White, SideColor(Pages(0), 1, 0), "sheet 1 front, page 2")
         AssertColor(Color.Lime, SideColor(Pages(0), 1, 2), "sheet 1 front, page 6")
+        ' Page 2's footer lies at the foot of its cell (DrawHF with the cell's offset).
+        Dim k As Single = Math.Min(PrintedMargins.Width / 540, PrintedMargins.Height / 729)
+        Dim Ink As Integer = 0
+        For x As Integer = PrintedMargins.Left + CInt(k * 270) To PrintedMargins.Left + CInt(k * 540) - 1
+            For y As Integer = PrintedMargins.Top + CInt(k * 220) To PrintedMargins.Top + CInt(k * 243) - 1
+                If Pages(0).GetPixel(x, y).R < 128 Then Ink += 1
+            Next
+        Next
+        Assert.True(Ink > 20, "footer ink " & Ink)
         AssertColor(Color.Blue, SideColor(Pages(1), 0, 0), "sheet 1 back, page 7")
         AssertColor(Color.Yellow, SideColor(Pages(1), 1, 2), "sheet 1 back, page 12")
         AssertColor(Color.Magenta, SideColor(Pages(2), 0, 0), "sheet 2 front, page 13")
@@ -233,5 +246,20 @@ Public Class ViewsAndPrintTests
         AssertColor(Color.Red, SideColor(Pages(0), 0, 0), "page 1")
         Pages = PrintPages(Sub() DlgDruckenF0.PuB1.PerformClick())
         Assert.Empty(Pages)
+    End Sub
+
+    <Fact>
+    Public Sub PageSetupSetsOrientationAndMarginsByFormat()
+        For Each Book As Integer In {1, 0}
+            MakeBook(Book, 8)
+            Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuPageSetup.PerformClick())
+            WaitUntil(Function() Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Text = "Page Setup")))
+            Ui(Sub() Application.OpenForms.Cast(Of Form)().First(Function(f) f.Text = "Page Setup").CancelButton.PerformClick())
+            UiEnd(Step_)
+            Dim ps As PageSettings = Ui(Function() MainForm.PrintDoc.DefaultPageSettings)
+            Assert.Equal(Book = 1, ps.Landscape)
+            Assert.Equal(If(Book = 1, 3, 1), ps.Margins.Left)
+            Assert.Equal(If(Book = 1, 1, 3), ps.Margins.Bottom)
+        Next
     End Sub
 End Class
