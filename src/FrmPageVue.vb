@@ -147,7 +147,7 @@ Partial Public Class FrmPageVue
     End Sub
 
     Private Sub CanV_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles CanV.Resize
-        If Visible Then AffichePages()
+        If Visible And WindowState <> FormWindowState.Minimized Then AffichePages()
     End Sub
 
     Private Sub ScB_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScB.ValueChanged
