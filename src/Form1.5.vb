@@ -228,11 +228,12 @@ Partial Public Class Form1
 
     End Sub
 
+    ' True while the back side of the sheet prints.
+    Private PrintBack As Boolean
     ''' <summary>
     ''' Each PrintDoc.Print() prints sheet ActivePrintPage: its front side, then its back side,
     ''' scaled to the margins, the pages in the cells FrmPageVue.SheetCell gives them.
     ''' </summary>
-    Private PrintBack As Boolean
     Private Sub PrintDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDoc.PrintPage
         Dim c, col, row, page, ob, xx, yy, x0, y0, First As Integer
         Dim Rows As Integer = FrmPageVue.SheetRows(WhatMiniBook)
