@@ -50,12 +50,18 @@ Public Module ProgramHost
     ' Runs a step on the UI thread and waits for it.
     Public Sub Ui(ByVal Work As Action)
         Start()
-        Module1.MainForm.Invoke(Work)
+        Finish(Module1.MainForm.BeginInvoke(Work))
     End Sub
 
     Public Function Ui(Of T)(ByVal Work As Func(Of T)) As T
         Start()
-        Return CType(Module1.MainForm.Invoke(Work), T)
+        Return CType(Finish(Module1.MainForm.BeginInvoke(Work)), T)
+    End Function
+
+    ' A step that never returns fails its test instead of stopping the run.
+    Private Function Finish(ByVal Step_ As IAsyncResult) As Object
+        If Not Step_.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(120)) Then Throw New TimeoutException("The program's UI thread did not finish the step")
+        Return Module1.MainForm.EndInvoke(Step_)
     End Function
 
     ' Starts a step that opens a modal dialog; the test answers the dialog, then waits for the
@@ -68,7 +74,7 @@ Public Module ProgramHost
     ' Waits for the step, then until the windows a dialog disabled are enabled again, as they are
     ' for the user's next click.
     Public Sub UiEnd(ByVal Step_ As IAsyncResult)
-        Module1.MainForm.EndInvoke(Step_)
+        Finish(Step_)
         WaitUntil(Function() Ui(Function() Application.OpenForms.Cast(Of Form)().All(Function(Window) Window.Enabled)))
     End Sub
 End Module
