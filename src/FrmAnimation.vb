@@ -667,7 +667,7 @@ Public Class FrmAnimation
         Deckel.Enabled = True
         If WstAnim.Text <> "" And WstAnim.Text <> System.Convert.ToChar(13) Then
             DeletePath(ItemsPath & "Animtext")
-            WstAnim.SaveFile(ItemsPath & "Animtext")
+            WstAnim.SaveFile(ItemsPath & "Animtext", RichTextBoxStreamType.RichText)
         End If
         DlgTextPalette.Hide()
         WstAnim.Visible = False

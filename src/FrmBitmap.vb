@@ -476,7 +476,7 @@ Public Class FrmBitmap
                 WstBitmap.SelectedText = WstBitmap.SelectedText & Chr(13)
             End If
             DeletePath(ItemsPath & "Bitmaptext")
-            WstBitmap.SaveFile(ItemsPath & "Bitmaptext")
+            WstBitmap.SaveFile(ItemsPath & "Bitmaptext", RichTextBoxStreamType.RichText)
             ' The rendered text becomes a floating selection 4 pixels in from the canvas corner.
             ' It can then be dragged like a cut area and is stamped by FixGetPict.
             x0S = 4 : y0S = 4 : x1S = CanBit.Width - 14 : y1S = CanBit.Height - 14

@@ -403,7 +403,7 @@ Public Class FrmTeoSound
             ObjX1(SelPage - 1, Ptr) = ObjX0(SelPage - 1, Ptr) + EdfSndWidth
             ObjY1(SelPage - 1, Ptr) = ObjY0(SelPage - 1, Ptr) + EdfSndHeight
             DeletePath(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + Ptr)))
-            EdfSnd.SaveFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + Ptr)))
+            EdfSnd.SaveFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + Ptr)), RichTextBoxStreamType.RichText)
             UpdateSnds()
         End If
     End Sub
@@ -431,7 +431,7 @@ Public Class FrmTeoSound
                 ObjY0(SelPage - 1, Ptr) = ObjY0(SelPage - 1, SndObjPtr(SelectedSound))
                 ObjX1(SelPage - 1, Ptr) = ObjX0(SelPage - 1, Ptr) + EdfSndWidth
                 ObjY1(SelPage - 1, Ptr) = ObjY0(SelPage - 1, Ptr) + EdfSndHeight
-                EdfSnd.SaveFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + Ptr)))
+                EdfSnd.SaveFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + Ptr)), RichTextBoxStreamType.RichText)
             End If
             UpdateSnds()
         End If
@@ -795,7 +795,7 @@ Public Class FrmTeoSound
         ObjX1(SelPage - 1, Ptr) = ObjX0(SelPage - 1, Ptr) + EdfSndWidth
         ObjY1(SelPage - 1, Ptr) = ObjY0(SelPage - 1, Ptr) + EdfSndHeight
         EdfSnd.Enabled = True
-        EdfSnd.SaveFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + Ptr)))
+        EdfSnd.SaveFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + Ptr)), RichTextBoxStreamType.RichText)
         EdfSnd.Enabled = False
         PubCancel.Visible = True
         CanSnd.Enabled = True

@@ -221,7 +221,7 @@ Partial Module Module1
                         ' The raw item file is replaced by the RichTextBox contents under the same
                         ' name, in rich text format.
                         DeletePath(ItemsPath & "PMB" & LTrim(Str(100 * I + J)))
-                        MainForm.EdFM.SaveFile(ItemsPath & "PMB" & LTrim(Str(J + 100 * I)))
+                        MainForm.EdFM.SaveFile(ItemsPath & "PMB" & LTrim(Str(J + 100 * I)), RichTextBoxStreamType.RichText)
                     End If
                 Next J
             Next I

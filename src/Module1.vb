@@ -237,6 +237,9 @@ Partial Module Module1
             DlgAlbum.FNames.Items.Clear()
             DlgAlbum.FNames.Items.Add("Default")
             LastAlbum = "Default"
+            ' Mono gives a RichTextBox's whole text the box's own font and colour when it makes the
+            ' box's window, so the text box that texts are drawn through gets its window first.
+            MainForm.EdFM.Handle.ToInt32()
             TeoPictsFolderPath = DocPath + "\Teo pictures\Standard"
 
             ' Runs on first use only. It cuts 28 tiles (4 columns by 7 rows) of 80x80 from

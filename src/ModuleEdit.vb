@@ -233,7 +233,7 @@ Module ModuleEdit
                     MainForm.EdFM.SelectionColor = Color.FromArgb(0, 0, 0)
                 End If
                 'save this in internal textbox
-                MainForm.EdFM.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (page - 1))))
+                MainForm.EdFM.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (page - 1))), RichTextBoxStreamType.RichText)
                 ObjIs(page - 1, ObjPtr) = 2
                 SelObj(ObjPtr) = 2
                 X0sel = ObjX0(page - 1, ObjPtr) : Y0sel = ObjY0(page - 1, ObjPtr)
@@ -538,7 +538,7 @@ Module ModuleEdit
                 MainForm.EdFM.SelectionFont = New Font(F.Name, 10)
                 MainForm.EdFM.SelectionColor = Color.FromArgb(0, 0, 0)
             End If
-            MainForm.EdFM.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (sait))))
+            MainForm.EdFM.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (sait))), RichTextBoxStreamType.RichText)
             ObjIs(sait, ObjPtr) = 2
             SelObj(ObjPtr) = 2
             Draw2Pict(sait)
