@@ -19,13 +19,14 @@ Namespace USER32
             Dim cpMin, cpMax As Integer
         End Structure
 
-        ' One character run of a line: text in one font and colour.
+        ' Characters of one word in one font, colour and offset; X is their place in the line, Ink
+        ' their width without trailing spaces.
         Private Class Run
             Public Text As String
             Public Font As Font
             Public Color As Color
             Public Offset As Integer
-            Public X As Single
+            Public X, Width, Ink As Single
         End Class
 
         ''' <summary>
@@ -62,20 +63,19 @@ Namespace USER32
                 If ParaEnd < 0 Then ParaEnd = Last
                 Box.Select(i, 1)
                 Dim Align As HorizontalAlignment = Box.SelectionAlignment
-                Dim Line As New List(Of Run), LineStart As Integer = i, x As Single = 0, LineWidth As Single = 0
+                Dim Line As New List(Of Run), LineStart As Integer = i, x As Single = 0, LineInk As Single = 0
                 Do
                     ' The next word with its trailing spaces.
                     Dim WordEnd As Integer = i
                     Do While WordEnd < ParaEnd AndAlso Text(WordEnd) <> " "c : WordEnd += 1 : Loop
-                    Dim Ink As Integer = WordEnd
                     Do While WordEnd < ParaEnd AndAlso Text(WordEnd) = " "c : WordEnd += 1 : Loop
-                    Dim Word As List(Of Run) = Runs(Box, Text, g, Format, i, Ink, WordEnd)
-                    Dim InkWidth As Single = 0, Width As Single = 0
+                    Dim Word As List(Of Run) = Runs(Box, Text, g, Format, i, WordEnd)
+                    Dim WordWidth As Single = 0, WordInk As Single = 0
                     For Each r As Run In Word
-                        If r.X > 0 Then InkWidth = Width + r.X
-                        Width += g.MeasureString(r.Text, r.Font, PointF.Empty, Format).Width
+                        If r.Ink > 0 Then WordInk = WordWidth + r.Ink
+                        WordWidth += r.Width
                     Next
-                    If Line.Count > 0 And x + InkWidth > Area.Width Or i >= ParaEnd Then
+                    If Line.Count > 0 And x + WordInk > Area.Width Or i >= ParaEnd Then
                         ' The line is full (or the paragraph ends): it is drawn if it fits.
                         If Line.Count = 0 Then Box.Select(Math.Min(i, Text.Length - 1), 1) : Line.Add(New Run With {.Text = "", .Font = Box.SelectionFont})
                         Dim Ascent As Single = 0, Height As Single = 0
@@ -85,8 +85,8 @@ Namespace USER32
                         Next
                         If y + Height > Area.Bottom + 0.5 And y > Area.Top Then Return LineStart
                         Dim Left As Single = Area.Left
-                        If Align = HorizontalAlignment.Center Then Left += (Area.Width - LineWidth) / 2
-                        If Align = HorizontalAlignment.Right Then Left += Area.Width - LineWidth
+                        If Align = HorizontalAlignment.Center Then Left += (Area.Width - LineInk) / 2
+                        If Align = HorizontalAlignment.Right Then Left += Area.Width - LineInk
                         If Render Then
                             For Each r As Run In Line
                                 Using Brush As New SolidBrush(r.Color)
@@ -94,13 +94,12 @@ Namespace USER32
                                 End Using
                             Next
                         End If
-                        y += Height : Line.Clear() : x = 0 : LineWidth = 0 : LineStart = i
+                        y += Height : Line.Clear() : x = 0 : LineInk = 0 : LineStart = i
                         If i >= ParaEnd Then Exit Do
                     End If
+                    If WordInk > 0 Then LineInk = x + WordInk
                     For Each r As Run In Word
-                        Dim w As Single = g.MeasureString(r.Text, r.Font, PointF.Empty, Format).Width
-                        If r.X > 0 Then LineWidth = x + r.X
-                        r.X = x : x += w
+                        r.X = x : x += r.Width
                         Line.Add(r)
                     Next
                     i = WordEnd
@@ -110,20 +109,21 @@ Namespace USER32
             Return Last
         End Function
 
-        ' The runs of characters From..To in one style; X holds the width of a run's ink (its
-        ' characters before Ink), 0 for spaces only.
-        Private Shared Function Runs(ByVal Box As RichTextBox, ByVal Text As String, ByVal g As Graphics, ByVal Format As StringFormat, ByVal From As Integer, ByVal Ink As Integer, ByVal [To] As Integer) As List(Of Run)
-            Dim Result As New List(Of Run)
+        ' The characters From..To split where their font, colour or offset changes.
+        Private Shared Function Runs(ByVal Box As RichTextBox, ByVal Text As String, ByVal g As Graphics, ByVal Format As StringFormat, ByVal From As Integer, ByVal [To] As Integer) As List(Of Run)
+            Dim Result As New List(Of Run), r As Run = Nothing
             For k As Integer = From To [To] - 1
                 Box.Select(k, 1)
                 Dim f As Font = Box.SelectionFont, c As Color = Box.SelectionColor, o As Integer = Box.SelectionCharOffset
-                Dim r As Run = If(Result.Count > 0, Result(Result.Count - 1), Nothing)
                 If r Is Nothing OrElse Not (r.Font.Equals(f) And r.Color = c And r.Offset = o) Then
                     r = New Run With {.Text = "", .Font = f, .Color = c, .Offset = o}
                     Result.Add(r)
                 End If
                 r.Text &= Text(k)
-                If k < Ink Then r.X = g.MeasureString(r.Text.TrimEnd(" "c), f, PointF.Empty, Format).Width
+            Next
+            For Each r In Result
+                r.Width = g.MeasureString(r.Text, r.Font, PointF.Empty, Format).Width
+                If r.Text.Trim() <> "" Then r.Ink = g.MeasureString(r.Text.TrimEnd(" "c), r.Font, PointF.Empty, Format).Width
             Next
             Return Result
         End Function

@@ -54,6 +54,8 @@ Public Class TextRenderTests
         Dim Thumb As Bitmap = Ui(Function()
                                      ClearPage()
                                      DropText(0, RedBox, Rtf("DejaVu Serif", 32, Color.Red, "\b Red words wrap over lines"), "Red words wrap over lines")
+                                     ' The drop has drawn the page already, with the text in its colour.
+                                     Assert.False(Ink(Thumbnail(), Color.Red).IsEmpty, "dropped text not red")
                                      DropText(1, BlueBox, Rtf("DejaVu Sans Mono", 20, Color.Blue, "Blue text"), "Blue text")
                                      Draw2Pict(Page)
                                      Return Thumbnail()
