@@ -87,7 +87,7 @@ Partial Public Class FrmEdit
                     EdF.SelectionLength = 1
                     EdF.SelectedText = EdF.SelectedText & vbCr
                 End If
-                ' SaveFile with only a path writes RTF, with no extension added.
+                ' SaveFile writes RTF, with no extension added.
                 EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))), RichTextBoxStreamType.RichText)
             Else
                 ObjIs(SelPage - 1, ObjPtr) = 0
