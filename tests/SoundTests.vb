@@ -1,0 +1,147 @@
+Imports System.IO
+Imports System.Reflection
+
+' Sounds, movies and Teo sound pictures: recording through winmm's mciSendString (stand-in),
+' loading a WAV, playing through the media player (stand-in), Teo tiles and picture libraries,
+' and Save's WAV to MP3 conversion with lame.
+Public Class SoundTests
+    Private Shared ReadOnly Property Items As String
+        Get
+            Return Path.Combine(Home, "MiniBook files", "MBtemp")
+        End Get
+    End Property
+
+    Private Shared Function ItemFile(ByVal Page As Integer, ByVal Slot As Integer, ByVal Suffix As String) As String
+        Return Path.Combine(Items, "PMB" & (100 * Page + Slot) & Suffix)
+    End Function
+
+    ' Empties page Page (0-based) and shows page 1 in the main window.
+    Private Shared Sub FreshPage(ByVal Page As Integer)
+        For Slot As Integer = 0 To 99
+            Module1.ObjIs(Page, Slot) = 0
+            Module1.ObjDt(Page, Slot) = ""
+            Module1.Suffix(Page, Slot) = ""
+        Next
+    End Sub
+
+    Private Shared Sub Place(ByVal Page As Integer, ByVal Slot As Integer, ByVal Kind As Integer, ByVal Suffix As String, ByVal Data As String, ByVal Box As Rectangle)
+        Module1.ObjIs(Page, Slot) = Kind
+        Module1.Suffix(Page, Slot) = Suffix
+        Module1.ObjDt(Page, Slot) = Data
+        Module1.ObjX0(Page, Slot) = Box.Left
+        Module1.ObjY0(Page, Slot) = Box.Top
+        Module1.ObjX1(Page, Slot) = Box.Right
+        Module1.ObjY1(Page, Slot) = Box.Bottom
+    End Sub
+
+    ' An 8-bit mono 11025 Hz WAV of the given length.
+    Private Shared Sub WriteWav(ByVal FileName As String, ByVal Seconds As Double)
+        Dim Samples As Integer = CInt(Seconds * 11025)
+        Using Writer As New BinaryWriter(File.Create(FileName))
+            Writer.Write("RIFF".ToCharArray()) : Writer.Write(36 + Samples) : Writer.Write("WAVEfmt ".ToCharArray())
+            Writer.Write(16) : Writer.Write(CShort(1)) : Writer.Write(CShort(1)) : Writer.Write(11025) : Writer.Write(11025)
+            Writer.Write(CShort(1)) : Writer.Write(CShort(8)) : Writer.Write("data".ToCharArray()) : Writer.Write(Samples)
+            For i As Integer = 0 To Samples - 1
+                Writer.Write(CByte(128 + 60 * Math.Sin(i / 4.0)))
+            Next
+        End Using
+    End Sub
+
+    ' Seconds of sound in a WAV whose header says 8-bit mono 11025 Hz PCM.
+    Private Shared Function WavSeconds(ByVal FileName As String) As Double
+        Dim Data() As Byte = File.ReadAllBytes(FileName)
+        Assert.Equal("RIFFWAVEfmt data", Text.Encoding.ASCII.GetString(Data, 0, 4) & Text.Encoding.ASCII.GetString(Data, 8, 8) & Text.Encoding.ASCII.GetString(Data, 36, 4))
+        Assert.Equal(1, BitConverter.ToInt16(Data, 22))
+        Assert.Equal(11025, BitConverter.ToInt32(Data, 24))
+        Assert.Equal(8, BitConverter.ToInt16(Data, 34))
+        Assert.Equal(Data.Length - 44, BitConverter.ToInt32(Data, 40))
+        Return (Data.Length - 44) / 11025.0
+    End Function
+
+    ' Raises a control's event (OnMouseDown, OnMouseMove, OnMouseUp) as a user's mouse would.
+    Private Shared Sub Mouse(ByVal Target As Control, ByVal EventName As String, ByVal X As Integer, ByVal Y As Integer)
+        GetType(Control).GetMethod(EventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, New Object() {New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)})
+    End Sub
+
+    ' Answers the open file dialog of MainForm with FileName.
+    Private Shared Sub AnswerOpenFile(ByVal FileName As String)
+        Dim Dialog As FileDialog = MainForm.OpenFileDlg
+        Dim Field = Function(Name As String) GetType(FileDialog).GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog)
+        Dim DialogForm As Form = GetType(CommonDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog)
+        WaitUntil(Function() Ui(Function() DialogForm.Visible))
+        Ui(Sub()
+               CType(Field("fileNameComboBox"), ComboBox).Text = FileName
+               CType(Field("openSaveButton"), Button).PerformClick()
+           End Sub)
+    End Sub
+
+    ' Runs a step that plays sounds until the program's wait ends; returns the files played.
+    Private Shared Function Played(ByVal Work As Action) As List(Of String)
+        Dim Files As New List(Of String)
+        Dim Handler As New AxMediaPlayer.AxMediaPlayer.EndOfStreamEventHandler(Sub(s, e) Files.Add(Path.GetFileName(DlgMovie.MP.FileName.Replace("\", "/"))))
+        Ui(Sub() AddHandler DlgMovie.MP.EndOfStream, Handler)
+        Try
+            Ui(Work)
+        Finally
+            Ui(Sub() RemoveHandler DlgMovie.MP.EndOfStream, Handler)
+        End Try
+        Return Files
+    End Function
+
+    <Fact>
+    Public Sub RecordingASoundObjectSavesAWavOfTheRecordedLength()
+        Dim Slot As Integer
+        Ui(Sub()
+               FreshPage(2)
+               Module1.SelPage = 3
+               Slot = 4
+               Module1.ObjPtr = Slot
+               Place(2, Slot, 10, "", "", New Rectangle(10, 10, 40, 40))
+           End Sub)
+        Dim Dialog = UiBegin(Sub() DlgRecordSnd.ShowDialog())
+        WaitUntil(Function() Ui(Function() DlgRecordSnd.Visible))
+        Dim Started As Date = Date.Now
+        Ui(Sub() DlgRecordSnd.Button1.PerformClick())
+        Assert.Equal(24, Ui(Function() DlgRecordSnd.RecBox.Left))
+        Threading.Thread.Sleep(700)
+        Ui(Sub() DlgRecordSnd.Button1.PerformClick())
+        Dim Elapsed As Double = (Date.Now - Started).TotalSeconds
+        Ui(Sub() DlgRecordSnd.Button2.PerformClick())
+        UiEnd(Dialog)
+        Ui(Sub()
+               Assert.Equal(5000, DlgRecordSnd.RecBox.Left)
+               Assert.Equal(10, Module1.ObjIs(2, Slot))
+               Assert.Equal(".wav", Module1.Suffix(2, Slot))
+           End Sub)
+        Dim Seconds As Double = WavSeconds(ItemFile(2, Slot, ".wav"))
+        Assert.InRange(Seconds, 0.6, Elapsed)
+        Assert.True(File.Exists(Path.Combine(Home, "MiniBook files", "temprec.wav")))
+    End Sub
+
+    <Fact>
+    Public Sub LoadingAWavMakesASoundObjectNamedAfterTheFile()
+        Dim Source As String = Path.Combine(Home, "Chirp.wav")
+        WriteWav(Source, 0.25)
+        Ui(Sub()
+               FreshPage(2)
+               Module1.SelPage = 3
+               Module1.ObjPtr = 6
+               Place(2, 6, 10, ".mp3", "", New Rectangle(10, 10, 40, 40))
+           End Sub)
+        File.WriteAllText(ItemFile(2, 6, ".mp3"), "old")
+        Dim Dialog = UiBegin(Sub() DlgRecordSnd.ShowDialog())
+        WaitUntil(Function() Ui(Function() DlgRecordSnd.Visible))
+        Dim Load = UiBegin(Sub() DlgRecordSnd.ButLoad.PerformClick())
+        AnswerOpenFile(Source)
+        UiEnd(Load)
+        Ui(Sub() DlgRecordSnd.Button2.PerformClick())
+        UiEnd(Dialog)
+        Ui(Sub()
+               Assert.Equal(10, Module1.ObjIs(2, 6))
+               Assert.Equal(".wav", Module1.Suffix(2, 6))
+               Assert.EndsWith("Chirp.wav", Module1.ObjDt(2, 6))
+           End Sub)
+        Assert.Equal(File.ReadAllBytes(Source), File.ReadAllBytes(ItemFile(2, 6, ".wav")))
+        Assert.False(File.Exists(ItemFile(2, 6, ".mp3")))
+    End Sub
+End Class
