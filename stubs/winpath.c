@@ -2,7 +2,7 @@
    with different cases ("ThumB0.bmp" written, "ThumB0.BMP" read), as NTFS allows. Mono maps "\"
    for its own opens (MONO_IOMAP=all) but not for existence checks, nor does libgdiplus, which
    opens images natively. Preloaded (LD_PRELOAD), this library turns "\" into "/" and finds an
-   existing name without regard to case before a file is looked at or opened. */
+   existing name without regard to case before a file is looked at, opened or deleted. */
 #define _GNU_SOURCE
 #include <dirent.h>
 #include <dlfcn.h>
@@ -60,6 +60,7 @@ int stat(const char *path, struct stat *st) { char b[MAX_PATH_LEN]; REAL(stat); 
 int stat64(const char *path, struct stat64 *st) { char b[MAX_PATH_LEN]; REAL(stat64); return real(resolve(path, b), st); }
 int lstat(const char *path, struct stat *st) { char b[MAX_PATH_LEN]; REAL(lstat); return real(resolve(path, b), st); }
 int lstat64(const char *path, struct stat64 *st) { char b[MAX_PATH_LEN]; REAL(lstat64); return real(resolve(path, b), st); }
+int unlink(const char *path) { char b[MAX_PATH_LEN]; REAL(unlink); return real(resolve(path, b)); }
 
 int open(const char *path, int flags, ...)
 {

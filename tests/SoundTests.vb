@@ -7,6 +7,7 @@ Imports System.Reflection
 Public Class SoundTests
     Private Shared ReadOnly Property Items As String
         Get
+            ProgramHost.Start()
             Return Path.Combine(Home, "MiniBook files", "MBtemp")
         End Get
     End Property
@@ -75,18 +76,25 @@ Public Class SoundTests
            End Sub)
     End Sub
 
-    ' Runs a step that plays sounds until the program's wait ends; returns the files played.
-    Private Shared Function Played(ByVal Work As Action) As List(Of String)
+    ' Runs a step that plays sounds and waits for Count ends of stream; returns the files played.
+    Private Shared Function Played(ByVal Count As Integer, ByVal Work As Action) As List(Of String)
         Dim Files As New List(Of String)
         Dim Handler As New AxMediaPlayer.AxMediaPlayer.EndOfStreamEventHandler(Sub(s, e) Files.Add(Path.GetFileName(DlgMovie.MP.FileName.Replace("\", "/"))))
         Ui(Sub() AddHandler DlgMovie.MP.EndOfStream, Handler)
         Try
             Ui(Work)
+            WaitUntil(Function() Ui(Function() Files.Count >= Count), 10)
         Finally
             Ui(Sub() RemoveHandler DlgMovie.MP.EndOfStream, Handler)
         End Try
         Return Files
     End Function
+
+    ' Shows page 1 alone in the main window (canvas CanM1).
+    Private Shared Sub ShowPageOne()
+        MainForm.Show()
+        ModuleInit.InitMain()
+    End Sub
 
     <Fact>
     Public Sub RecordingASoundObjectSavesAWavOfTheRecordedLength()
@@ -143,5 +151,79 @@ Public Class SoundTests
            End Sub)
         Assert.Equal(File.ReadAllBytes(Source), File.ReadAllBytes(ItemFile(2, 6, ".wav")))
         Assert.False(File.Exists(ItemFile(2, 6, ".mp3")))
+    End Sub
+
+    <Fact>
+    Public Sub ClickingASoundInTheMainWindowPlaysItToItsEnd()
+        WriteWav(ItemFile(0, 3, ".wav"), 0.4)
+        Ui(Sub()
+               ShowPageOne()
+               FreshPage(0)
+               Place(0, 3, 10, ".wav", "Chirp", New Rectangle(20, 20, 60, 40))
+           End Sub)
+        Dim Started As Date = Date.Now
+        Dim Files = Played(1, Sub() Mouse(MainForm.CanM1, "OnMouseDown", 40, 30))
+        Assert.Equal({"PMB3.wav"}, Files)
+        Assert.InRange((Date.Now - Started).TotalSeconds, 0.35, 5)
+        Assert.False(Ui(Function() DlgMovie.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub TeoPopUpPlaysThePageSoundsInTheirOrderAndPassesAMissingFile()
+        WriteWav(ItemFile(0, 5, ".wav"), 0.3)
+        WriteWav(ItemFile(0, 7, ".wav"), 0.2)
+        File.Delete(ItemFile(0, 9, ".wav"))
+        Ui(Sub()
+               ShowPageOne()
+               FreshPage(0)
+               Place(0, 5, 14, ".wav", "2,6", New Rectangle(10, 10, 50, 50))
+               Place(0, 7, 14, ".wav", "1,8", New Rectangle(60, 10, 100, 50))
+               Place(0, 9, 14, ".wav", "3,10", New Rectangle(110, 10, 150, 50))
+           End Sub)
+        Dim Started As Date = Date.Now
+        ' The pop-up's top band plays the sounds; the call returns when the last has ended.
+        Dim Files = Played(3, Sub() Mouse(MainForm.PBoxTeoPopUp, "OnMouseDown", 5, 10))
+        Assert.Equal({"PMB7.wav", "PMB5.wav", "PMB9.wav"}, Files)
+        Assert.InRange((Date.Now - Started).TotalSeconds, 0.45, 5)
+    End Sub
+
+    <Fact>
+    Public Sub MoviesOpenAtTheirNativeOrObjectSize()
+        File.WriteAllText(ItemFile(0, 2, ".avi"), "RIFF")
+        ' Mono scales a form to its font when it is first shown (AutoScaleBaseSize); that is the
+        ' host's doing, so the player window has been shown once before its size is checked.
+        Ui(Sub() DlgMovie.Show())
+        Ui(Sub() DlgMovie.Hide())
+        For Each NativeSize As Boolean In {True, False}
+            Dim Shown As Size
+            Dim Files = Played(1, Sub()
+                                      ShowPageOne()
+                                      FreshPage(0)
+                                      Place(0, 2, 3, ".avi", "Film.avi,0,0," & If(NativeSize, 0, 1) & ",0,120,90", New Rectangle(20, 30, 80, 60))
+                                      Mouse(MainForm.CanM1, "OnMouseDown", 50, 50)
+                                      Assert.True(DlgMovie.Visible)
+                                      Shown = DlgMovie.Size
+                                  End Sub)
+            Assert.Equal({"PMB2.avi"}, Files)
+            Assert.Equal(If(NativeSize, New Size(120, 90), New Size(81, 61)), Shown)
+            Assert.False(Ui(Function() DlgMovie.Visible))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SaveConvertsASoundToMp3ThatStillPlays()
+        WriteWav(ItemFile(0, 4, ".wav"), 0.5)
+        Ui(Sub()
+               ShowPageOne()
+               FreshPage(0)
+               Place(0, 4, 10, ".wav", "Chirp", New Rectangle(20, 20, 60, 40))
+               MainForm.DoConversion()
+               Assert.Equal(".mp3", Module1.Suffix(0, 4))
+           End Sub)
+        Dim Names = Directory.GetFiles(Items, "PMB4.*").Select(Function(Name) Path.GetFileName(Name).ToLowerInvariant()).ToArray()
+        Assert.Equal({"pmb4.mp3"}, Names)
+        Dim Mp3() As Byte = File.ReadAllBytes(ItemFile(0, 4, ".mp3"))
+        Assert.True(Mp3.Length > 500 AndAlso (Text.Encoding.ASCII.GetString(Mp3, 0, 3) = "ID3" OrElse (Mp3(0) = &HFF AndAlso (Mp3(1) And &HE0) = &HE0)))
+        Assert.Equal({"PMB4.mp3"}, Played(1, Sub() Mouse(MainForm.CanM1, "OnMouseDown", 40, 30)))
     End Sub
 End Class
