@@ -76,6 +76,19 @@ Public Class SoundTests
            End Sub)
     End Sub
 
+    ' Runs Work on the UI thread, which shows Dialog with ShowDialog, then Answer on the test
+    ' thread, which hides it, and waits for Work. Mono enables the forms a modal dialog disabled again only when the dialog is closed,
+    ' not when it is hidden as WinMB's dialogs are; this does it as Windows does at the end of
+    ' the dialog.
+    Private Shared Sub Modal(ByVal Dialog As Form, ByVal Work As Action, ByVal Answer As Action)
+        Dim Step_ = UiBegin(Work)
+        WaitUntil(Function() Ui(Function() Dialog.Visible))
+        Dim Disabled As New ArrayList(CType(GetType(Form).GetField("disabled_by_showdialog", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog), ArrayList))
+        Answer()
+        UiEnd(Step_)
+        Ui(Sub() Disabled.Cast(Of Form)().ToList().ForEach(Sub(Other) Other.Enabled = True))
+    End Sub
+
     ' Runs a step that plays sounds and waits for Count ends of stream; returns the files played.
     Private Shared Function Played(ByVal Count As Integer, ByVal Work As Action) As List(Of String)
         Dim Files As New List(Of String)
@@ -106,16 +119,17 @@ Public Class SoundTests
                Module1.ObjPtr = Slot
                Place(2, Slot, 10, "", "", New Rectangle(10, 10, 40, 40))
            End Sub)
-        Dim Dialog = UiBegin(Sub() DlgRecordSnd.ShowDialog())
-        WaitUntil(Function() Ui(Function() DlgRecordSnd.Visible))
-        Dim Started As Date = Date.Now
-        Ui(Sub() DlgRecordSnd.Button1.PerformClick())
-        Assert.Equal(24, Ui(Function() DlgRecordSnd.RecBox.Left))
-        Threading.Thread.Sleep(700)
-        Ui(Sub() DlgRecordSnd.Button1.PerformClick())
-        Dim Elapsed As Double = (Date.Now - Started).TotalSeconds
-        Ui(Sub() DlgRecordSnd.Button2.PerformClick())
-        UiEnd(Dialog)
+        Dim Elapsed As Double
+        Modal(DlgRecordSnd, Sub() DlgRecordSnd.ShowDialog(),
+              Sub()
+                  Dim Started As Date = Date.Now
+                  Ui(Sub() DlgRecordSnd.Button1.PerformClick())
+                  Assert.Equal(24, Ui(Function() DlgRecordSnd.RecBox.Left))
+                  Threading.Thread.Sleep(700)
+                  Ui(Sub() DlgRecordSnd.Button1.PerformClick())
+                  Elapsed = (Date.Now - Started).TotalSeconds
+                  Ui(Sub() DlgRecordSnd.Button2.PerformClick())
+              End Sub)
         Ui(Sub()
                Assert.Equal(5000, DlgRecordSnd.RecBox.Left)
                Assert.Equal(10, Module1.ObjIs(2, Slot))
@@ -137,13 +151,13 @@ Public Class SoundTests
                Place(2, 6, 10, ".mp3", "", New Rectangle(10, 10, 40, 40))
            End Sub)
         File.WriteAllText(ItemFile(2, 6, ".mp3"), "old")
-        Dim Dialog = UiBegin(Sub() DlgRecordSnd.ShowDialog())
-        WaitUntil(Function() Ui(Function() DlgRecordSnd.Visible))
-        Dim Load = UiBegin(Sub() DlgRecordSnd.ButLoad.PerformClick())
-        AnswerOpenFile(Source)
-        UiEnd(Load)
-        Ui(Sub() DlgRecordSnd.Button2.PerformClick())
-        UiEnd(Dialog)
+        Modal(DlgRecordSnd, Sub() DlgRecordSnd.ShowDialog(),
+              Sub()
+                  Dim Load = UiBegin(Sub() DlgRecordSnd.ButLoad.PerformClick())
+                  AnswerOpenFile(Source)
+                  UiEnd(Load)
+                  Ui(Sub() DlgRecordSnd.Button2.PerformClick())
+              End Sub)
         Ui(Sub()
                Assert.Equal(10, Module1.ObjIs(2, 6))
                Assert.Equal(".wav", Module1.Suffix(2, 6))
@@ -225,5 +239,119 @@ Public Class SoundTests
         Dim Mp3() As Byte = File.ReadAllBytes(ItemFile(0, 4, ".mp3"))
         Assert.True(Mp3.Length > 500 AndAlso (Text.Encoding.ASCII.GetString(Mp3, 0, 3) = "ID3" OrElse (Mp3(0) = &HFF AndAlso (Mp3(1) And &HE0) = &HE0)))
         Assert.Equal({"PMB4.mp3"}, Played(1, Sub() Mouse(MainForm.CanM1, "OnMouseDown", 40, 30)))
+    End Sub
+
+    ' Opens the Teo sound pictures (View > Teo) on page 1, emptied first.
+    Private Shared Sub OpenTeo()
+        Ui(Sub()
+               ShowPageOne()
+               FreshPage(0)
+               MainForm.MenuItem7.PerformClick()
+           End Sub)
+        WaitUntil(Function() Ui(Function() DlgTeoSound.Visible))
+    End Sub
+
+    Private Shared Sub CloseTeo()
+        Ui(Sub()
+               DlgTeoSound.PubCancel.PerformClick()
+               DlgEdit.Hide()
+               MainForm.Show()
+           End Sub)
+    End Sub
+
+    Private Shared Sub RecordTeo()
+        Ui(Sub() DlgTeoSound.PuBRecord.PerformClick())
+        Threading.Thread.Sleep(300)
+        Ui(Sub() DlgTeoSound.PuBRecord.PerformClick())
+    End Sub
+
+    ' Drags from a point of one control to a point of another, in their own coordinates.
+    Private Shared Sub Drag(ByVal Source As Control, ByVal From As Point, ByVal Target As Control, ByVal Dest As Point)
+        Ui(Sub()
+               Mouse(Source, "OnMouseDown", From.X, From.Y)
+               Dim OnForm As Point = DlgTeoSound.PointToClient(Target.PointToScreen(Dest))
+               Mouse(DlgTeoSound, "OnMouseMove", OnForm.X, OnForm.Y)
+               Mouse(DlgTeoSound, "OnMouseUp", OnForm.X, OnForm.Y)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TeoTilesAreRecordedGivenPicturesCaptionedReorderedAndDeleted()
+        OpenTeo()
+        Try
+            Assert.Equal("0, 1", Ui(Function() Module1.ObjDt(0, 0)))
+            RecordTeo()
+            Ui(Sub() DlgTeoSound.BvBNewSnd.PerformClick())
+            RecordTeo()
+            Ui(Sub() DlgTeoSound.BvBNewSnd.PerformClick())
+            Ui(Sub()
+                   Assert.Equal({14, 15, 14, 15, 0}, Enumerable.Range(0, 5).Select(Function(Slot) Module1.ObjIs(0, Slot)).ToArray())
+                   Assert.Equal({"1,1", "2,3"}, {Module1.ObjDt(0, 0), Module1.ObjDt(0, 2)})
+               End Sub)
+            Assert.InRange(WavSeconds(ItemFile(0, 2, ".wav")), 0.25, 3)
+            Assert.Contains("Teo  2", File.ReadAllText(ItemFile(0, 3, "")))
+            ' The first two library pictures dropped on the two tiles.
+            Drag(DlgTeoSound.CanTeoBiller, New Point(40, 40), DlgTeoSound.CanSnd, New Point(40, 40))
+            Drag(DlgTeoSound.CanTeoBiller, New Point(120, 40), DlgTeoSound.CanSnd, New Point(125, 40))
+            Assert.True(File.Exists(ItemFile(0, 0, "pict.bmp")) And File.Exists(ItemFile(0, 2, "pict.bmp")))
+            ' The caption of the second sound.
+            Ui(Sub()
+                   DlgTeoSound.BvbSteft.PerformClick()
+                   DlgTeoSound.EdfSnd.Text = "Owl"
+                   DlgTeoSound.BvbFinito.PerformClick()
+                   Assert.Equal("1", Module1.ObjDt(0, 3))
+                   Assert.True(Module1.ObjX1(0, 3) > Module1.ObjX0(0, 3) + 20)
+               End Sub)
+            Assert.Contains("Owl", File.ReadAllText(ItemFile(0, 3, "")))
+            ' The second sound dragged onto the first tile plays first.
+            Drag(DlgTeoSound.CanSnd, New Point(125, 40), DlgTeoSound.CanSnd, New Point(40, 40))
+            Assert.Equal({"2,1", "1,3"}, Ui(Function() New String() {Module1.ObjDt(0, 0), Module1.ObjDt(0, 2)}))
+            Assert.Equal({"PMB2.wav", "PMB0.wav"}, Played(2, Sub() DlgTeoSound.BvbAllToun.PerformClick()))
+            ' The first tile (now the second sound) dropped on the bin.
+            Drag(DlgTeoSound.CanSnd, New Point(40, 40), DlgTeoSound.ImgCorbeille, New Point(24, 24))
+            Ui(Sub()
+                   Assert.Equal({14, 15, 0, 0}, Enumerable.Range(0, 4).Select(Function(Slot) Module1.ObjIs(0, Slot)).ToArray())
+                   Assert.Equal("1,1", Module1.ObjDt(0, 0))
+               End Sub)
+            Assert.False(File.Exists(ItemFile(0, 2, ".wav")) Or File.Exists(ItemFile(0, 2, "pict.bmp")) Or File.Exists(ItemFile(0, 3, "")))
+        Finally
+            CloseTeo()
+        End Try
+    End Sub
+
+    ' Answers FrmInput, opened by a library button, with a name.
+    Private Shared Sub LibraryButton(ByVal Button As Button, ByVal Name As String)
+        Modal(DlgInput, Sub() Button.PerformClick(),
+              Sub() Ui(Sub()
+                           DlgInput.EdFLibName.Text = Name
+                           DlgInput.Button1.PerformClick()
+                       End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub PictureLibrariesAreCreatedRenamedAndDeletedButNotRenamedToNothing()
+        Dim Libraries As String = Path.Combine(Home, "MiniBook files", "Teo pictures")
+        OpenTeo()
+        Try
+            LibraryButton(DlgTeoSound.BvbLibCreate, "Birds")
+            Assert.True(Directory.Exists(Path.Combine(Libraries, "Birds")))
+            Assert.Contains("Birds", Ui(Function() DlgTeoSound.BvbTeoPictLib.Items.Cast(Of String)().ToArray()))
+            Assert.Equal("Birds", Ui(Function() DlgTeoSound.BvbTeoPictLib.Text))
+            File.Copy(Path.Combine(Libraries, "Standard", "TP3"), Path.Combine(Libraries, "Birds", "TP0"))
+            LibraryButton(DlgTeoSound.BvbLibRename, "")
+            Assert.True(Directory.Exists(Path.Combine(Libraries, "Birds")))
+            Assert.Equal("Birds", Ui(Function() DlgTeoSound.BvbTeoPictLib.Text))
+            LibraryButton(DlgTeoSound.BvbLibRename, "Owls")
+            Assert.False(Directory.Exists(Path.Combine(Libraries, "Birds")))
+            Assert.Equal(File.ReadAllBytes(Path.Combine(Libraries, "Standard", "TP3")), File.ReadAllBytes(Path.Combine(Libraries, "Owls", "TP0")))
+            Assert.Equal("Owls", Ui(Function() DlgTeoSound.BvbTeoPictLib.Text))
+            Modal(DlgAlert, Sub() DlgTeoSound.BvbLibDelete.PerformClick(), Sub() Ui(Sub() DlgAlert.Button1.PerformClick()))
+            Assert.False(Directory.Exists(Path.Combine(Libraries, "Owls")))
+            Assert.True(Directory.Exists(Path.Combine(Libraries, "Standard")))
+            Assert.Equal("Standard", Ui(Function() DlgTeoSound.BvbTeoPictLib.Text))
+            Assert.DoesNotContain("Owls", Ui(Function() DlgTeoSound.BvbTeoPictLib.Items.Cast(Of String)().ToArray()))
+        Finally
+            CloseTeo()
+        End Try
     End Sub
 End Class
