@@ -1,6 +1,6 @@
 ' Stand-in for the Windows Media Player ActiveX control (AxMediaPlayer.AxMediaPlayer), a device
 ' WinMB plays sounds and movies through. There is no sound card here: Play only times the media
-' (a WAV file by its header, anything else at once) and then raises EndOfStream on the UI
+' (a WAV or AVI file by its header, anything else at once) and then raises EndOfStream on the UI
 ' thread, also for a missing file, so the program's wait loops end. FileName "" stops it.
 Imports System.ComponentModel
 Imports System.IO
@@ -47,15 +47,20 @@ Namespace AxMediaPlayer
             RaiseEvent EndOfStream(Me, New _MediaPlayerEvents_EndOfStreamEvent)
         End Sub
 
-        ' Length of a PCM WAV file from its byte rate and data size; 0 for anything else.
+        ' Length of a PCM WAV file from its byte rate and data size, of an AVI file from its main
+        ' header (microseconds per frame times frames); 0 for anything else.
         Private Shared Function MediaMilliseconds(ByVal Path As String) As Integer
-            If Not Path.EndsWith(".wav", StringComparison.OrdinalIgnoreCase) OrElse Not File.Exists(Path) Then Return 0
+            If Not File.Exists(Path) Then Return 0
             Using Reader As New BinaryReader(File.OpenRead(Path))
-                If Reader.BaseStream.Length < 44 Then Return 0
-                Reader.BaseStream.Position = 28
-                Dim ByteRate As Integer = Reader.ReadInt32()
-                If ByteRate <= 0 Then Return 0
-                Return CInt(Math.Min(60000L, (Reader.BaseStream.Length - 44) * 1000L \ ByteRate))
+                If Reader.BaseStream.Length < 56 Then Return 0
+                Dim Header() As Byte = Reader.ReadBytes(56)
+                Dim Milliseconds As Long = 0
+                If Path.EndsWith(".wav", StringComparison.OrdinalIgnoreCase) AndAlso BitConverter.ToInt32(Header, 28) > 0 Then
+                    Milliseconds = (Reader.BaseStream.Length - 44) * 1000L \ BitConverter.ToInt32(Header, 28)
+                ElseIf System.Text.Encoding.ASCII.GetString(Header, 8, 4) = "AVI " AndAlso System.Text.Encoding.ASCII.GetString(Header, 24, 4) = "avih" Then
+                    Milliseconds = CLng(BitConverter.ToUInt32(Header, 32)) * BitConverter.ToUInt32(Header, 48) \ 1000
+                End If
+                Return CInt(Math.Min(60000L, Milliseconds))
             End Using
         End Function
 

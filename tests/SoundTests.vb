@@ -203,13 +203,19 @@ Public Class SoundTests
 
     <Fact>
     Public Sub MoviesOpenAtTheirNativeOrObjectSize()
-        File.WriteAllText(ItemFile(0, 2, ".avi"), "RIFF")
+        ' An AVI header of 6 frames of 50 ms.
+        Dim Avi(87) As Byte
+        Text.Encoding.ASCII.GetBytes("RIFF    AVI LIST    hdrlavih").CopyTo(Avi, 0)
+        BitConverter.GetBytes(50000).CopyTo(Avi, 32)
+        BitConverter.GetBytes(6).CopyTo(Avi, 48)
+        File.WriteAllBytes(ItemFile(0, 2, ".avi"), Avi)
         ' Mono scales a form to its font when it is first shown (AutoScaleBaseSize); that is the
         ' host's doing, so the player window has been shown once before its size is checked.
         Ui(Sub() DlgMovie.Show())
         Ui(Sub() DlgMovie.Hide())
         For Each NativeSize As Boolean In {True, False}
             Dim Shown As Size
+            Dim Started As Date = Date.Now
             Dim Files = Played(1, Sub()
                                       ShowPageOne()
                                       FreshPage(0)
@@ -219,6 +225,7 @@ Public Class SoundTests
                                       Shown = DlgMovie.Size
                                   End Sub)
             Assert.Equal({"PMB2.avi"}, Files)
+            Assert.InRange((Date.Now - Started).TotalSeconds, 0.28, 5)
             Assert.Equal(If(NativeSize, New Size(120, 90), New Size(81, 61)), Shown)
             Assert.False(Ui(Function() DlgMovie.Visible))
         Next
