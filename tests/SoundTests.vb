@@ -16,7 +16,7 @@ Public Class SoundTests
         Return Path.Combine(Items, "PMB" & (100 * Page + Slot) & Suffix)
     End Function
 
-    ' Empties page Page (0-based) and shows page 1 in the main window.
+    ' Empties page Page (0-based).
     Private Shared Sub FreshPage(ByVal Page As Integer)
         For Slot As Integer = 0 To 99
             Module1.ObjIs(Page, Slot) = 0
