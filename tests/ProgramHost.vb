@@ -71,10 +71,11 @@ Public Module ProgramHost
         Return Module1.MainForm.BeginInvoke(Work)
     End Function
 
-    ' Waits for the step, then until the windows a dialog disabled are enabled again, as they are
-    ' for the user's next click.
+    ' Waits for the step, then, unless an outer dialog is still open, until the windows the dialog
+    ' disabled are enabled again, as they are for the user's next click.
     Public Sub UiEnd(ByVal Step_ As IAsyncResult)
         Finish(Step_)
-        WaitUntil(Function() Ui(Function() Application.OpenForms.Cast(Of Form)().All(Function(Window) Window.Enabled)))
+        WaitUntil(Function() Ui(Function() Application.OpenForms.Cast(Of Form)().All(Function(Window) Window.Enabled) OrElse
+                                           Application.OpenForms.Cast(Of Form)().Any(Function(Window) Window.Modal AndAlso Window.Visible)))
     End Sub
 End Module
