@@ -216,9 +216,9 @@ Partial Public Class Form1
                 SelectedIndex = 0
             Else
                 If Rec0.Width = CanM0.Width Then
-                    SelectedIndex = 0
-                Else
                     SelectedIndex = 1
+                Else
+                    SelectedIndex = 0
                 End If
             End If
         End If

@@ -451,9 +451,9 @@ Partial Public Class Form1
 
 
         '--- Si le clipbord contient un objet de texte ou image, activer la rubrique ('Coller')
-        If System.Windows.Forms.Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Or _
-        System.Windows.Forms.Clipboard.GetDataObject.GetDataPresent(DataFormats.Bitmap) Or _
-        System.Windows.Forms.Clipboard.GetDataObject.GetDataPresent(DataFormats.Rtf) Then _
+        If System.Windows.Forms.Clipboard.ContainsData(DataFormats.Text) Or _
+        System.Windows.Forms.Clipboard.ContainsData(DataFormats.Bitmap) Or _
+        System.Windows.Forms.Clipboard.ContainsData(DataFormats.Rtf) Then _
         mnuHPaste.Enabled = True
     End Sub
 

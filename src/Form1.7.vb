@@ -166,7 +166,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub mnuHUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHUndo.Click
+    Private Sub mnuHUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHUndo.Click, mnuUndo.Click
         Undoget()
         Draw2Pict(SelectedPage() - 1)
 
@@ -175,7 +175,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub mnuTravail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTravail.Click
+    Private Sub mnuTravail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTravail.Click, BvbEdit.Click
         SelPage = SelectedPage()
         InitDlgEdit(Me.Top, Me.Left, Me.Width, Me.Height)
 

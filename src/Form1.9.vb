@@ -397,6 +397,13 @@ Partial Public Class Form1
             MainAffichePages()
         End If
     End Sub
+    ' The pop-up opens beside the Teo button; its MouseDown then does the chosen job.
+    Private Sub BvbLaunchTeo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BvbLaunchTeo.Click
+        PBoxTeoPopUp.Left = BvbLaunchTeo.Left - PBoxTeoPopUp.Width
+        PBoxTeoPopUp.Top = BvbLaunchTeo.Top
+        PBoxTeoPopUp.Cursor = curTeoPop
+        PBoxTeoPopUp.Visible = True
+    End Sub
     Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
     End Sub
     Private Sub BvbRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BvbRight.Click
@@ -448,6 +455,21 @@ Partial Public Class Form1
         DlgMovie.MP.FileName = ""
         UndoFlag = False
         DoGoleft()
+    End Sub
+    Private Sub BvbLeftMin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BvbLeftMin.Click
+        MCIwave.Command = "Close"
+        DlgMovie.MP.FileName = ""
+        UndoFlag = False
+        ' Page 1 stands alone, as InitMain shows it.
+        InitMain()
+    End Sub
+    Private Sub BvbRightMax_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BvbRightMax.Click
+        MCIwave.Command = "Close"
+        DlgMovie.MP.FileName = ""
+        UndoFlag = False
+        ' Two pages on from MaxPage - 1 is past the last pair, where DoGoRight shows the last page alone.
+        Seite = MaxPage - 1
+        DoGoRight()
     End Sub
     Private Sub DoGoleft()
         If BvbLeft.Visible Then

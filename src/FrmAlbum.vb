@@ -190,7 +190,7 @@ Partial Public Class FrmAlbum
         If DragSourcePage <> AlbumDestSubs + 1 Then MainInDrop(AlbumDestSubs)
         AffichePages()
     End Sub
-    Private Sub CanA0_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CanA8.MouseUp, CanA7.MouseUp, CanA6.MouseUp, CanA5.MouseUp, CanA4.MouseUp, CanA3.MouseUp, CanA2.MouseUp, CanA11.MouseUp, CanA10.MouseUp, CanA1.MouseUp, CanA0.MouseUp
+    Private Sub CanA0_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CanA8.MouseUp, CanA7.MouseUp, CanA6.MouseUp, CanA5.MouseUp, CanA4.MouseUp, CanA3.MouseUp, CanA2.MouseUp, CanA11.MouseUp, CanA10.MouseUp, CanA1.MouseUp, CanA0.MouseUp, CanA9.MouseUp
         MouseWasUp = True
     End Sub
     Private Sub CanA7_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CanA7.Click

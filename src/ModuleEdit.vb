@@ -98,7 +98,7 @@ Module ModuleEdit
                     FSO.CopyFile(ItemsPath & "PMB" & LTrim(Str(100 * (page - 1) + PP)) & "pict.bmp", DocPath & "\MiniClip\clip" & LTrim(Str(ClipNumber)) & "pict.bmp", True)
                 End If
                 ClipNumber = ClipNumber + 1
-                If ObjIs(SelPage - 1, PP) = 14 Then
+                If ObjIs(page - 1, PP) = 14 Then
                     ' The second comma field of a type 14 ObjDt is the slot of its pictorial part
                     ' on the same page.
                     pindex = nthfield(ObjDt(page - 1, PP), 2)
@@ -204,7 +204,7 @@ Module ModuleEdit
 
             'no clip data and pageno
             'Look and see if there is a test file to paste
-            If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
+            If Clipboard.ContainsData(DataFormats.Text) Then
                 For i = 0 To 99
                     SelObj(i) = 0
                 Next i
@@ -241,7 +241,7 @@ Module ModuleEdit
                 Draw2Pict(page - 1)
             End If
             'From here take the Picture object
-            If Clipboard.GetDataObject.GetDataPresent(DataFormats.Bitmap) Then
+            If Clipboard.ContainsData(DataFormats.Bitmap) Then
                 For i = 0 To 99
                     SelObj(i) = 0
                 Next i
@@ -583,7 +583,7 @@ Module ModuleEdit
 
         FSO = New Scripting.FileSystemObject
         MaxClipData = False
-        If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
+        If Clipboard.ContainsData(DataFormats.Text) Then
             S1 = Clipboard.GetDataObject.GetData(DataFormats.Text)
             FSO = CreateObject("Scripting.FileSystemObject")
             If FSO.FileExists(DocPath & "\MiniClip\ClipCheck") Then
