@@ -140,6 +140,9 @@ Partial Public Class Form1
     End Function
 
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
+        ' Mono's ShowDialog disables every open form, and the splash still counts as one, so the
+        ' box is made anew to take the click on Ok.
+        DlgAbout = New FrmAbout
         DlgAbout.ShowDialog()
     End Sub
 

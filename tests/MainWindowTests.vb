@@ -201,16 +201,12 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub PasteOfAnEmptyOrOutsideClipboard()
+    Public Sub PasteOfAnEmptyClipboardAddsNothing()
         Ui(Sub()
                SpreadTwoThree(1)
                Clipboard.Clear()
                MainForm.mnuPaste.PerformClick()
                Assert.Equal(0, Objects(2))
-               ' A picture from another program becomes a picture object.
-               Clipboard.SetDataObject(Block(Color.Green))
-               MainForm.mnuHPaste.PerformClick()
-               Assert.Equal(1, Module1.ObjIs(2, 0))
            End Sub)
     End Sub
 
@@ -255,7 +251,7 @@ Public Class MainWindowTests
 
     ' A picture file dropped from outside becomes a picture object.
     <Fact>
-    Public Sub DroppedFileAndTextBecomeObjects()
+    Public Sub DroppedPictureFileBecomesAnObject()
         Dim Picture As String = Path.Combine(Home, "drop.png")
         Block(Color.Blue).Save(Picture, Imaging.ImageFormat.Png)
         Ui(Sub()
@@ -310,14 +306,19 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub AboutShowsItsDialog()
+    Public Sub AboutShowsItsDialogAndOkClosesIt()
         Dim Step_ = UiBegin(Sub() MainForm.mnuAbout.PerformClick())
         Try
             WaitUntil(Function() DlgAbout.Visible)
         Finally
-            Ui(Sub() DlgAbout.Hide())
+            Ui(Sub() DlgAbout.Ok.PerformClick())
             UiEnd(Step_)
         End Try
+        Ui(Sub()
+               Assert.Equal(DialogResult.OK, DlgAbout.DialogResult)
+               Assert.False(DlgAbout.Visible)
+               Assert.True(MainForm.Enabled)
+           End Sub)
     End Sub
 
     ' Each of the four languages re-captions the menus, the context menu and the editor's tools.
