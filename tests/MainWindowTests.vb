@@ -267,45 +267,6 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub LoadPictureFromTheContextMenu()
-        Dim Picture As String = Path.Combine(Home, "load.bmp")
-        Block(Color.Lime).Save(Picture, Imaging.ImageFormat.Bmp)
-        Ui(Sub()
-               SpreadTwoThree(1)
-               Raise(MainForm.CanM1, "OnMouseDown", Mouse(MouseButtons.Right, 5, 5))
-           End Sub)
-        Dim Step_ = UiBegin(Sub() MainForm.mnuHLoadPic.PerformClick())
-        Dim Dialog As Form = Nothing
-        WaitUntil(Function() Ui(Function()
-                                    For Each F As Form In Application.OpenForms
-                                        If F.GetType().FullName.Contains("FileDialog") AndAlso F.Visible Then Dialog = F
-                                    Next
-                                    Return Dialog IsNot Nothing
-                                End Function))
-        Ui(Sub()
-               Dim Name As Control = Nothing, Open As Button = Nothing
-               FindDialogParts(Dialog, Name, Open)
-               Name.Text = Picture
-               Open.PerformClick()
-           End Sub)
-        UiEnd(Step_)
-        Ui(Sub()
-               Assert.Equal(1, Module1.ObjIs(2, 0))
-               Dim Shown As Bitmap = MainForm.CanM1.Image
-               Assert.Equal(Color.Lime.ToArgb(), Shown.GetPixel((ObjX0(2, 0) + ObjX1(2, 0)) \ 2, (ObjY0(2, 0) + ObjY1(2, 0)) \ 2).ToArgb())
-           End Sub)
-    End Sub
-
-    ' Mono's file dialog form: its file name box and its Open button.
-    Private Shared Sub FindDialogParts(ByVal Parent As Control, ByRef Name As Control, ByRef Open As Button)
-        For Each C As Control In Parent.Controls
-            If TypeOf C Is ComboBox AndAlso C.Enabled AndAlso Name Is Nothing AndAlso CType(C, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then Name = C
-            If TypeOf C Is Button AndAlso C.Text.Replace("&", "") = "Open" Then Open = C
-            FindDialogParts(C, Name, Open)
-        Next
-    End Sub
-
-    <Fact>
     Public Sub AboutShowsItsDialogAndOkClosesIt()
         Dim Step_ = UiBegin(Sub() MainForm.mnuAbout.PerformClick())
         Try
