@@ -140,6 +140,9 @@ Partial Public Class Form1
     End Function
 
     Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
+        ' Mono's ShowDialog disables every open form, and the splash still counts as one, so the
+        ' box is made anew to take the click on Ok.
+        DlgAbout = New FrmAbout
         DlgAbout.ShowDialog()
     End Sub
 
@@ -166,7 +169,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub mnuHUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHUndo.Click
+    Private Sub mnuHUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHUndo.Click, mnuUndo.Click
         Undoget()
         Draw2Pict(SelectedPage() - 1)
 
@@ -175,7 +178,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub mnuTravail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTravail.Click
+    Private Sub mnuTravail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTravail.Click, BvbEdit.Click
         SelPage = SelectedPage()
         InitDlgEdit(Me.Top, Me.Left, Me.Width, Me.Height)
 
