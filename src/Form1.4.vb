@@ -317,9 +317,12 @@ Partial Public Class Form1
                 End If
             End If
         Next
+        ' Only COM objects can be released; a drive list that is not one has nothing to release.
+        On Error Resume Next
         System.Runtime.InteropServices.Marshal.ReleaseComObject(d2)
         System.Runtime.InteropServices.Marshal.ReleaseComObject(dc)
         System.Runtime.InteropServices.Marshal.ReleaseComObject(fso2)
+        On Error GoTo Err1
 
         DlgWait.ProgressBar1.Value = 0
         DlgWait.Text = CStr(nthfield(LangRef(151), Sprooch + 1))

@@ -312,7 +312,7 @@ Partial Public Class Form1
         For Page = 0 To 23
             For Obj = 0 To 99
                 If ObjIs(Page, Obj) = 1 Then
-                    If Suffix(Page, Obj) <> UCase$(".jpg") Then
+                    If UCase$(Suffix(Page, Obj)) <> UCase$(".jpg") Then
                         Dim BackFileName As String
                         Dim Img1 As Image
                         BackFileName = ""

@@ -1,0 +1,177 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+
+' The File menu of the main window: new, open, save, save as, quit, import and export of books.
+' File dialogs and message boxes are Mono's own forms; the test answers them as a user would.
+Public Class FileMenuTests
+    Private Shared ReadOnly Work As String = Path.Combine(Home, "filemenu")
+    Private Shared ReadOnly Items As String = Path.Combine(Home, "MiniBook files", "MBtemp")
+
+    Private Shared Function OpenDialog(ByVal TypeName As String) As Form
+        Return Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = TypeName))
+    End Function
+
+    ' Types FileName into the open file dialog and presses its Open/Save button; Nothing presses Cancel.
+    Private Shared Sub AnswerFileDialog(ByVal FileName As String)
+        WaitUntil(Function() OpenDialog("DialogForm") IsNot Nothing)
+        Ui(Sub()
+               Dim Dlg As Form = OpenDialog("DialogForm")
+               If FileName Is Nothing Then
+                   CType(Dlg.CancelButton, Button).PerformClick()
+               Else
+                   Dlg.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                   CType(Dlg.AcceptButton, Button).PerformClick()
+               End If
+           End Sub)
+    End Sub
+
+    ' Presses the button of the open message box and returns the box's text.
+    Private Shared Function AnswerMsgBox(ByVal ButtonText As String) As String
+        WaitUntil(Function() OpenDialog("MessageBoxForm") IsNot Nothing)
+        Return Ui(Function()
+                      Dim Box As Form = OpenDialog("MessageBoxForm")
+                      Dim Shown As String = Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box).ToString()
+                      Box.Controls.OfType(Of Button)().First(Function(b) ButtonText Is Nothing OrElse b.Text = ButtonText).PerformClick()
+                      Return Shown
+                  End Function)
+    End Function
+
+    ' Waits for a step started with UiBegin; a message box still open is reported with its text.
+    Private Shared Sub Finish(ByVal Step_ As IAsyncResult)
+        Try
+            WaitUntil(Function() Step_.IsCompleted, 60)
+        Catch ex As TimeoutException
+            Dim Open As String = String.Join(" / ", Ui(Function() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).Select(Function(f) f.GetType().Name & ":" & f.Text).ToArray()))
+            If OpenDialog("MessageBoxForm") IsNot Nothing Then Open = AnswerMsgBox(Nothing) & " / " & Open
+            Throw New Exception("Step did not end: " & Open)
+        End Try
+        UiEnd(Step_)
+    End Sub
+
+    Private Shared Sub Toolbar(ByVal Index As Integer)
+        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MainForm.TBmenu, New Object() {New ToolBarButtonClickEventArgs(MainForm.TBmenu.Buttons(Index))})
+    End Sub
+
+    ' File > New through FrmNew: the radio button of the format, the page count and the title.
+    Private Shared Sub NewBook(ByVal Format As Integer, ByVal Pages As String, ByVal Title As String)
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuNew.PerformClick())
+        WaitUntil(Function() Ui(Function() DlgNew.Visible))
+        Ui(Sub()
+               CType(DlgNew.GrB1.Controls("RoB" & Format), RadioButton).Checked = True
+               DlgNew.CBox.Text = Pages
+               DlgNew.EdfName.Text = Title
+               DlgNew.Button2.PerformClick()
+           End Sub)
+        UiEnd(Step_)
+    End Sub
+
+    ' A book of 8 pages (format F0) with a picture larger than the page on page 1, a rectangle
+    ' and a WAV sound on page 2, a header and a footer. No text object: drawing text needs the
+    ' USER32 stand-in of issue 9.
+    Private Shared Sub MakeBook(ByVal Title As String)
+        NewBook(1, "8", Title)
+        Ui(Sub()
+               Dim Pict As New Bitmap(1200, 900)
+               Using g As Graphics = Graphics.FromImage(Pict)
+                   g.Clear(Color.Yellow)
+                   g.FillEllipse(Brushes.Blue, 100, 100, 600, 500)
+               End Using
+               AddPicture(Pict, 1)
+               ObjIs(1, 0) = 5 : ObjX0(1, 0) = 20 : ObjY0(1, 0) = 30 : ObjX1(1, 0) = 200 : ObjY1(1, 0) = 100 : ObjDt(1, 0) = VectDef
+               ObjIs(1, 1) = 10 : ObjX0(1, 1) = 40 : ObjY0(1, 1) = 150 : ObjX1(1, 1) = 32 : ObjY1(1, 1) = 32 : ObjDt(1, 1) = "0"
+               WriteWav(Items & "/PMB101.WAV")
+               Suffix(1, 1) = ".WAV"
+               Header(0) = "Head #" : HeaderF(0) = 1
+               Footer(1) = "Foot" : FooterF(1) = 2
+               Draw2Pict(0) : Draw2Pict(1)
+           End Sub)
+    End Sub
+
+    Private Shared Sub WriteWav(ByVal FileName As String)
+        Dim Samples As Integer = 11025
+        Using w As New BinaryWriter(File.Create(FileName))
+            w.Write("RIFF".ToCharArray()) : w.Write(36 + Samples) : w.Write("WAVEfmt ".ToCharArray())
+            w.Write(16) : w.Write(CShort(1)) : w.Write(CShort(1)) : w.Write(11025) : w.Write(11025) : w.Write(CShort(1)) : w.Write(CShort(8))
+            w.Write("data".ToCharArray()) : w.Write(Samples)
+            For i As Integer = 0 To Samples - 1
+                w.Write(CByte(128 + 100 * Math.Sin(i / 5.0)))
+            Next
+        End Using
+    End Sub
+
+    ' The page data as the program holds it: headers, footers and the objects of the book's pages.
+    Private Shared Function PageData() As String
+        Return Ui(Function()
+                      Dim s As New Text.StringBuilder
+                      s.Append(WhatMiniBook & "/" & MaxPage & ";")
+                      For p As Integer = 0 To 23
+                          s.Append(Header(p) & "|" & HeaderF(p) & "|" & Footer(p) & "|" & FooterF(p) & ";")
+                          For o As Integer = 0 To 99
+                              If ObjIs(p, o) <> 0 Then s.Append(p & "." & o & ":" & ObjIs(p, o) & "," & ObjX0(p, o) & "," & ObjY0(p, o) & "," & ObjX1(p, o) & "," & ObjY1(p, o) & "," & ObjDt(p, o) & ";")
+                          Next
+                      Next
+                      Return s.ToString()
+                  End Function)
+    End Function
+
+    Private Shared Function Fresh(ByVal Name As String) As String
+        Dim Folder As String = Path.Combine(Work, Name)
+        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+        Directory.CreateDirectory(Folder)
+        Return Folder
+    End Function
+
+    ' The header and the names of the packed files of a .BPC.
+    Private Shared Function BpcContents(ByVal FileName As String) As List(Of String)
+        Dim Names As New List(Of String)
+        Using r As New BinaryReader(File.OpenRead(FileName), Text.Encoding.GetEncoding(1252))
+            Names.Add(New String(r.ReadChars(r.ReadInt32())))
+            Do
+                Dim Name As New String(r.ReadChars(r.ReadInt32()))
+                If Name = "EOF" Then Exit Do
+                Names.Add(Name)
+                r.ReadBytes(r.ReadInt32())
+            Loop
+        End Using
+        Return Names
+    End Function
+
+    Private Shared Sub OpenBook(ByVal FileName As String)
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuOpen.PerformClick())
+        AnswerFileDialog(FileName)
+        Finish(Step_)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWritesTheBookAndOpenReadsItBack()
+        Dim Folder As String = Fresh("saveas")
+        MakeBook("Round")
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuSaveAs.PerformClick())
+        AnswerFileDialog(Folder & "/Round")
+        Finish(Step_)
+        Dim Packed As List(Of String) = BpcContents(Folder & "/Round.BPC")
+        Assert.Equal("MB4Win V03F0", Packed(0))
+        ' The picture, larger than the page, is packed as JPEG and the WAV sound as MP3.
+        Assert.Contains("PMB0.jpg", Packed)
+        Assert.Contains("PMB101.MP3", Packed)
+        Assert.Contains("PMB0001", Packed)
+        Assert.DoesNotContain("PMB101.WAV", Packed)
+        Dim Saved As String = PageData()
+        Assert.Equal(".jpg", Ui(Function() Suffix(0, 0)))
+
+        ' Saved a second time in the same run (toolbar Save), the book keeps its picture.
+        Step_ = UiBegin(Sub() Toolbar(2))
+        Finish(Step_)
+        Assert.Contains("PMB0.jpg", BpcContents(Folder & "/Round.BPC"))
+
+        NewBook(2, "4", "Other")
+        Assert.NotEqual(Saved, PageData())
+        OpenBook(Folder & "/Round.BPC")
+        Assert.Equal(Saved, PageData())
+        Assert.Equal(".mp3", Ui(Function() Suffix(1, 1)))
+        Using Pict As Image = Image.FromFile(Items & "/PMB0.jpg")
+            Assert.Equal(New Size(1200, 900), Pict.Size)
+        End Using
+    End Sub
+End Class
