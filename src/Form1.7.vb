@@ -80,7 +80,7 @@ Partial Public Class Form1
                 FileGet(Rs, inum)
                 sFile2 = Space(inum)
                 FileGet(Rs, sFile2)
-                NumLus = NumLus + Val(num)
+                NumLus = NumLus + inum
                 DlgWait.ProgressBar1.Value = Math.Round(NumLus / LenOfFile * 77)
                 If IsInsideFolder(DestFolder, sFile) Then
                     FileNum = FreeFile()

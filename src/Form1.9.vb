@@ -203,7 +203,7 @@ Partial Public Class Form1
         Next
         SaveFileDlg.Filter = "MiniBook (*.MPC)|*.MPC"
         SaveFileDlg.FileName = nthfield(LangRef(39), Sprooch + 1)
-        SaveFileDlg.ShowDialog()
+        If SaveFileDlg.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim FNa As String
         FNa = SaveFileDlg.FileName
         ' Nothing is written when the name is empty. A WhatMiniBook outside 0 to 4 also writes

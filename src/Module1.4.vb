@@ -99,8 +99,8 @@ Partial Module Module1
     End Function
     Public Function GetNameFromPath(ByVal path As String) As String
         Dim ii As Integer
-        ' Without a backslash, the whole path is returned.
-        ii = InStrRev(path, "\")
+        ' Without a backslash or slash, the whole path is returned.
+        ii = InStrRev(Replace(path, "/", "\"), "\")
         GetNameFromPath = Right(path, Len(path) - ii)
     End Function
 

@@ -341,7 +341,7 @@ Partial Module Module1
         Dim FileTyp As String = "false"
         If Right(fName, 4) = ".MPC" Or Right(fName, 4) = ".mpc" Then
             Ftyp = FreeFile()
-            FileOpen(Ftyp, fName, OpenMode.Binary, OpenAccess.Read)
+            FileOpen(Ftyp, fPath, OpenMode.Binary, OpenAccess.Read)
             ' MPC files prefix the signature with a length read by Get2Bytes. Space(L) sizes the
             ' buffer, so FileGet reads exactly L characters.
             L = Get2Bytes(Ftyp)
@@ -352,7 +352,7 @@ Partial Module Module1
         End If
         If Right(fName, 4) = ".BPC" Or Right(fName, 4) = ".bpc" Then
             Ftyp = FreeFile()
-            FileOpen(Ftyp, fName, OpenMode.Binary, OpenAccess.Read)
+            FileOpen(Ftyp, fPath, OpenMode.Binary, OpenAccess.Read)
             ' BPC files prefix the signature with a 4-byte Integer length instead.
             FileGet(Ftyp, L)
             Compat = Space(L)

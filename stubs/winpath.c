@@ -2,7 +2,7 @@
    with different cases ("ThumB0.bmp" written, "ThumB0.BMP" read), as NTFS allows. Mono maps "\"
    for its own opens (MONO_IOMAP=all) but not for existence checks, nor does libgdiplus, which
    opens images natively. Preloaded (LD_PRELOAD), this library turns "\" into "/" and finds an
-   existing name without regard to case before a file is looked at or opened. */
+   existing name without regard to case before a file is looked at, opened, moved or deleted. */
 #define _GNU_SOURCE
 #include <dirent.h>
 #include <dlfcn.h>
@@ -76,3 +76,7 @@ int open64(const char *path, int flags, ...)
     REAL(open64);
     return real(resolve(path, b), flags, mode);
 }
+
+int link(const char *from, const char *to) { char a[MAX_PATH_LEN], b[MAX_PATH_LEN]; REAL(link); return real(resolve(from, a), resolve(to, b)); }
+int rename(const char *from, const char *to) { char a[MAX_PATH_LEN], b[MAX_PATH_LEN]; REAL(rename); return real(resolve(from, a), resolve(to, b)); }
+int unlink(const char *path) { char b[MAX_PATH_LEN]; REAL(unlink); return real(resolve(path, b)); }

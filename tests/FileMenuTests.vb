@@ -174,4 +174,126 @@ Public Class FileMenuTests
             Assert.Equal(New Size(1200, 900), Pict.Size)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub NewClearsTheBookAndCancelKeepsIt()
+        MakeBook("Before")
+        ' Toolbar button 0 opens the same dialog; its Cancel changes nothing.
+        Dim Kept As String = PageData()
+        Dim Step_ As IAsyncResult = UiBegin(Sub() Toolbar(0))
+        WaitUntil(Function() Ui(Function() DlgNew.Visible))
+        Ui(Sub() DlgNew.CmdCancel.PerformClick())
+        Finish(Step_)
+        Assert.Equal(Kept, PageData())
+        Assert.True(File.Exists(Items & "/PMB0.bmp"))
+
+        ' Format F2 (4 pages): an empty book of that many pages, redrawn.
+        NewBook(4, "4", "Fresh")
+        Ui(Sub()
+               Assert.Equal(1, WhatMiniBook)
+               Assert.Equal(4, MaxPage)
+               Assert.Equal("Fresh", GlobalTitle)
+               Assert.Equal(DesktopFolderPath & "Fresh", SavePath)
+               Assert.Equal(0, ObjIs(0, 0))
+               Assert.Equal("", Header(0))
+               Assert.Equal(1, Seite)
+               Assert.True(MainForm.Visible)
+               Assert.Equal(MaxPrWidth, MainForm.CanM1.Image.Width)
+           End Sub)
+        Assert.False(File.Exists(Items & "/PMB0.bmp"))
+        Assert.Equal(New String() {"PMB0001"}, Directory.GetFiles(Items, "PMB*").Select(Function(f) Path.GetFileName(f)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub OpenRefusesAFileOfAnotherKind()
+        Dim Folder As String = Fresh("refused")
+        File.WriteAllBytes(Folder & "/Other.BPC", New Byte() {12, 0, 0, 0, 65, 66, 67, 68, 69, 70, 71, 72, 73, 74, 75, 76})
+        MakeBook("Kept")
+        Dim Kept As String = PageData()
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuOpen.PerformClick())
+        AnswerFileDialog(Folder & "/Other.BPC")
+        Assert.Equal(nthfield(LangRef(98), Sprooch + 1), AnswerMsgBox("OK"))
+        Finish(Step_)
+        Assert.Equal(Kept, PageData())
+    End Sub
+
+    <Fact>
+    Public Sub MacPCExportOpensAgainAndCancelWritesNothing()
+        Dim Folder As String = Fresh("macpc")
+        MakeBook("Mac")
+        Dim Exported As String = PageData()
+        ' Cancel in the save dialog writes nothing, not even under the name the dialog proposed.
+        Dim Proposed As String = Path.Combine(Environment.CurrentDirectory, Ui(Function() nthfield(LangRef(39), Sprooch + 1)))
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.MacPC.PerformClick())
+        AnswerFileDialog(Nothing)
+        Finish(Step_)
+        Assert.False(File.Exists(Proposed))
+
+        Step_ = UiBegin(Sub() MainForm.MacPC.PerformClick())
+        AnswerFileDialog(Folder & "/Mac.MPC")
+        Finish(Step_)
+        Using r As New BinaryReader(File.OpenRead(Folder & "/Mac.MPC"))
+            r.ReadBytes(2)
+            Assert.Equal("MB MacPC F0 Data v04", New String(r.ReadChars(20)))
+        End Using
+
+        NewBook(2, "4", "Other")
+        OpenBook(Folder & "/Mac.MPC")
+        Assert.Equal(Exported, PageData())
+        Assert.Equal(".WAV", Ui(Function() Suffix(1, 1)))
+        Assert.Equal(File.ReadAllBytes(Home & "/MiniBook files/Export data/PMB0.bmp"), File.ReadAllBytes(Items & "/PMB0.bmp"))
+    End Sub
+
+    <Fact>
+    Public Sub HtmlExportsWriteTheirPages()
+        Dim Folder As String = Fresh("html")
+        MakeBook("Web")
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.FileFormat1.PerformClick())
+        AnswerFileDialog(Folder & "/one")
+        Finish(Step_)
+        Assert.Contains("page7.jpg", File.ReadAllText(Folder & "/one/MB.htm"))
+        For Page As Integer = 0 To 7
+            Using Pict As Image = Image.FromFile(Folder & "/one/page" & Page & ".jpg")
+                Assert.Equal(Drawing.Imaging.ImageFormat.Jpeg, Pict.RawFormat)
+            End Using
+        Next
+
+        Step_ = UiBegin(Sub() MainForm.FileFormat2.PerformClick())
+        AnswerFileDialog(Folder & "/two")
+        Finish(Step_)
+        Dim Written As String() = Directory.GetFiles(Folder & "/two").Select(Function(f) Path.GetFileName(f)).ToArray()
+        For Each Name As String In {"!Start!.htm", "DP1.htm", "DP4.htm", "page0.jpg", "page7.jpg", "Left.jpg", "Right.jpg", "PMB101.WAV"}
+            Assert.Contains(Name, Written)
+        Next
+        Assert.Contains("EvalSound('PMB101')", File.ReadAllText(Folder & "/two/DP1.htm"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportPutsABookIntoTheAlbum()
+        Dim Folder As String = Fresh("import")
+        MakeBook("Album")
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuSaveAs.PerformClick())
+        AnswerFileDialog(Folder & "/Album")
+        Finish(Step_)
+        Dim Book As String = PageData()
+        NewBook(1, "12", "Current")
+        Dim Bar As New List(Of Integer)
+        Ui(Sub() AddHandler DlgWait.ProgressBar1.Invalidated, Sub() Bar.Add(DlgWait.ProgressBar1.Value))
+        Step_ = UiBegin(Sub() MainForm.mnuImport.PerformClick())
+        AnswerFileDialog(Folder & "/Album.BPC")
+        Finish(Step_)
+        Dim Album As String = Home & "/MiniBook files/MBAlbum/Album.BPC"
+        Assert.True(File.Exists(Album & "/PMB2400.jpg"))
+        Assert.True(File.Exists(Album & "/PMB2501.mp3"))
+        Ui(Sub()
+               Assert.Equal("Album.BPC", LastAlbum)
+               Assert.Equal(1, ObjIs(24, 0))
+               Assert.Equal(5, ObjIs(25, 0))
+               Assert.Equal("Head #", Header(24))
+               Assert.Equal(0, ObjIs(0, 0))
+               Assert.True(DlgAlbum.Visible)
+           End Sub)
+        ' The bar moves while the files are unpacked, before the renaming from 54 on.
+        Assert.Contains(Bar, Function(v) v > 1 And v < 54)
+    End Sub
 End Class
