@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.IO
 Imports System.Linq
 Imports System.Reflection
@@ -295,5 +296,157 @@ Public Class FileMenuTests
            End Sub)
         ' The bar moves while the files are unpacked, before the renaming from 54 on.
         Assert.Contains(Bar, Function(v) v > 1 And v < 54)
+    End Sub
+
+    <Fact>
+    Public Sub QuitAsksAndCancelKeepsTheProgram()
+        Dim Prefs As String = Home & "/MiniBook files/MiniBook.frp"
+        If File.Exists(Prefs) Then File.Delete(Prefs)
+        ' (The close box asks the same; QuitSavesTheBook... presses OK there.)
+        Dim Quitting As New List(Of Action) From {Sub() MainForm.mnuQuit.PerformClick(), Sub() Toolbar(10)}
+        For Each Quit As Action In Quitting
+            Dim Step_ As IAsyncResult = UiBegin(Quit)
+            AnswerMsgBox("Cancel")
+            Finish(Step_)
+            Assert.True(Ui(Function() MainForm.Visible))
+        Next
+        Assert.False(File.Exists(Prefs))
+        Assert.True(Directory.Exists(Home & "/MiniBook files/MiniClip"))
+    End Sub
+
+    ' Copies of WinMB as processes of their own: on a display of their own (Xvfb), started with
+    ' WinMB.exe's command line; the test finds their windows and sends them what a user would.
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal Name As String) As IntPtr
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
+    Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal Display As IntPtr) As IntPtr
+    Private Declare Function XQueryTree Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Window As IntPtr, ByRef Root As IntPtr, ByRef Parent As IntPtr, ByRef Children As IntPtr, ByRef Count As Integer) As Integer
+    Private Declare Function XFetchName Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Window As IntPtr, ByRef Name As IntPtr) As Integer
+    Private Declare Function XInternAtom Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Name As String, ByVal OnlyIfExists As Boolean) As IntPtr
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Keysym As IntPtr) As Byte
+    Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal Propagate As Boolean, ByVal Mask As IntPtr, ByVal Ev As Long()) As Integer
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
+
+    Private Shared Function XWindow(ByVal Display As IntPtr, ByVal TitleStart As String) As IntPtr
+        Dim Root, Parent, Children As IntPtr
+        Dim Count As Integer
+        XQueryTree(Display, XDefaultRootWindow(Display), Root, Parent, Children, Count)
+        For i As Integer = 0 To Count - 1
+            Dim Window As IntPtr = Runtime.InteropServices.Marshal.ReadIntPtr(Children, i * IntPtr.Size)
+            Dim Name As IntPtr
+            If XFetchName(Display, Window, Name) <> 0 AndAlso Runtime.InteropServices.Marshal.PtrToStringAnsi(Name).StartsWith(TitleStart) Then Return Window
+        Next
+        Return IntPtr.Zero
+    End Function
+
+    ' Closes the window as its close box does, then presses Return in the message box that asks.
+    Private Shared Sub CloseAndConfirm(ByVal DisplayName As String, ByVal Title As String, ByVal BoxTitle As String)
+        Dim Display As IntPtr = XOpenDisplay(DisplayName)
+        Dim Ev(23) As Long
+        Ev(0) = 33 : Ev(4) = XWindow(Display, Title).ToInt64() : Ev(5) = XInternAtom(Display, "WM_PROTOCOLS", False).ToInt64() : Ev(6) = 32
+        Ev(7) = XInternAtom(Display, "WM_DELETE_WINDOW", False).ToInt64()
+        XSendEvent(Display, New IntPtr(Ev(4)), False, IntPtr.Zero, Ev)
+        XFlush(Display)
+        Dim Box As IntPtr
+        WaitUntil(Function()
+                      Box = XWindow(Display, BoxTitle)
+                      Return Box <> IntPtr.Zero
+                  End Function)
+        Threading.Thread.Sleep(1000)
+        For Each Kind As Long In {2, 3}
+            Dim Key(23) As Long
+            Key(0) = Kind : Key(4) = Box.ToInt64() : Key(5) = XDefaultRootWindow(Display).ToInt64() : Key(10) = CLng(XKeysymToKeycode(Display, New IntPtr(&HFF0D))) << 32 : Key(11) = 1
+            XSendEvent(Display, Box, True, New IntPtr(3), Key)
+        Next
+        XFlush(Display)
+        XCloseDisplay(Display)
+    End Sub
+
+    Private Shared Function StartX() As Process
+        Dim Info As New ProcessStartInfo("Xvfb", "-displayfd 1 -nolisten tcp -screen 0 1280x1024x24") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Return Process.Start(Info)
+    End Function
+
+    Private Shared Function StartCopy(ByVal ChildHome As String, ByVal DisplayName As String, ByVal Book As String) As Process
+        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WinMB.exe") & """ """ & Book & """") With {.UseShellExecute = False}
+        Info.EnvironmentVariables("HOME") = ChildHome
+        Info.EnvironmentVariables("DISPLAY") = DisplayName
+        Return Process.Start(Info)
+    End Function
+
+    ' Saves the program's book under a name with a space (Mono then quotes it on a command line)
+    ' and returns the name and the page data file it packed.
+    Private Shared Function SavedBook(ByVal Folder As String, ByVal Name As String) As String
+        Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuSaveAs.PerformClick())
+        AnswerFileDialog(Folder & "/" & Name)
+        Finish(Step_)
+        Return File.ReadAllText(Items & "/PMB0001")
+    End Function
+
+    <Fact>
+    Public Sub CommandLineOpensABookAndASecondStartHandsItsBookOver()
+        Dim Folder As String = Fresh("startup")
+        MakeBook("First")
+        Dim First As String = SavedBook(Folder, "First book")
+        NewBook(3, "16", "Second")
+        Ui(Sub() Header(2) = "Second")
+        Dim Second As String = SavedBook(Folder, "Second book")
+        Dim ChildHome As String = Fresh("startup-home")
+        Dim ChildItems As String = ChildHome & "/MiniBook files/MBtemp/PMB0001"
+        Dim X As Process = StartX()
+        Dim Running As Process = Nothing
+        Try
+            Dim DisplayName As String = ":" & X.StandardOutput.ReadLine().Trim()
+            Running = StartCopy(ChildHome, DisplayName, Folder & "/First book.BPC")
+            Dim Display As IntPtr = XOpenDisplay(DisplayName)
+            WaitUntil(Function() XWindow(Display, "MiniBook - First book") <> IntPtr.Zero, 60)
+            XCloseDisplay(Display)
+            Assert.Equal(First, File.ReadAllText(ChildItems))
+
+            ' The second copy leaves the document to the running one, which loads it when activated.
+            Dim SecondCopy As Process = StartCopy(ChildHome, DisplayName, Folder & "/Second book.BPC")
+            Assert.True(SecondCopy.WaitForExit(60000))
+            WaitUntil(Function() File.ReadAllText(ChildItems) = Second)
+            Assert.False(File.Exists(ChildHome & "/MiniBook files/OpenDoc"))
+            Assert.False(Running.HasExited)
+        Finally
+            If Running IsNot Nothing AndAlso Not Running.HasExited Then Running.Kill()
+            X.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub QuitSavesTheBookAndTheSettingsTheNextStartReads()
+        Dim Folder As String = Fresh("quit")
+        NewBook(3, "16", "Quit")
+        Ui(Sub() Header(2) = "Kept")
+        Dim Book As String = SavedBook(Folder, "Quit book")
+        Dim ChildHome As String = Fresh("quit-home")
+        Dim Docs As String = ChildHome & "/MiniBook files"
+        Directory.CreateDirectory(Docs)
+        File.WriteAllLines(Docs & "/MiniBook.frp", {"2", "2", "0"})
+        Dim X As Process = StartX()
+        Dim Running As Process = Nothing
+        Try
+            Dim DisplayName As String = ":" & X.StandardOutput.ReadLine().Trim()
+            Running = StartCopy(ChildHome, DisplayName, Folder & "/Quit book.BPC")
+            Dim Display As IntPtr = XOpenDisplay(DisplayName)
+            WaitUntil(Function() XWindow(Display, "MiniBook - Quit book") <> IntPtr.Zero, 60)
+            XCloseDisplay(Display)
+            Threading.Thread.Sleep(1000)
+            ' The box is titled in English: the start read language 2 from MiniBook.frp.
+            CloseAndConfirm(DisplayName, "MiniBook - ", "Quit")
+            Assert.True(Running.WaitForExit(60000))
+        Finally
+            If Running IsNot Nothing AndAlso Not Running.HasExited Then Running.Kill()
+            X.Kill()
+        End Try
+        Assert.Equal({"2", "2", "3"}, File.ReadAllLines(Docs & "/MiniBook.frp"))
+        Dim Saved As List(Of String) = BpcContents(Docs & "/MB Default.BPC")
+        Assert.Equal("MB4Win V03F3", Saved(0))
+        Assert.Contains("PMB0001", Saved)
+        For Each Gone As String In {"MBAlbum", "MiniClip", "MiniUndo"}
+            Assert.False(Directory.Exists(Docs & "/" & Gone), Gone)
+        Next
+        Assert.Empty(Directory.GetFiles(Docs & "/MBtemp"))
     End Sub
 End Class
