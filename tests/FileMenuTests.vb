@@ -338,8 +338,8 @@ Public Class FileMenuTests
         Return IntPtr.Zero
     End Function
 
-    ' Closes the window as its close box does, then presses Return in the message box that asks.
-    Private Shared Sub CloseAndConfirm(ByVal DisplayName As String, ByVal Title As String, ByVal BoxTitle As String)
+    ' Closes the window as its close box does, then presses a key (Return, Escape) in the message box that asks.
+    Private Shared Sub CloseAndAnswer(ByVal DisplayName As String, ByVal Title As String, ByVal BoxTitle As String, ByVal Keysym As Integer)
         Dim Display As IntPtr = XOpenDisplay(DisplayName)
         Dim Ev(23) As Long
         Ev(0) = 33 : Ev(4) = XWindow(Display, Title).ToInt64() : Ev(5) = XInternAtom(Display, "WM_PROTOCOLS", False).ToInt64() : Ev(6) = 32
@@ -354,10 +354,11 @@ Public Class FileMenuTests
         Threading.Thread.Sleep(1000)
         For Each Kind As Long In {2, 3}
             Dim Key(23) As Long
-            Key(0) = Kind : Key(4) = Box.ToInt64() : Key(5) = XDefaultRootWindow(Display).ToInt64() : Key(10) = CLng(XKeysymToKeycode(Display, New IntPtr(&HFF0D))) << 32 : Key(11) = 1
+            Key(0) = Kind : Key(4) = Box.ToInt64() : Key(5) = XDefaultRootWindow(Display).ToInt64() : Key(10) = CLng(XKeysymToKeycode(Display, New IntPtr(Keysym))) << 32 : Key(11) = 1
             XSendEvent(Display, Box, True, New IntPtr(3), Key)
         Next
         XFlush(Display)
+        WaitUntil(Function() XWindow(Display, BoxTitle) = IntPtr.Zero)
         XCloseDisplay(Display)
     End Sub
 
@@ -433,8 +434,12 @@ Public Class FileMenuTests
             WaitUntil(Function() XWindow(Display, "MiniBook - Quit book") <> IntPtr.Zero, 60)
             XCloseDisplay(Display)
             Threading.Thread.Sleep(1000)
-            ' The box is titled in English: the start read language 2 from MiniBook.frp.
-            CloseAndConfirm(DisplayName, "MiniBook - ", "Quit")
+            ' The box is titled in English: the start read language 2 from MiniBook.frp. Escape
+            ' (Cancel) keeps the program; Return (OK) quits.
+            CloseAndAnswer(DisplayName, "MiniBook - ", "Quit", &HFF1B)
+            Assert.False(Running.WaitForExit(3000))
+            Assert.Equal({"2", "2", "0"}, File.ReadAllLines(Docs & "/MiniBook.frp"))
+            CloseAndAnswer(DisplayName, "MiniBook - ", "Quit", &HFF0D)
             Assert.True(Running.WaitForExit(60000))
         Finally
             If Running IsNot Nothing AndAlso Not Running.HasExited Then Running.Kill()
