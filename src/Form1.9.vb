@@ -203,7 +203,7 @@ Partial Public Class Form1
         Next
         SaveFileDlg.Filter = "MiniBook (*.MPC)|*.MPC"
         SaveFileDlg.FileName = nthfield(LangRef(39), Sprooch + 1)
-        SaveFileDlg.ShowDialog()
+        If SaveFileDlg.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim FNa As String
         FNa = SaveFileDlg.FileName
         ' Nothing is written when the name is empty. A WhatMiniBook outside 0 to 4 also writes
@@ -312,7 +312,7 @@ Partial Public Class Form1
         For Page = 0 To 23
             For Obj = 0 To 99
                 If ObjIs(Page, Obj) = 1 Then
-                    If Suffix(Page, Obj) <> UCase$(".jpg") Then
+                    If UCase$(Suffix(Page, Obj)) <> UCase$(".jpg") Then
                         Dim BackFileName As String
                         Dim Img1 As Image
                         BackFileName = ""
