@@ -8,6 +8,9 @@ Imports System.Threading
 ' the entry assembly. Test steps then run on the program's UI thread.
 Public Module ProgramHost
     Private MainThread As Thread
+    ' Steps reach the UI thread through a control of their own: Mono does not run a step sent
+    ' to a window that a dialog has disabled.
+    Private Steps As Control
     Private MainFailure As Exception
 
     ' Mono keeps the test host's arguments for Command(); the program is started without any.
@@ -37,6 +40,10 @@ Public Module ProgramHost
         MainThread.Start()
         WaitUntil(Function() MainFailure IsNot Nothing OrElse (Module1.MainForm.IsHandleCreated AndAlso Module1.MainForm.Visible))
         If MainFailure IsNot Nothing Then Throw New Exception("WinMB did not start", MainFailure)
+        Module1.MainForm.Invoke(Sub()
+                                    Steps = New Control
+                                    Steps.CreateControl()
+                                End Sub)
     End Sub
 
     Public Sub WaitUntil(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 30)
@@ -50,25 +57,26 @@ Public Module ProgramHost
     ' Runs a step on the UI thread and waits for it.
     Public Sub Ui(ByVal Work As Action)
         Start()
-        Finish(Module1.MainForm.BeginInvoke(Work))
+        If Steps.InvokeRequired Then Finish(Steps.BeginInvoke(Work)) Else Work()
     End Sub
 
     Public Function Ui(Of T)(ByVal Work As Func(Of T)) As T
         Start()
-        Return CType(Finish(Module1.MainForm.BeginInvoke(Work)), T)
+        If Steps.InvokeRequired Then Return CType(Finish(Steps.BeginInvoke(Work)), T)
+        Return Work()
     End Function
 
     ' A step that never returns fails its test instead of stopping the run.
     Private Function Finish(ByVal Step_ As IAsyncResult) As Object
         If Not Step_.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(120)) Then Throw New TimeoutException("The program's UI thread did not finish the step")
-        Return Module1.MainForm.EndInvoke(Step_)
+        Return Steps.EndInvoke(Step_)
     End Function
 
     ' Starts a step that opens a modal dialog; the test answers the dialog, then waits for the
     ' step with the returned handle.
     Public Function UiBegin(ByVal Work As Action) As IAsyncResult
         Start()
-        Return Module1.MainForm.BeginInvoke(Work)
+        Return Steps.BeginInvoke(Work)
     End Function
 
     ' Waits for the step, then, unless an outer dialog is still open, until the windows the dialog
