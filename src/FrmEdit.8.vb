@@ -118,6 +118,26 @@ Partial Public Class FrmEdit
         EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))))
         Repaint()
     End Sub
+    ' Loads the selected text into EdF with all of it selected, and takes its font and colour into
+    ' SttTekst. TextBurst tells that the whole text has one font.
+    Private Sub InitEdF()
+        EdF.LoadFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))))
+        EdF.SelectAll()
+        TextBurst = EdF.SelectionFont IsNot Nothing
+        If TextBurst Then SttTekst.Font = EdF.SelectionFont
+        SttTekst.ForeColor = EdF.SelectionColor
+    End Sub
+    ' The start definition carried on: NewDef whole with SetAll, Start as it is with Keep, else
+    ' Start with each field that differs between NewDef and OldDef taken from NewDef.
+    Private Function SetsProperties(ByVal Keep As Boolean, ByVal Start As String, ByVal NewDef As String, ByVal OldDef As String, ByVal SetAll As Boolean) As String
+        If SetAll Or Start = "" Then Return NewDef
+        If Keep Then Return Start
+        Dim f() As String = Split(Start, ","), n() As String = Split(NewDef, ","), o() As String = Split(OldDef, ",")
+        For i As Integer = 0 To Math.Min(f.Length, Math.Min(n.Length, o.Length)) - 1
+            If n(i) <> o(i) Then f(i) = n(i)
+        Next
+        Return Join(f, ",")
+    End Function
     '
     ' Menu MnuSwap besorgt
     '

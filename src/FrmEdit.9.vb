@@ -9,23 +9,6 @@ Partial Public Class FrmEdit
 
 #End Region
 
-    ' Build-only declarations for the pending-text block of ToolBar1_ButtonClick (issue 8 replaces them).
-    Private VctDefVanaf, VectDefVanaf As String
-    Private DefStart, ModProperties, ModSet As String
-    Private TextBurst, AddTag As Boolean
-    Private SttTekst As New Label
-    Private VectFont As Font = SystemFonts.DefaultFont
-    Private VectColor, VectFill As Color
-    Private Sub LoadVectDef()
-    End Sub
-    Private Sub VectUpdateFonts()
-    End Sub
-    Private Sub InitEdF()
-    End Sub
-    Private Function SetsProperties(ByVal a As String, ByVal b As String, ByVal c As String, ByVal d As String, ByVal e As String) As String
-        Return b
-    End Function
-
     Private Sub mnuForward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuForward.Click
         Dim j, k As Integer
         ' Slot 99 is the top of the stacking order, so there is nothing to move forward.
@@ -311,9 +294,9 @@ Partial Public Class FrmEdit
         ' it with FixText instead of opening the header/footer menu.
         If (nIndex = 8) And (TextIsEdited = 2) Then
             ' Vang onverwerkte tekst op
-            VctDefVanaf = VectDef 'm (Tekst moet blijven "ingedrukt")
-            LoadVectDef()
-            VectUpdateFonts()
+            VectDefVanaf = VectDef 'm (Tekst moet blijven "ingedrukt")
+            GetGlobalVectParameters(VectDef)
+            VectUpdateCanInFill()
             DefStart = SetsProperties(ModProperties, DefStart, VectDef, VectDefVanaf, ModSet)
 
             InitEdF()
@@ -324,9 +307,9 @@ Partial Public Class FrmEdit
                 EdF.SelectionBackColor = Color.FromArgb(255, 255, 255)
             Else
                 EdF.SelectAll()
-                EdF.SelectionFont = VectFont
-                EdF.SelectionColor = VectColor
-                EdF.SelectionBackColor = VectFill
+                EdF.SelectionFont = MainForm.EdFM.Font
+                EdF.SelectionColor = InColor
+                EdF.SelectionBackColor = InColorPal
                 EdF.Copy()
             End If
             AddTag = True

@@ -60,6 +60,11 @@ Partial Public Class FrmEdit
     Private NoInfo As Boolean = True
     Private uu As Integer
     Private SelPoint As Integer
+    ' Pending text (ToolBar1 button 8 in text state 2): VectDef on entry, the start definition
+    ' carried on from it, and the label holding the text's own font and colour.
+    Private VectDefVanaf, DefStart As String
+    Private ModProperties, ModSet, TextBurst, AddTag As Boolean
+    Private SttTekst As New Label
 
     ''' <summary>
     ''' The Bitmap constructor throws ArgumentException when MaxPrWidth or MaxPrHeight is zero or

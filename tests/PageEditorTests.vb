@@ -1,0 +1,117 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+
+' The page editor (FrmEdit) as a user drives it: opened from the main window on page 1, its
+' toolbars, menus, canvas mouse and keys raised through the controls' own events.
+Public Class PageEditorTests
+    Private Shared ReadOnly Temp As String = Path.Combine(Home, "MiniBook files/MBtemp")
+
+    ' Raises a control's event (OnMouseDown, OnButtonClick, OnKeyDown ...) as a user's action does.
+    Private Shared Sub Raise(ByVal c As Object, ByVal OnName As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(OnName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
+    End Sub
+
+    Private Shared Sub Tool(ByVal tb As ToolBar, ByVal i As Integer)
+        Raise(tb, "OnButtonClick", New ToolBarButtonClickEventArgs(tb.Buttons(i)))
+    End Sub
+
+    Private Shared Sub Mouse(ByVal What As String, ByVal x As Integer, ByVal y As Integer)
+        Raise(DlgEdit.CanE, "On" & What, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    Private Shared Sub Drag(ByVal x0 As Integer, ByVal y0 As Integer, ByVal x1 As Integer, ByVal y1 As Integer)
+        Mouse("MouseDown", x0, y0)
+        Mouse("MouseMove", (x0 + x1) \ 2, (y0 + y1) \ 2)
+        Mouse("MouseMove", x1, y1)
+        Mouse("MouseUp", x1, y1)
+    End Sub
+
+    Private Shared Sub Key(ByVal k As Keys)
+        Raise(DlgEdit, "OnKeyDown", New KeyEventArgs(k))
+    End Sub
+
+    ' Empties page 1 and puts the given objects on it: {slot, type, x0, y0, x1, y1}.
+    Private Shared Sub NewPage(ByVal ParamArray Objs As Integer()())
+        For i As Integer = 0 To 99
+            ObjIs(0, i) = 0 : ObjDt(0, i) = "" : Suffix(0, i) = ""
+        Next
+        For Each o As Integer() In Objs
+            ObjIs(0, o(0)) = o(1) : ObjX0(0, o(0)) = o(2) : ObjY0(0, o(0)) = o(3) : ObjX1(0, o(0)) = o(4) : ObjY1(0, o(0)) = o(5)
+            If o(1) = 1 Then
+                Using b As New Bitmap(o(4) - o(2), o(5) - o(3))
+                    Graphics.FromImage(b).Clear(Color.Red)
+                    b.Save(PmbFile(o(0), ".bmp"), Imaging.ImageFormat.Bmp)
+                End Using
+                Suffix(0, o(0)) = ".bmp" : ObjDt(0, o(0)) = "0"
+            ElseIf o(1) = 2 Then
+                Using r As New RichTextBox
+                    r.Text = "Text " & o(0) & vbCr
+                    r.SaveFile(PmbFile(o(0), ""))
+                End Using
+            ElseIf o(1) > 3 And o(1) < 9 Then
+                ObjDt(0, o(0)) = VectDef
+            End If
+        Next
+    End Sub
+
+    Private Shared Function PmbFile(ByVal Slot As Integer, ByVal Ext As String) As String
+        Return Path.Combine(Temp, "PMB" & Slot & Ext)
+    End Function
+
+    ' Opens the editor on page 1 by a double-click on its page in the main window.
+    Private Shared Sub OpenEditor(ByVal ParamArray Objs As Integer()())
+        Ui(Sub()
+               DlgEdit.Hide()
+               ModuleInit.InitMain()
+               NewPage(Objs)
+               Raise(MainForm.CanM1, "OnDoubleClick", EventArgs.Empty)
+           End Sub)
+        WaitUntil(Function() Ui(Function() DlgEdit.Visible))
+        Ui(Sub() Assert.Equal(1, SelPage))
+    End Sub
+
+    Private Shared Function Selected() As String
+        Return Ui(Function() String.Join(",", Enumerable.Range(0, 100).Where(Function(i) SelObj(i) > 0)))
+    End Function
+
+    <Fact>
+    Public Sub SelectMoveAndResize()
+        OpenEditor({3, 5, 20, 40, 80, 100}, {7, 6, 150, 40, 230, 120})
+        Ui(Sub()
+               Mouse("MouseDown", 50, 70) : Mouse("MouseUp", 50, 70)
+               Assert.Equal("3", Selected())
+               Assert.Equal(1, MultiSel)
+               Mouse("MouseDown", 5, 200) : Mouse("MouseUp", 5, 200)
+               Assert.Equal("", Selected())
+               ' Rubber band round both objects.
+               Drag(10, 30, 250, 140)
+               Assert.Equal("3,7", Selected())
+               Assert.Equal(20, X0Sel) : Assert.Equal(230, X1Sel)
+               DlgEdit.mnuDeselect.PerformClick()
+               Assert.Equal("", Selected())
+               DlgEdit.mnuSelectAll.PerformClick()
+               Assert.Equal("3,7", Selected())
+               ' LitArr selects ObjPtr, then steps to the next object; Alt (Keys.Menu) wraps round.
+               DlgEdit.mnuDeselect.PerformClick()
+               ObjPtr = 3
+               DlgEdit.LitArr.Value = 0
+               Assert.Equal("3", Selected())
+               DlgEdit.LitArr.Value = 0
+               Assert.Equal("7", Selected())
+               Key(Keys.Menu)
+               Assert.Equal("3", Selected())
+               ' Drag the selected rectangle 30 right and 20 down, then nudge it left by a key.
+               Drag(50, 70, 80, 90)
+               Assert.Equal(50, ObjX0(0, 3)) : Assert.Equal(60, ObjY0(0, 3))
+               Assert.Equal(110, ObjX1(0, 3)) : Assert.Equal(120, ObjY1(0, 3))
+               Key(Keys.Left)
+               Assert.Equal(49, ObjX0(0, 3)) : Assert.Equal(109, ObjX1(0, 3))
+               ' The bottom-right handle doubles the width.
+               Drag(107, 118, 167, 118)
+               Assert.Equal(49, ObjX0(0, 3)) : Assert.Equal(60, ObjY0(0, 3))
+               Assert.InRange(ObjX1(0, 3), 166, 170)
+               Assert.Equal(150, ObjX0(0, 7))
+           End Sub)
+    End Sub
+End Class
