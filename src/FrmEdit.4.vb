@@ -197,7 +197,7 @@ Partial Public Class FrmEdit
             DlgTextPalette.Visible = False
             HideObjTools()
             ' With several objects selected, only the first object button stays visible.
-            If MultiSel > 0 Then TBObj.Buttons(0).Visible = True
+            If MultiSel > 0 Then TBObj.Buttons(0).Visible = True : PanObj.Visible = True
         End If
 
     End Sub

@@ -61,6 +61,8 @@ Public Class PageEditorTests
 
     ' Opens the editor on page 1 by a double-click on its page in the main window.
     Private Shared Sub OpenEditor(ByVal ParamArray Objs As Integer()())
+        ProgramHost.Start()
+        Threading.Thread.Sleep(1000)
         Ui(Sub()
                DlgEdit.Hide()
                ModuleInit.InitMain()
@@ -79,6 +81,7 @@ Public Class PageEditorTests
     Public Sub SelectMoveAndResize()
         OpenEditor({3, 5, 20, 40, 80, 100}, {7, 6, 150, 40, 230, 120})
         Ui(Sub()
+               Mouse("MouseDown", 5, 250) : Mouse("MouseUp", 5, 250)
                Mouse("MouseDown", 50, 70) : Mouse("MouseUp", 50, 70)
                Assert.Equal("3", Selected())
                Assert.Equal(1, MultiSel)
@@ -113,5 +116,74 @@ Public Class PageEditorTests
                Assert.InRange(ObjX1(0, 3), 166, 170)
                Assert.Equal(150, ObjX0(0, 7))
            End Sub)
+    End Sub
+
+    ' Answers a modal dialog the step opens: waits for it, runs Answer on the UI thread, waits for the step.
+    Private Shared Sub Modal(ByVal Work As Action, ByVal Dlg As Form, ByVal Answer As Action)
+        Dim h As IAsyncResult = UiBegin(Work)
+        WaitUntil(Function() Ui(Function() Dlg.Visible))
+        Ui(Answer)
+        UiEnd(h)
+    End Sub
+
+    ' A step that pops up a context menu, then the user's pick of one of its items.
+    Private Shared Sub Pick(ByVal Work As Action, ByVal Menu As ContextMenu, ByVal Item As MenuItem)
+        Dim h As IAsyncResult = UiBegin(Work)
+        Threading.Thread.Sleep(500)
+        Ui(Sub()
+               Item.PerformClick()
+               GetType(ContextMenu).GetMethod("Hide", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Menu, Nothing)
+           End Sub)
+        UiEnd(h)
+    End Sub
+
+    <Fact>
+    Public Sub ScaleAlignAndStack()
+        OpenEditor({3, 1, 20, 40, 120, 100}, {5, 2, 150, 60, 230, 100})
+        Ui(Sub()
+               Mouse("MouseDown", 50, 70) : Mouse("MouseUp", 50, 70)
+               Assert.True(DlgEdit.PanObj.Visible And DlgEdit.TBObj.Buttons(2).Visible)
+           End Sub)
+        ' Size: FrmScale opens on the picture's own size (100 px wide is 95%).
+        Modal(Sub() Tool(DlgEdit.TBObj, 2), DlgScale,
+              Sub()
+                  Assert.Equal(95, CInt(Val(DlgScale.EdfScaleX.Text)))
+                  DlgScale.EdfScaleX.Text = "50" : DlgScale.EdfScaleY.Text = "200"
+                  DlgScale.Button1.PerformClick()
+              End Sub)
+        Ui(Sub()
+               Assert.Equal(20, ObjX0(0, 3)) : Assert.InRange(ObjX1(0, 3), 72, 74)
+               Assert.InRange(ObjY1(0, 3), 40 + 126, 40 + 128)
+               ' A group: the alignment button shows, and FrmAlign puts both tops on the group's top.
+               Drag(5, 30, 250, 200)
+               Assert.Equal("3,5", Selected())
+               Assert.True(DlgEdit.PanObj.Visible And DlgEdit.TBObj.Buttons(0).Visible)
+           End Sub)
+        Modal(Sub() Tool(DlgEdit.TBObj, 0), DlgAlign,
+              Sub()
+                  DlgAlign.RobH1.Checked = True : DlgAlign.Chkabs.Checked = True
+                  DlgAlign.Button1.PerformClick()
+              End Sub)
+        Ui(Sub()
+               Assert.Equal(40, ObjY0(0, 5)) : Assert.Equal(80, ObjY1(0, 5))
+               ' Layer: the picture to the front passes the text, and the files follow their slots.
+               Mouse("MouseDown", 5, 250) : Mouse("MouseUp", 5, 250)
+               Mouse("MouseDown", 50, 70) : Mouse("MouseUp", 50, 70)
+               Assert.Equal("3", Selected())
+           End Sub)
+        Pick(Sub() Tool(DlgEdit.TBObj, 1), DlgEdit.mnuSwap, DlgEdit.mnuFront)
+        Ui(Sub()
+               Assert.Equal(1, ObjIs(0, 99)) : Assert.Equal(2, ObjIs(0, 4)) : Assert.Equal(0, ObjIs(0, 3))
+               Assert.Equal("99", Selected())
+           End Sub)
+        Assert.True(File.Exists(PmbFile(99, ".bmp")))
+        Assert.False(File.Exists(PmbFile(3, ".bmp")))
+        Assert.Contains("Text 5", File.ReadAllText(PmbFile(4, "")))
+        Pick(Sub() Tool(DlgEdit.TBObj, 1), DlgEdit.mnuSwap, DlgEdit.mnuBehind)
+        Ui(Sub()
+               Assert.Equal(1, ObjIs(0, 0)) : Assert.Equal(2, ObjIs(0, 5))
+           End Sub)
+        Assert.True(File.Exists(PmbFile(0, ".bmp")))
+        Assert.Contains("Text 5", File.ReadAllText(PmbFile(5, "")))
     End Sub
 End Class
