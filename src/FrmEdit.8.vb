@@ -87,8 +87,8 @@ Partial Public Class FrmEdit
                     EdF.SelectionLength = 1
                     EdF.SelectedText = EdF.SelectedText & vbCr
                 End If
-                ' SaveFile with only a path writes RTF, with no extension added.
-                EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))))
+                ' SaveFile writes RTF (Mono writes plain text for a path alone), with no extension added.
+                EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))), RichTextBoxStreamType.RichText)
             Else
                 ObjIs(SelPage - 1, ObjPtr) = 0
             End If
@@ -106,7 +106,7 @@ Partial Public Class FrmEdit
             Else
                 ObjDt(SelPage - 1, ObjPtr) = "-1"
             End If
-            EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))))
+            EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))), RichTextBoxStreamType.RichText)
         End If
         EdF.Enabled = False : CanE.Enabled = True
         TextIsEdited = 0
@@ -115,7 +115,7 @@ Partial Public Class FrmEdit
         Call DeSelectAll() : Repaint()
     End Sub   'BvBFixText_Click
     Public Sub ChangeAllText()
-        EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))))
+        EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))), RichTextBoxStreamType.RichText)
         Repaint()
     End Sub
     ' Loads the selected text into EdF with all of it selected, and takes its font and colour into

@@ -47,7 +47,7 @@ Public Class PageEditorTests
             ElseIf o(1) = 2 Then
                 Using r As New RichTextBox
                     r.Text = "Text " & o(0) & vbCr
-                    r.SaveFile(PmbFile(o(0), ""))
+                    r.SaveFile(PmbFile(o(0), ""), RichTextBoxStreamType.RichText)
                 End Using
             ElseIf o(1) > 3 And o(1) < 9 Then
                 ObjDt(0, o(0)) = VectDef
@@ -185,5 +185,70 @@ Public Class PageEditorTests
            End Sub)
         Assert.True(File.Exists(PmbFile(0, ".bmp")))
         Assert.Contains("Text 5", File.ReadAllText(PmbFile(5, "")))
+    End Sub
+    <Fact>
+    Public Sub NewTextEditTextAndTeoText()
+        OpenEditor({9, 15, 220, 40, 300, 100})
+        File.WriteAllText(PmbFile(9, ""), "{\rtf1 Teo\par}")
+        Dim Slot As Integer
+        Ui(Sub()
+               Tool(DlgEdit.ToolBar1, 1)
+               Drag(40, 40, 200, 120)
+               Slot = ObjPtr
+               Assert.Equal(2, ObjIs(0, Slot))
+               Assert.Equal(3, TextIsEdited)
+               Assert.True(DlgEdit.EdF.Visible And DlgTextPalette.Visible)
+               DlgEdit.EdF.Text = "Hello"
+               DlgEdit.EdF.SelectAll()
+               DlgTextPalette.BvbG.PerformClick()
+               DlgEdit.BvBFixText.PerformClick()
+               Assert.Equal(0, TextIsEdited)
+               Assert.False(DlgEdit.EdF.Visible)
+           End Sub)
+        Dim Rtf As String = File.ReadAllText(PmbFile(Slot, ""))
+        Assert.Contains("Hello", Rtf) : Assert.Contains("\b", Rtf)
+        ' Edit it again: select, then the text button reopens it in EdF.
+        Ui(Sub()
+               Mouse("MouseDown", 100, 80) : Mouse("MouseUp", 100, 80)
+               Assert.Equal(2, TextIsEdited)
+               Tool(DlgEdit.ToolBar1, 1)
+               Assert.Equal(3, TextIsEdited)
+               Assert.StartsWith("Hello", DlgEdit.EdF.Text)
+               DlgEdit.EdF.Text = "Hello again"
+               DlgEdit.BvBFixText.PerformClick()
+               ' An empty new text is dropped.
+               Tool(DlgEdit.ToolBar1, 1)
+               Drag(40, 150, 200, 200)
+               Dim Empty As Integer = ObjPtr
+               Assert.Equal(2, ObjIs(0, Empty))
+               DlgEdit.BvBFixText.PerformClick()
+               Assert.Equal(0, ObjIs(0, Empty))
+               ' Teo text: edited on yellow; ObjDt tells whether it holds text.
+               Mouse("MouseDown", 250, 70) : Mouse("MouseUp", 250, 70)
+               Tool(DlgEdit.ToolBar1, 1)
+               Assert.Equal(Color.FromArgb(255, 255, 110), DlgEdit.EdF.BackColor)
+               DlgEdit.EdF.Text = ""
+               DlgEdit.BvBFixText.PerformClick()
+               Assert.Equal("-1", ObjDt(0, 9)) : Assert.Equal(15, ObjIs(0, 9))
+           End Sub)
+        Assert.Contains("Hello again", File.ReadAllText(PmbFile(Slot, "")))
+    End Sub
+
+    <Fact>
+    Public Sub HeaderButtonCommitsAPendingText()
+        OpenEditor({4, 2, 40, 40, 200, 100})
+        Ui(Sub()
+               Mouse("MouseDown", 100, 70) : Mouse("MouseUp", 100, 70)
+               Assert.Equal(2, TextIsEdited)
+               ' Whole-text formatting while only selected, then the header/footer button.
+               DlgTextPalette.BvbG.PerformClick()
+               Tool(DlgEdit.ToolBar1, 8)
+               Assert.Equal(0, TextIsEdited)
+               Assert.Equal(2, ObjIs(0, 4))
+               Assert.Equal("", Selected())
+               Assert.True(DlgEdit.ToolBar1.Buttons(0).Pushed)
+           End Sub)
+        Dim Rtf As String = File.ReadAllText(PmbFile(4, ""))
+        Assert.Contains("Text 4", Rtf) : Assert.Contains("\b", Rtf)
     End Sub
 End Class
