@@ -130,6 +130,7 @@ Partial Public Class FrmEdit
         For i = 0 To 7
             vTB.Buttons(i).Pushed = i = Boutton
         Next i
+        BvBArrValue(0) = Boutton = 0
 
         '   update control panel
         '   tools panels
@@ -240,6 +241,7 @@ Partial Public Class FrmEdit
             ' now on.
             ObjIs(SelPage - 1, ObjPtr) = 1
             ObjDt(SelPage - 1, ObjPtr) = "1"  'set bitmap data flag -> show bmp into EdF
+            Suffix(SelPage - 1, ObjPtr) = ".bmp"
 
             SelObj(ObjPtr) = 1
             DlgEdit.ShowHideTools()

@@ -226,8 +226,8 @@ Partial Public Class FrmEdit
                     If x1 < x0 Then ObjX0(SelPage - 1, ObjPtr) = x1 : ObjX1(SelPage - 1, ObjPtr) = x0 : x1 = ObjX1(SelPage - 1, ObjPtr) : x0 = ObjX0(SelPage - 1, ObjPtr)
                     If y1 < y0 Then ObjY0(SelPage - 1, ObjPtr) = y1 : ObjY1(SelPage - 1, ObjPtr) = y0 : y1 = ObjY1(SelPage - 1, ObjPtr) : y0 = ObjY0(SelPage - 1, ObjPtr)
                 End If
-                ' A frame is defined only if both sides are over 9 pixels or BvBArrValue(0) is
-                ' set. The flag is cleared afterwards either way.
+                ' A frame is defined only if both sides are over 9 pixels or BvBArrValue(0) (the
+                ' line button) is set. The flag is cleared afterwards either way.
                 If (x1 - x0 > 9 And y1 - y0 > 9) Or BvBArrValue(0) Then DefineObject()
                 BvBArrValue(0) = False
                 ' The toolbar goes back to button 0 being the only one pushed.

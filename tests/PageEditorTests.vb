@@ -124,6 +124,9 @@ Public Class PageEditorTests
         WaitUntil(Function() Ui(Function() Dlg.Visible))
         Ui(Answer)
         UiEnd(h)
+        ' Mono leaves the other forms disabled when a modal dialog ends by Hide (these dialogs
+        ' hide themselves); Windows enables them again.
+        Ui(Sub() DlgEdit.Enabled = True)
     End Sub
 
     ' A step that pops up a context menu, then the user's pick of one of its items.
@@ -250,5 +253,44 @@ Public Class PageEditorTests
            End Sub)
         Dim Rtf As String = File.ReadAllText(PmbFile(4, ""))
         Assert.Contains("Text 4", Rtf) : Assert.Contains("\b", Rtf)
+    End Sub
+    <Fact>
+    Public Sub VectorShapesPenPolygonAndTextAsBitmap()
+        OpenEditor()
+        Ui(Sub()
+               Tool(DlgEdit.ToolBar1, 3)
+               Assert.True(DlgEdit.PanVect.Visible And DlgEdit.vTB.Buttons(2).Pushed)
+               Drag(30, 40, 130, 100)
+               Assert.Equal(6, ObjIs(0, 0)) : Assert.Equal(VectDef, ObjDt(0, 0))
+               ' A horizontal line.
+               Tool(DlgEdit.ToolBar1, 3) : Tool(DlgEdit.vTB, 0)
+               Drag(30, 150, 180, 150)
+               Assert.Equal(4, ObjIs(0, 1)) : Assert.Equal(30, ObjX0(0, 1)) : Assert.Equal(180, ObjX1(0, 1))
+               ' Pen size of the selected ellipse, clamped to 127.
+               Mouse("MouseDown", 80, 70) : Mouse("MouseUp", 80, 70)
+               Assert.Equal("0", Selected())
+               DlgEdit.EdfPenSize.Text = "300"
+               Assert.Equal(127, CInt(Val(ObjDt(0, 0))))
+               ' A polygon from preset 3.
+               Tool(DlgEdit.ToolBar1, 3) : Tool(DlgEdit.vTB, 5)
+               Assert.True(DlgEdit.CanVect.Visible)
+               DlgEdit.VScrollVect.Value = 3
+               Drag(200, 40, 260, 100)
+               Assert.Equal(9, ObjIs(0, 2)) : Assert.Equal(PolyDef, ObjDt(0, 2))
+               ' Multi-line vector text.
+               Tool(DlgEdit.ToolBar1, 3) : Tool(DlgEdit.vTB, 7)
+               DlgEdit.EdfTextM.Text = "Hi there"
+               Drag(30, 200, 200, 260)
+               Assert.Equal(12, ObjIs(0, 3)) : Assert.Contains("Hi there", ObjDt(0, 3))
+               Mouse("MouseDown", 100, 230) : Mouse("MouseUp", 100, 230)
+               Assert.True(DlgEdit.ChkBitmap.Visible)
+           End Sub)
+        ' Save as bitmap: after the warning the text is a picture in PMB3.bmp.
+        Modal(Sub() DlgEdit.ChkBitmap.Checked = True, DlgAlert, Sub() DlgAlert.Button1.PerformClick())
+        Ui(Sub()
+               Assert.Equal(1, ObjIs(0, 3)) : Assert.Equal(".bmp", Suffix(0, 3))
+               DlgEdit.Repaint()
+           End Sub)
+        Assert.True(File.Exists(PmbFile(3, ".bmp")))
     End Sub
 End Class
