@@ -232,6 +232,7 @@ Partial Public Class FrmEdit
 		
 		' The result is written explicitly in BMP format under a name ending in .bmp.
 		PB.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+		Suffix(SelPage - 1, ObjPtr) = ".bmp"
 		TBImg.Buttons(0).Pushed = False : Repaint()
 	End Sub
 	
@@ -255,6 +256,7 @@ Partial Public Class FrmEdit
 		PB.Refresh()
 		
 		PB.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+		Suffix(SelPage - 1, ObjPtr) = ".bmp"
 		TBImg.Buttons(0).Pushed = False : Repaint()
 	End Sub
 	

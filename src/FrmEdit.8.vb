@@ -51,6 +51,7 @@ Partial Public Class FrmEdit
         If wenkel = 180 Then CanM.Image.RotateFlip(RotateFlipType.Rotate180FlipNone)
         CanM.Refresh()
         CanM.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+        Suffix(SelPage - 1, ObjPtr) = ".bmp"
         TBImg.Buttons(2).Pushed = False : Repaint()
     End Sub
     Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click

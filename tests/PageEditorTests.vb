@@ -33,6 +33,9 @@ Public Class PageEditorTests
 
     ' Empties page 1 and puts the given objects on it: {slot, type, x0, y0, x1, y1}.
     Private Shared Sub NewPage(ByVal ParamArray Objs As Integer()())
+        For Each f As String In Directory.GetFiles(Temp)
+            If System.Text.RegularExpressions.Regex.IsMatch(Path.GetFileName(f), "^T?PMB\d{1,2}(\.\w+|pict\.bmp)?$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then File.Delete(f)
+        Next
         For i As Integer = 0 To 99
             ObjIs(0, i) = 0 : ObjDt(0, i) = "" : Suffix(0, i) = ""
         Next
@@ -292,5 +295,54 @@ Public Class PageEditorTests
                DlgEdit.Repaint()
            End Sub)
         Assert.True(File.Exists(PmbFile(3, ".bmp")))
+    End Sub
+    <Fact>
+    Public Sub PictureToolsAndNewPicture()
+        Dim NewSlot As Integer
+        OpenEditor()
+        ' A .jpg picture, red on the left and blue on the right.
+        Using b As New Bitmap(100, 60)
+            Dim g As Graphics = Graphics.FromImage(b)
+            g.Clear(Color.Red) : g.FillRectangle(Brushes.Blue, 50, 0, 50, 60)
+            b.Save(PmbFile(3, ".jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
+        Ui(Sub()
+               ObjIs(0, 3) = 1 : Suffix(0, 3) = ".jpg" : ObjDt(0, 3) = "0"
+               ObjX0(0, 3) = 20 : ObjY0(0, 3) = 40 : ObjX1(0, 3) = 120 : ObjY1(0, 3) = 100
+               Mouse("MouseDown", 50, 70) : Mouse("MouseUp", 50, 70)
+               Assert.True(DlgEdit.PanImg.Visible)
+               ' Transparency toggles the picture's data flag.
+               Tool(DlgEdit.TBImg, 6)
+               Assert.Equal("1", ObjDt(0, 3))
+           End Sub)
+        Pick(Sub() Tool(DlgEdit.TBImg, 0), DlgEdit.CMnuMirror, DlgEdit.mnuHorizontal)
+        ' The mirrored picture is PMB3.bmp now (libgdiplus 6.1 leaves flips undone, so only the file is checked).
+        Ui(Sub() Assert.Equal(".bmp", Suffix(0, 3)))
+        Assert.True(File.Exists(PmbFile(3, ".bmp")))
+        File.Delete(PmbFile(3, ".jpg"))
+        ' Rotation by 90 turns the picture and its frame.
+        Pick(Sub() Tool(DlgEdit.TBImg, 2), DlgEdit.MnuRotate, DlgEdit.MenuItem1)
+        Using b As New Bitmap(PmbFile(3, ".bmp"))
+            Assert.Equal(60, b.Width) : Assert.Equal(100, b.Height)
+            Assert.True(b.GetPixel(30, 10).R > 200 And b.GetPixel(30, 90).B > 200)
+        End Using
+        Ui(Sub()
+               Assert.True(ObjY1(0, 3) - ObjY0(0, 3) > ObjX1(0, 3) - ObjX0(0, 3))
+               ' The picture button edits the selected picture in the bitmap editor.
+               Tool(DlgEdit.ToolBar1, 2)
+               Assert.True(DlgBitmap.Visible)
+               DlgBitmap.Hide()
+               ' With nothing selected it makes a new white picture of the dragged size.
+               Tool(DlgEdit.ToolBar1, 2)
+               Drag(150, 40, 250, 90)
+               NewSlot = Enumerable.Range(0, 100).First(Function(i) i <> 3 And ObjIs(0, i) = 1)
+               Assert.Equal(".bmp", Suffix(0, NewSlot))
+               Assert.True(DlgBitmap.Visible)
+               DlgBitmap.Hide()
+           End Sub)
+        Using b As New Bitmap(PmbFile(NewSlot, ".bmp"))
+            Assert.InRange(b.Width, 100, 101) : Assert.InRange(b.Height, 50, 51)
+            Assert.Equal(Color.White.ToArgb(), b.GetPixel(50, 25).ToArgb())
+        End Using
     End Sub
 End Class
