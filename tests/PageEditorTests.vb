@@ -345,4 +345,55 @@ Public Class PageEditorTests
             Assert.Equal(Color.White.ToArgb(), b.GetPixel(50, 25).ToArgb())
         End Using
     End Sub
+    ' A visible form by type name, e.g. Mono's file dialog (CommonDialog+DialogForm).
+    Private Shared Function OpenForm(ByVal TypePart As String) As Form
+        Return Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible And f.GetType().FullName.Contains(TypePart)))
+    End Function
+
+    <Fact>
+    Public Sub MovieSoundLinkAndHeaderOpenTheirDialogs()
+        OpenEditor()
+        Dim Avi As String = Path.Combine(Home, "clip.avi")
+        File.WriteAllText(Avi, "RIFF movie")
+        ' Movie: the chosen .avi is copied to PMB<slot>.avi.
+        Dim h As IAsyncResult = UiBegin(Sub()
+                                            Tool(DlgEdit.ToolBar1, 4)
+                                            Drag(30, 40, 130, 100)
+                                        End Sub)
+        WaitUntil(Function() OpenForm("DialogForm") IsNot Nothing)
+        ' The user types the file's name and presses Open (Mono's FileDialog fields).
+        Ui(Sub()
+               Dim Fd As Type = GetType(FileDialog), Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+               CType(Fd.GetField("fileNameComboBox", Flags).GetValue(MainForm.OpenFileDlg), ComboBox).Text = Avi
+               CType(Fd.GetField("openSaveButton", Flags).GetValue(MainForm.OpenFileDlg), Button).PerformClick()
+           End Sub)
+        UiEnd(h)
+        Ui(Sub()
+               DlgEdit.Enabled = True
+               Assert.Equal(3, ObjIs(0, 0)) : Assert.Equal(".avi", Suffix(0, 0)) : Assert.EndsWith("clip.avi", ObjDt(0, 0))
+           End Sub)
+        Assert.Equal("RIFF movie", File.ReadAllText(PmbFile(0, ".avi")))
+        ' Sound and link open their dialogs on a dragged frame.
+        Modal(Sub()
+                  Tool(DlgEdit.ToolBar1, 5)
+                  Drag(30, 150, 60, 180)
+              End Sub, DlgRecordSnd, Sub() DlgRecordSnd.DialogResult = DialogResult.Cancel)
+        Modal(Sub()
+                  Tool(DlgEdit.ToolBar1, 7)
+                  Drag(30, 200, 60, 230)
+              End Sub, DlgiLink, Sub()
+                                     Assert.Equal("", DlgiLink.EdfLink.Text)
+                                     DlgiLink.DialogResult = DialogResult.Cancel
+                                 End Sub)
+        ' Header: the header/footer menu's Header item opens FrmHF.
+        Dim Menu As IAsyncResult = UiBegin(Sub() Tool(DlgEdit.ToolBar1, 8))
+        Modal(Sub()
+                  GetType(ContextMenu).GetMethod("Hide", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(DlgEdit.CMnuHdFt, Nothing)
+                  DlgEdit.mnuHeader.PerformClick()
+              End Sub, DlgHF, Sub() DlgHF.DialogResult = DialogResult.Cancel)
+        UiEnd(Menu)
+        Ui(Sub()
+               Assert.Equal(0, HeaderOrFooter) : Assert.True(HeaderFooterChanged)
+           End Sub)
+    End Sub
 End Class
