@@ -70,6 +70,8 @@ Public Class PageEditorTests
                DlgEdit.Hide()
                ModuleInit.InitMain()
                NewPage(Objs)
+               ' A text selected when the editor last closed leaves state 2 behind (InitDlgEdit keeps it).
+               TextIsEdited = 0
                Raise(MainForm.CanM1, "OnDoubleClick", EventArgs.Empty)
            End Sub)
         WaitUntil(Function() Ui(Function() DlgEdit.Visible))
@@ -129,7 +131,11 @@ Public Class PageEditorTests
         UiEnd(h)
         ' Mono leaves the other forms disabled when a modal dialog ends by Hide (these dialogs
         ' hide themselves); Windows enables them again.
-        Ui(Sub() DlgEdit.Enabled = True)
+        Ui(Sub()
+               For Each f As Form In Application.OpenForms
+                   f.Enabled = True
+               Next
+           End Sub)
     End Sub
 
     ' A step that pops up a context menu, then the user's pick of one of its items.
@@ -299,7 +305,7 @@ Public Class PageEditorTests
     <Fact>
     Public Sub PictureToolsAndNewPicture()
         Dim NewSlot As Integer
-        OpenEditor()
+        OpenEditor({3, 1, 20, 40, 120, 100})
         ' A .jpg picture, red on the left and blue on the right.
         Using b As New Bitmap(100, 60)
             Dim g As Graphics = Graphics.FromImage(b)
@@ -307,8 +313,7 @@ Public Class PageEditorTests
             b.Save(PmbFile(3, ".jpg"), Imaging.ImageFormat.Jpeg)
         End Using
         Ui(Sub()
-               ObjIs(0, 3) = 1 : Suffix(0, 3) = ".jpg" : ObjDt(0, 3) = "0"
-               ObjX0(0, 3) = 20 : ObjY0(0, 3) = 40 : ObjX1(0, 3) = 120 : ObjY1(0, 3) = 100
+               Suffix(0, 3) = ".jpg"
                Mouse("MouseDown", 50, 70) : Mouse("MouseUp", 50, 70)
                Assert.True(DlgEdit.PanImg.Visible)
                ' Transparency toggles the picture's data flag.
@@ -395,5 +400,49 @@ Public Class PageEditorTests
         Ui(Sub()
                Assert.Equal(0, HeaderOrFooter) : Assert.True(HeaderFooterChanged)
            End Sub)
+    End Sub
+    <Fact>
+    Public Sub BackgroundClipboardUndoAndOk()
+        OpenEditor({3, 1, 20, 40, 120, 100}, {5, 2, 150, 40, 230, 100})
+        Dim HideMenu As Action(Of ContextMenu) = Sub(m) GetType(ContextMenu).GetMethod("Hide", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m, Nothing)
+        ' Background: the fill palette's colour becomes PMB0000.bmp; erase removes it.
+        Dim Menu As IAsyncResult = UiBegin(Sub() Tool(DlgEdit.ToolBar1, 9))
+        Modal(Sub()
+                  HideMenu(DlgEdit.CMnuBckGrd)
+                  DlgEdit.BckNew.PerformClick()
+              End Sub, DlgFillInPalette, Sub()
+                                             Raise(DlgFillInPalette.CanCol, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 3 + 16 + 8, 3 + 8, 0))
+                                             DlgFillInPalette.Button1.PerformClick()
+                                         End Sub)
+        UiEnd(Menu)
+        Assert.True(File.Exists(Path.Combine(Temp, "PMB0000.bmp")))
+        Ui(Sub() Assert.True(DrawBackground))
+        Pick(Sub() Tool(DlgEdit.ToolBar1, 9), DlgEdit.CMnuBckGrd, DlgEdit.BckErase)
+        Assert.False(File.Exists(Path.Combine(Temp, "PMB0000.bmp")))
+        ' Cut and undo of the picture, copy and paste of the text (Mono's clipboard holds no images).
+        Ui(Sub()
+               Assert.False(DrawBackground)
+               Mouse("MouseDown", 50, 70) : Mouse("MouseUp", 50, 70)
+               DlgEdit.mnuCut.PerformClick()
+               Assert.Equal(0, ObjIs(0, 3))
+               Assert.False(File.Exists(PmbFile(3, ".bmp")))
+               DlgEdit.mnuUndo.PerformClick()
+               Assert.Equal(1, ObjIs(0, 3)) : Assert.Equal(120, ObjX1(0, 3))
+               Assert.True(File.Exists(PmbFile(3, ".bmp")))
+               Mouse("MouseDown", 5, 250) : Mouse("MouseUp", 5, 250)
+               Mouse("MouseDown", 190, 70) : Mouse("MouseUp", 190, 70)
+               DlgEdit.mnuCopy.PerformClick()
+               Assert.Equal(2, ObjIs(0, 5))
+               DlgEdit.mnuPaste.PerformClick()
+               Assert.Equal(2, Enumerable.Range(0, 100).Count(Function(i) ObjIs(0, i) = 2))
+               Assert.Contains("Text 5", File.ReadAllText(PmbFile(ObjPtr, "")))
+               ' OK: back to the main window with the page's thumbnail redrawn.
+               DlgEdit.Pub1.PerformClick()
+               Assert.False(DlgEdit.Visible) : Assert.True(MainForm.Visible)
+           End Sub)
+        Using b As New Bitmap(Path.Combine(Temp, "ThumB0.bmp"))
+            Assert.Equal(Color.Red.ToArgb(), b.GetPixel(22, 42).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), b.GetPixel(130, 42).ToArgb())
+        End Using
     End Sub
 End Class
