@@ -254,7 +254,16 @@ Public Class PageEditorTests
                Assert.Equal(2, TextIsEdited)
                ' Whole-text formatting while only selected, then the header/footer button.
                DlgTextPalette.BvbG.PerformClick()
-               Tool(DlgEdit.ToolBar1, 8)
+           End Sub)
+        ' The button commits the text instead of popping up the header/footer menu.
+        Dim h As IAsyncResult = UiBegin(Sub() Tool(DlgEdit.ToolBar1, 8))
+        Try
+            WaitUntil(Function() h.IsCompleted, 5)
+        Finally
+            If Not h.IsCompleted Then Ui(Sub() GetType(ContextMenu).GetMethod("Hide", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(DlgEdit.CMnuHdFt, Nothing))
+            UiEnd(h)
+        End Try
+        Ui(Sub()
                Assert.Equal(0, TextIsEdited)
                Assert.Equal(2, ObjIs(0, 4))
                Assert.Equal("", Selected())
