@@ -5,7 +5,17 @@ Imports System.Reflection
 ' The page editor (FrmEdit) as a user drives it: opened from the main window on page 1, its
 ' toolbars, menus, canvas mouse and keys raised through the controls' own events.
 Public Class PageEditorTests
+    Implements IDisposable
     Private Shared ReadOnly Temp As String = Path.Combine(Home, "MiniBook files/MBtemp")
+
+    ' Each test leaves the program at its main window, as the other tests expect it.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui(Sub()
+               DlgBitmap.Hide()
+               DlgTextPalette.Hide()
+               If DlgEdit.Visible Then DlgEdit.Hide() : MainForm.Show()
+           End Sub)
+    End Sub
 
     ' Raises a control's event (OnMouseDown, OnButtonClick, OnKeyDown ...) as a user's action does.
     Private Shared Sub Raise(ByVal c As Object, ByVal OnName As String, ByVal e As EventArgs)
