@@ -51,6 +51,7 @@ Partial Public Class FrmEdit
         If wenkel = 180 Then CanM.Image.RotateFlip(RotateFlipType.Rotate180FlipNone)
         CanM.Refresh()
         CanM.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+        Suffix(SelPage - 1, ObjPtr) = ".bmp"
         TBImg.Buttons(2).Pushed = False : Repaint()
     End Sub
     Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
@@ -87,7 +88,7 @@ Partial Public Class FrmEdit
                     EdF.SelectionLength = 1
                     EdF.SelectedText = EdF.SelectedText & vbCr
                 End If
-                ' SaveFile writes RTF, with no extension added.
+                ' SaveFile writes RTF (Mono writes plain text for a path alone), with no extension added.
                 EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))), RichTextBoxStreamType.RichText)
             Else
                 ObjIs(SelPage - 1, ObjPtr) = 0
@@ -118,6 +119,26 @@ Partial Public Class FrmEdit
         EdF.SaveFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))), RichTextBoxStreamType.RichText)
         Repaint()
     End Sub
+    ' Loads the selected text into EdF with all of it selected, and takes its font and colour into
+    ' SttTekst. TextBurst tells that the whole text has one font.
+    Private Sub InitEdF()
+        EdF.LoadFile(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))))
+        EdF.SelectAll()
+        TextBurst = EdF.SelectionFont IsNot Nothing
+        If TextBurst Then SttTekst.Font = EdF.SelectionFont
+        SttTekst.ForeColor = EdF.SelectionColor
+    End Sub
+    ' The start definition carried on: NewDef whole with SetAll, Start as it is with Keep, else
+    ' Start with each field that differs between NewDef and OldDef taken from NewDef.
+    Private Function SetsProperties(ByVal Keep As Boolean, ByVal Start As String, ByVal NewDef As String, ByVal OldDef As String, ByVal SetAll As Boolean) As String
+        If SetAll Or Start = "" Then Return NewDef
+        If Keep Then Return Start
+        Dim f() As String = Split(Start, ","), n() As String = Split(NewDef, ","), o() As String = Split(OldDef, ",")
+        For i As Integer = 0 To Math.Min(f.Length, Math.Min(n.Length, o.Length)) - 1
+            If n(i) <> o(i) Then f(i) = n(i)
+        Next
+        Return Join(f, ",")
+    End Function
     '
     ' Menu MnuSwap besorgt
     '
