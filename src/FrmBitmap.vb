@@ -63,6 +63,7 @@ Public Class FrmBitmap
             ' gives PMB105.bmp. LTrim removes the space that Str puts before positive numbers.
             BckBit.Save(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))) & ".bmp", _
                 System.Drawing.Imaging.ImageFormat.Bmp)
+            Suffix(SelPage - 1, ObjPtr) = ".bmp"
         End If
         Timer1.Enabled = False
         ' BckBit is disposed here, so a new bitmap must be assigned to it before the dialog is

@@ -36,6 +36,7 @@ Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.Event
     ' LTrim strips the leading space that Str$ puts before a non-negative number. The result is
     ' always written as a bitmap, whatever suffix was loaded.
     pOrigin.Save(ItemsPath & "PMB" & LTrim(Str$(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+    Suffix(SelPage - 1, ObjPtr) = ".bmp"
     ' Once pOrigin is disposed, it must be replaced before this form paints or applies again.
     pOrigin.Dispose()
     Me.Hide()

@@ -514,6 +514,7 @@ Public Class FrmCut
         ' The file number is 100 * (SelPage - 1) + ObjPtr, e.g. page 3, object 5 gives PMB205.bmp.
         ' LTrim removes the leading space Str puts before positive numbers.
         pOrigin.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp")
+        Suffix(SelPage - 1, ObjPtr) = ".bmp"
         ' The snapshot is taken after pOrigin is replaced, so the undo list holds the state just
         ' produced.
         SetUndo()

@@ -563,6 +563,7 @@ Public Class FrmDeform
         ' The warped picture replaces the page object's bitmap file. SetUndo runs next, so the new
         ' undo step holds this result.
         Tpicture.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp")
+        Suffix(SelPage - 1, ObjPtr) = ".bmp"
         Tpicture.Dispose()
         Cursor.Current = Cursors.Default
         SetUndo()

@@ -89,6 +89,7 @@ Partial Public Class FrmEdit
 			DlgContrast.TxtBright.Text = CStr(0)
 			DlgContrast.PubUndo.Enabled = False
 			DlgContrast.ShowDialog()
+			Repaint()
 			
 			TBImg.Buttons(3).Pushed = False
 		End If
@@ -150,6 +151,7 @@ Partial Public Class FrmEdit
 			tBitmap.Save(ItemsPath & "UndoBitmap0.bmp")
 			tBitmap.Dispose()
 			
+			DlgCut.RedoUndoI = 0 : DlgCut.RedoUndoIcount = 0
 			DlgCut.ShowDialog()
 			TBImg.Buttons(5).Pushed = False
 			Repaint()

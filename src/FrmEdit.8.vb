@@ -63,7 +63,7 @@ Partial Public Class FrmEdit
         DlgAngle.CmdUndo.Text = nthfield(LangRef(12), Sprooch + 1)
         DlgAngle.cmd2.Text = nthfield(LangRef(106), Sprooch + 1)
         DlgAngle.CmdUndo.Enabled = False
-        DlgAngle.InitSrcDestPicts() : DlgAngle.InitCanvas() : DlgAngle.ShowDialog()
+        DlgAngle.InitSrcDestPicts() : DlgAngle.InitCanvas() : DlgAngle.ShowDialog() : Repaint()
         TBImg.Buttons(2).Pushed = False
     End Sub
 

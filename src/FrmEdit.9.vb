@@ -560,7 +560,7 @@ Partial Public Class FrmEdit
         Next
         ' A button acts only while it is visible.
         If (nIndex = 0) And TBObj.Buttons(0).Visible Then
-            Call DlgAlign.ShowDialog()
+            Call DlgAlign.ShowDialog() : Repaint()
             OffsetX = -1
             OffsetY = -1
         End If
@@ -590,7 +590,7 @@ Partial Public Class FrmEdit
             ' px canvas with width 210 gives 190% max.
             DlgScale.SttScaleX.Text = Str(Int(100 * (DlgEdit.CanE.Width - 4) / CharWidth)) & "% max."
             DlgScale.SttScaleY.Text = Str(Int(100 * (DlgEdit.CanE.Height - HFht - 4) / CharHeight)) & "% max."
-            DlgScale.ShowDialog()
+            DlgScale.ShowDialog() : Repaint()
             OffsetX = -1
             OffsetY = -1
         End If

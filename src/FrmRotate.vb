@@ -114,6 +114,7 @@ Public Class FrmRotate
         ' Until rotated, RotPict is the same object as SrcPict, so Undo and an unrotated Ok need
         ' no copy.
         RotPict = SrcPict
+        WasRotated = False
     End Sub
 
     Private Sub FrmRotate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -35,6 +35,7 @@ Public Class FrmVariations
         ' Str puts a leading space before positive numbers, and LTrim removes it. Example: SelPage
         ' 3 and ObjPtr 5 give "PMB205.bmp".
         pNew.Save(ItemsPath + "PMB" + LTrim(Str(100 * (SelPage - 1) + ObjPtr)) + ".bmp")
+        Suffix(SelPage - 1, ObjPtr) = ".bmp"
 
         ' The form is only hidden. Activated calls ShowSmallPicts, which reads pNew, so pNew must
         ' be assigned again before the form is shown next.
