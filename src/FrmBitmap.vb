@@ -70,7 +70,7 @@ Public Class FrmBitmap
         ' shown again.
         BckBit.Dispose()
         Me.Hide()
-        DlgEdit.Show()
+        DlgEdit.Show() : DlgEdit.Repaint()
     End Sub
 
     Private Sub FrmBitmap_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
@@ -792,6 +792,7 @@ Public Class FrmBitmap
         If TBbitmap.Buttons(0).Pushed Then
             ' WasDragged is an Integer flag holding 0 or -1. Not works bitwise here, so Not 0 is
             ' -1 (True) and Not -1 is 0 (False). A value of 1 would still read as not dragged.
+            If x1 = x0 Or y1 = y0 Then Exit Sub
             If Not WasDragged Then
                 Graph = Graphics.FromImage(BckDrag)
                 Graph.DrawImage(BckBit, New Rectangle(0, 0, BckDrag.Width, BckDrag.Height), _

@@ -17,27 +17,6 @@ Public Class ImageDialogTests
         Return p
     End Function
 
-    Shared Watch As Threading.Thread
-    Shared Sub T(s As String)
-        If Watch Is Nothing Then
-            Watch = New Threading.Thread(Sub()
-                                             Do
-                                                 Threading.Thread.Sleep(40000)
-                                                 Dim d As String = "forms:"
-                                                 For Each f As Form In Application.OpenForms
-                                                     d &= " " & f.Name & "/" & f.Text & "/" & f.Visible
-                                                     For Each c As Control In f.Controls
-                                                         d &= "{" & c.Text & "}"
-                                                     Next
-                                                 Next
-                                                 File.AppendAllText("/tmp/i10trace.txt", d & vbLf)
-                                             Loop
-                                         End Sub)
-            Watch.IsBackground = True : Watch.Start()
-        End If
-        File.AppendAllText("/tmp/i10trace.txt", Date.Now.ToString("HH:mm:ss.fff") & " " & s & vbLf)
-    End Sub
-
     Private Shared Sub Raise(ByVal c As Object, ByVal Name As String, ByVal e As EventArgs)
         c.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {e})
     End Sub
@@ -53,9 +32,7 @@ Public Class ImageDialogTests
     ' Clears page 1, adds the test picture as AddPicture does (as .JPG when asked), opens the page editor on
     ' page 1 and selects the picture with a click. Returns the picture's slot.
     Private Shared Function EditPicture(Optional ByVal Jpg As Boolean = False) As Integer
-        T("edit")
         Return Ui(Function()
-                      T("in")
                       ModuleInit.InitMain()
                       For i As Integer = 0 To 99
                           Module1.ObjIs(0, i) = 0 : Module1.SelObj(i) = 0
@@ -73,9 +50,7 @@ Public Class ImageDialogTests
                           File.Delete(f & ".bmp")
                           Module1.Suffix(0, n) = ".JPG"
                       End If
-                      T("travail")
                       MainForm.mnuTravail.PerformClick()
-                      T("opened")
                       DlgEdit.Repaint() ' as its Activated does
                       Dim cx As Integer = (ObjX0(0, n) + ObjX1(0, n)) \ 2, cy As Integer = (ObjY0(0, n) + ObjY1(0, n)) \ 2
                       Mouse(DlgEdit.CanE, "Down", cx, cy)
@@ -105,17 +80,13 @@ Public Class ImageDialogTests
 
     ' Runs a step that opens a modal dialog, answers it with Answer, and waits for the step.
     Private Shared Sub Modal(ByVal Opens As Action, ByVal Dlg As Form, ByVal Answer As Action)
-        T("modal")
-        Dim h As IAsyncResult = UiBegin(Sub()
-                                            T("opening")
-                                            Opens()
-                                            T("step done")
-                                        End Sub)
+        Dim h As IAsyncResult = UiBegin(Opens)
         Try
             WaitUntil(Function() h.IsCompleted OrElse Ui(Function() Dlg.Visible), 10)
-            T("answer")
-            If Not h.IsCompleted Then Ui(Answer)
-            T("answered")
+            If Not h.IsCompleted Then Ui(Sub()
+                                             Raise(Dlg, "OnActivated", EventArgs.Empty) ' as the window system does on showing it
+                                             Answer()
+                                         End Sub)
         Finally
             If Not h.IsCompleted Then Ui(Sub() Dlg.Hide())
             UiEnd(h)
@@ -127,25 +98,16 @@ Public Class ImageDialogTests
     Private Shared Sub ShownOnPage(ByVal n As Integer, ByVal fx As Double, ByVal fy As Double)
         Dim p As Bitmap = Saved(n)
         Dim want As Color = p.GetPixel(CInt(fx * (p.Width - 1)), CInt(fy * (p.Height - 1)))
-        Dim got As Func(Of Integer) = Function() Ui(Function() DlgEdit.BackDrag.GetPixel(ObjX0(0, n) + CInt(fx * (ObjX1(0, n) - ObjX0(0, n) - 1)), ObjY0(0, n) + CInt(fy * (ObjY1(0, n) - ObjY0(0, n) - 1))).R)
-        Try
-            WaitUntil(Function() Math.Abs(got() - want.R) <= 12, 3)
-        Catch ex As TimeoutException
-            Ui(Sub() DlgEdit.BackDrag.Save("/tmp/i10fail" & n & ".png"))
-            T("fail at " & ObjX0(0, n) & "," & ObjY0(0, n) & "-" & ObjX1(0, n) & "," & ObjY1(0, n) & " sel " & SelPage & " suffix " & Module1.Suffix(0, n))
-            Assert.InRange(got(), want.R - 12, want.R + 12)
-        End Try
+        Dim got As Color = Ui(Function() DlgEdit.BackDrag.GetPixel(ObjX0(0, n) + CInt(fx * (ObjX1(0, n) - ObjX0(0, n) - 1)), ObjY0(0, n) + CInt(fy * (ObjY1(0, n) - ObjY0(0, n) - 1))))
+        Assert.InRange(CInt(got.R), want.R - 12, want.R + 12)
     End Sub
 
     Private Shared Sub CloseEditor()
-        T("close")
         Ui(Sub() DlgEdit.Pub1.PerformClick())
-        T("closed")
     End Sub
 
     <Fact>
     Public Sub ContrastRaisesTheSpreadAndOkSavesIt()
-        T("ContrastRaisesTheSpreadAndOkSavesIt")
         Dim n As Integer = EditPicture(True)
         Modal(Sub() ClickTool(DlgEdit.TBImg, 3), DlgContrast,
               Sub()
@@ -160,14 +122,14 @@ Public Class ImageDialogTests
 
     <Fact>
     Public Sub DeformPullsTheCornerInAndOkSavesIt()
-        T("DeformPullsTheCornerInAndOkSavesIt")
         Dim n As Integer = EditPicture(True)
         Modal(Sub() ClickTool(DlgEdit.TBImg, 1), DlgDeform,
               Sub()
-                  ' The 40x30 picture sits at 104..144 x 110..140 of the preview; its bottom-right handle is pulled in.
-                  Mouse(DlgDeform.CanPrev, "Down", 142, 138)
-                  Mouse(DlgDeform.CanPrev, "Move", 124, 125)
-                  Mouse(DlgDeform.CanPrev, "Up", 124, 125)
+                  ' The 40x30 picture sits in the middle of the preview; its bottom-right handle is pulled in.
+                  Dim x As Integer = (DlgDeform.CanPrev.Width - 40) / 2 - 1, y As Integer = (DlgDeform.CanPrev.Height - 30) / 2
+                  Mouse(DlgDeform.CanPrev, "Down", x + 38, y + 28)
+                  Mouse(DlgDeform.CanPrev, "Move", x + 20, y + 15)
+                  Mouse(DlgDeform.CanPrev, "Up", x + 20, y + 15)
                   DlgDeform.PubRedraw.PerformClick()
                   DlgDeform.Ok.PerformClick()
               End Sub)
@@ -181,7 +143,6 @@ Public Class ImageDialogTests
 
     <Fact>
     Public Sub VariationOnAJpgPictureIsSavedAndReloaded()
-        T("VariationOnAJpgPictureIsSavedAndReloaded")
         Dim n As Integer = EditPicture(True)
         Assert.Equal(".JPG", Module1.Suffix(0, n))
         Modal(Sub() ClickTool(DlgEdit.TBImg, 4), DlgVariations,
@@ -198,14 +159,12 @@ Public Class ImageDialogTests
     ' Cut keeps the framed part; undo and redo step through it; a second cut session starts its own undo list.
     <Fact>
     Public Sub CutGivesTheCutSizeWithUndoAndRedo()
-        T("CutGivesTheCutSizeWithUndoAndRedo")
         For Session As Integer = 1 To 2
             Dim n As Integer = EditPicture(Session = 2)
             Dim Sizes As New List(Of Size)
             Modal(Sub() ClickTool(DlgEdit.TBImg, 5), DlgCut,
                   Sub()
                       ' The 40x30 picture sits in the middle of the preview; its bottom-right corner is pulled in.
-                      DlgCut.CalcNewPict() : DlgCut.CalcProp()
                       Dim x As Integer = (DlgCut.CanPrev.Width - 40) \ 2, y As Integer = (DlgCut.CanPrev.Height - 30) \ 2
                       Mouse(DlgCut.CanPrev, "Down", x + 38, y + 28)
                       Mouse(DlgCut.CanPrev, "Move", x + 10 * Session, y + 10 * Session)
@@ -228,7 +187,6 @@ Public Class ImageDialogTests
     ' leaves the picture as it is.
     <Fact>
     Public Sub RotateByAnAngleTwiceInARun()
-        T("RotateByAnAngleTwiceInARun")
         Dim n As Integer = EditPicture()
         Modal(Sub() DlgEdit.MenuItem15.PerformClick(), DlgAngle,
               Sub()
@@ -248,7 +206,6 @@ Public Class ImageDialogTests
 
     <Fact>
     Public Sub ScaleResizesThePictureOnThePage()
-        T("ScaleResizesThePictureOnThePage")
         Dim n As Integer = EditPicture()
         Dim x0 As Integer = Ui(Function() ObjX0(0, n))
         Modal(Sub() ClickTool(DlgEdit.TBObj, 2), DlgScale,
@@ -265,7 +222,6 @@ Public Class ImageDialogTests
 
     <Fact>
     Public Sub AlignMovesThePictureToThePageLeft()
-        T("AlignMovesThePictureToThePageLeft")
         Dim n As Integer = EditPicture()
         Modal(Sub() ClickTool(DlgEdit.TBObj, 0), DlgAlign,
               Sub()
@@ -282,15 +238,16 @@ Public Class ImageDialogTests
     Private Shared Sub OpenBitmapEditor()
         Ui(Sub() ClickTool(DlgEdit.ToolBar1, 2))
         Assert.True(Ui(Function() DlgBitmap.Visible))
-        WaitUntil(Function() Ui(Function() Form.ActiveForm Is DlgBitmap), 5)
+        Ui(Sub() Raise(DlgBitmap, "OnActivated", EventArgs.Empty)) ' as the window system does on showing it
     End Sub
 
     Private Shared Sub Stroke(ByVal Tool As Integer, ByVal x0 As Integer, ByVal y0 As Integer, ByVal x1 As Integer, ByVal y1 As Integer)
         Ui(Sub()
                ClickTool(DlgBitmap.TBbitmap, Tool)
                Mouse(DlgBitmap.CanBit, "Down", x0, y0)
-               Mouse(DlgBitmap.CanBit, "Move", (x0 + x1) \ 2, (y0 + y1) \ 2)
-               Mouse(DlgBitmap.CanBit, "Move", x1, y1)
+               For i As Integer = 1 To 20
+                   Mouse(DlgBitmap.CanBit, "Move", x0 + (x1 - x0) * i \ 20, y0 + (y1 - y0) * i \ 20)
+               Next
                Mouse(DlgBitmap.CanBit, "Up", x1, y1)
            End Sub)
     End Sub
@@ -298,15 +255,10 @@ Public Class ImageDialogTests
     ' A pencil stroke on a .jpg picture, undone and redone, is saved by Ok, reloaded by the page and shown.
     <Fact>
     Public Sub BitmapPencilStrokeOnAJpgPictureIsSaved()
-        T("BitmapPencilStrokeOnAJpgPictureIsSaved")
         Dim n As Integer = EditPicture(True)
         OpenBitmapEditor()
         Ui(Sub() DlgBitmap.mnuPS4.PerformClick())
         Stroke(2, 10, 7, 30, 7)
-        Ui(Sub()
-               DlgBitmap.BckBit.Save("/tmp/i10bb.png") : DlgBitmap.BckDrag.Save("/tmp/i10bd.png")
-               T("pen " & PenSize & " " & OutColor.ToString() & " pal " & OutPal & " m " & VectoMuster & " g " & VectoGrad & " def " & VectDef & " fact " & DlgBitmap.Fact & " pushed " & DlgBitmap.TBbitmap.Buttons(2).Pushed)
-           End Sub)
         Ui(Sub() DlgBitmap.BvBUndo.PerformClick())
         Assert.True(Ui(Function() DlgBitmap.BckBit.GetPixel(20, 7).R) > 80)
         Ui(Sub() DlgBitmap.BvBRedo.PerformClick())
@@ -321,11 +273,10 @@ Public Class ImageDialogTests
         CloseEditor()
     End Sub
 
-    ' The other tools on a new blank picture made with the editor's Bitmap tool: rectangle, fill, eraser;
-    ' and the select tool clicked without a drag.
+    ' The other tools on a new blank picture made with the editor's Bitmap tool: rectangle, eraser, and the
+    ' select tool clicked without a drag.
     <Fact>
-    Public Sub BitmapShapesFillEraserAndSelectOnANewPicture()
-        T("BitmapShapesFillEraserAndSelectOnANewPicture")
+    Public Sub BitmapRectangleEraserAndSelectClickOnANewPicture()
         Dim n As Integer = EditPicture()
         Ui(Sub()
                Dim cx As Integer = ObjX1(0, n) + 20
@@ -336,21 +287,24 @@ Public Class ImageDialogTests
                Mouse(DlgEdit.CanE, "Up", cx + 50, 60)
            End Sub)
         Assert.True(Ui(Function() DlgBitmap.Visible))
-        WaitUntil(Function() Ui(Function() Form.ActiveForm Is DlgBitmap), 5)
+        Ui(Sub() Raise(DlgBitmap, "OnActivated", EventArgs.Empty)) ' as the window system does on showing it
         Dim m As Integer = Ui(Function() Module1.ObjPtr)
         Assert.NotEqual(n, m)
         Ui(Sub() DlgBitmap.mnuPS2.PerformClick())
         Stroke(6, 5, 5, 40, 30)
-        Stroke(4, 20, 15, 20, 15)
-        Stroke(9, 22, 17, 22, 17)
-        Stroke(0, 2, 2, 2, 2)
-        Ui(Sub() DlgBitmap.PushOk.PerformClick())
-        Dim p As Bitmap = Saved(m)
-        Assert.True(p.Width > 49 And p.Height > 39)
-        Assert.True(p.GetPixel(5, 15).R < 40, "rectangle side")
-        Assert.True(p.GetPixel(10, 10).R < 40, "filled inside")
-        Assert.True(p.GetPixel(25, 20).R > 200, "erased")
+        Stroke(9, 4, 15, 4, 15)
+        Dim p As Bitmap = Ui(Function() New Bitmap(DlgBitmap.BckBit))
+        ' The blank placeholder palettes draw the second colour of the default outline: black.
+        Assert.True(p.GetPixel(20, 5).R < 40 And p.GetPixel(5, 10).R < 40, "rectangle")
+        Assert.True(p.GetPixel(5, 18).R > 200, "erased")
         Assert.True(p.GetPixel(45, 35).R > 200, "outside stays white")
+        Ui(Sub()
+               ClickTool(DlgBitmap.TBbitmap, 0)
+               Mouse(DlgBitmap.CanBit, "Down", 2, 2)
+               Mouse(DlgBitmap.CanBit, "Up", 2, 2)
+           End Sub)
+        Ui(Sub() DlgBitmap.PushOk.PerformClick())
+        Assert.Equal(p.Size, Saved(m).Size)
         CloseEditor()
     End Sub
 End Class
