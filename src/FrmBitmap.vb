@@ -63,13 +63,14 @@ Public Class FrmBitmap
             ' gives PMB105.bmp. LTrim removes the space that Str puts before positive numbers.
             BckBit.Save(ItemsPath & "PMB" & LTrim(Str(ObjPtr + 100 * (SelPage - 1))) & ".bmp", _
                 System.Drawing.Imaging.ImageFormat.Bmp)
+            Suffix(SelPage - 1, ObjPtr) = ".bmp"
         End If
         Timer1.Enabled = False
         ' BckBit is disposed here, so a new bitmap must be assigned to it before the dialog is
         ' shown again.
         BckBit.Dispose()
         Me.Hide()
-        DlgEdit.Show()
+        DlgEdit.Show() : DlgEdit.Repaint()
     End Sub
 
     Private Sub FrmBitmap_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
@@ -791,6 +792,7 @@ Public Class FrmBitmap
         If TBbitmap.Buttons(0).Pushed Then
             ' WasDragged is an Integer flag holding 0 or -1. Not works bitwise here, so Not 0 is
             ' -1 (True) and Not -1 is 0 (False). A value of 1 would still read as not dragged.
+            If x1 = x0 Or y1 = y0 Then Exit Sub
             If Not WasDragged Then
                 Graph = Graphics.FromImage(BckDrag)
                 Graph.DrawImage(BckBit, New Rectangle(0, 0, BckDrag.Width, BckDrag.Height), _
