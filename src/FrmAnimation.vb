@@ -720,7 +720,7 @@ Public Class FrmAnimation
             Dim tb As Integer = e.Y - 16
             gotThem = False
             For cnt = 0 To 99
-                If ObjIs(TopPage, cnt) = 14 Then
+                If ObjIs(TopPage, cnt) = 14 And Not gotThem Then
                     If lr > ObjX0(TopPage, cnt) - 9 And lr < ObjX0(TopPage, cnt) And tb > ObjY0(TopPage, cnt) - 9 And tb < ObjY1(TopPage, cnt) + 9 Then
                         gotThem = True
                     End If

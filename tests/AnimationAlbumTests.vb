@@ -1,0 +1,235 @@
+Imports System.IO
+Imports System.Reflection
+
+' The animation view (View > Animation, FrmAnimation) and the album (Work > Album, FrmAlbum).
+Public Class AnimationAlbumTests
+    Private Shared ReadOnly Docs As String = Path.Combine(Home, "MiniBook files")
+    Private Shared ReadOnly Items As String = Path.Combine(Docs, "MBtemp")
+
+    ' Raises a control's event as the user's action does (OnMouseDown, OnDragDrop, ...).
+    Private Shared Sub Raise(ByVal Ctl As Control, ByVal EventName As String, ByVal Args As EventArgs)
+        Ctl.GetType().GetMethod("On" & EventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ctl, New Object() {Args})
+    End Sub
+
+    Private Shared Function Mouse(ByVal X As Integer, ByVal Y As Integer) As MouseEventArgs
+        Return New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)
+    End Function
+
+    ' The end of a drag: the page picture dropped on a canvas.
+    Private Shared Sub Drop(ByVal Target As Control, ByVal Picture As Image)
+        Raise(Target, "DragDrop", New DragEventArgs(New DataObject(DataFormats.Bitmap, Picture), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+    End Sub
+
+    ' Answers the file dialog the step opened (Mono's own dialog form) with a full file name.
+    Private Shared Sub AnswerFileDialog(ByVal FileName As String)
+        Dim Dlg As Form = Nothing
+        WaitUntil(Function() Ui(Function()
+                                    For Each F As Form In Application.OpenForms
+                                        If F.Visible AndAlso F.AcceptButton IsNot Nothing AndAlso F.GetType().Assembly Is GetType(Form).Assembly Then Dlg = F
+                                    Next
+                                    Return Dlg IsNot Nothing
+                                End Function))
+        Ui(Sub()
+               For Each C As Control In Dlg.Controls
+                   If TypeOf C Is ComboBox AndAlso CType(C, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then C.Text = FileName
+               Next
+               CType(Dlg.AcceptButton, Button).PerformClick()
+           End Sub)
+    End Sub
+
+    Private Shared Sub SolidPicture(ByVal FileName As String, ByVal Colour As Color, ByVal Size As Integer)
+        Using B As New Bitmap(Size, Size)
+            Graphics.FromImage(B).Clear(Colour)
+            B.Save(FileName, Imaging.ImageFormat.Bmp)
+        End Using
+    End Sub
+
+    ' A PCM WAV of Ms milliseconds (8 kHz, 8 bit, mono).
+    Private Shared Sub Wav(ByVal FileName As String, ByVal Ms As Integer)
+        Dim Data As Integer = 8 * Ms
+        Using W As New BinaryWriter(File.Create(FileName))
+            W.Write("RIFF".ToCharArray()) : W.Write(36 + Data) : W.Write("WAVEfmt ".ToCharArray())
+            W.Write(16) : W.Write(CShort(1)) : W.Write(CShort(1)) : W.Write(8000) : W.Write(8000)
+            W.Write(CShort(1)) : W.Write(CShort(8)) : W.Write("data".ToCharArray()) : W.Write(Data)
+            W.Write(New Byte(Data - 1) {})
+        End Using
+    End Sub
+
+    Private Shared Function Pixel(ByVal FileName As String, ByVal X As Integer, ByVal Y As Integer) As Integer
+        Using B As New Bitmap(FileName)
+            Return B.GetPixel(X, Y).ToArgb()
+        End Using
+    End Function
+
+    ' A blank book, its pages drawn, and the animation view opened from the main window's menu.
+    Private Shared Sub OpenAnimation()
+        Ui(Sub()
+               If DlgAnimation.Visible Then DlgAnimation.ButtonOk.PerformClick()
+               For P As Integer = 0 To 23
+                   Header(P) = "" : Footer(P) = ""
+                   For O As Integer = 0 To 99
+                       ObjIs(P, O) = 0 : ObjDt(P, O) = ""
+                   Next
+               Next
+               For P As Integer = 0 To MaxPage - 1
+                   Draw2Pict(P)
+               Next
+               DeletePath(ItemsPath & "Animtext")
+               ' Mono scales a form to its font when it is first shown (AutoScaleBaseSize), the
+               ' host's doing: the view and the player have been shown once before they are used.
+               If Not DlgAnimation.IsHandleCreated Then
+                   MainForm.MenuItem3.PerformClick()
+                   DlgAnimation.ButtonOk.PerformClick()
+                   DlgMovie.Show() : DlgMovie.Hide()
+               End If
+               MainForm.MenuItem3.PerformClick()
+           End Sub)
+    End Sub
+
+    Private Shared Sub ClickBook(ByVal X As Integer, ByVal Y As Integer)
+        Ui(Sub() Raise(DlgAnimation.Deckel, "MouseDown", Mouse(X, Y)))
+    End Sub
+
+    <Fact>
+    Public Sub AnimationOpensClosedWithItsCoverAndOkGoesBack()
+        OpenAnimation()
+        Ui(Sub()
+               Assert.True(DlgAnimation.Visible)
+               Assert.False(MainForm.Visible)
+               Assert.Equal(4, WhichWindow)
+               Assert.True(ClosedLeft)
+               Assert.Equal(1, DlgAnimation.AnimSeite)
+               ' Left half black, right half the cover.
+               Assert.Equal(Color.Black.ToArgb(), AnimBack.GetPixel(10, DeckelHeight \ 2).ToArgb())
+               Assert.Equal(Cover.GetPixel(20, 20).ToArgb(), AnimBack.GetPixel(DeckelWidth \ 2 + 20, 20).ToArgb())
+           End Sub)
+        For Each Name As String In {"Background", "Cover", "BackPaper"}
+            Assert.True(File.Exists(Path.Combine(Items, Name)), Name)
+        Next
+        Using B As New Bitmap(Path.Combine(Items, "Cover"))
+            Assert.Equal(New Size(DeckelWidth \ 2, DeckelHeight), B.Size)
+        End Using
+        Ui(Sub() DlgAnimation.ButtonOk.PerformClick())
+        Ui(Sub()
+               Assert.False(DlgAnimation.Visible)
+               Assert.True(MainForm.Visible)
+               Assert.Equal(0, WhichWindow)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClicksOnTheBookPageForwardAndBackShowingThePages()
+        OpenAnimation()
+        Ui(Sub()
+               ' Pages 1 and 2 get pictures of their own colour.
+               SolidPicture(ItemsPath & "ThumB1.bmp", Color.Red, 40)
+               SolidPicture(ItemsPath & "ThumB2.bmp", Color.Blue, 40)
+           End Sub)
+        Dim RightX As Integer = DeckelWidth - 20
+        ClickBook(RightX, 100)
+        Ui(Sub()
+               Assert.False(ClosedLeft)
+               Assert.Equal(1, DlgAnimation.AnimSeite)
+           End Sub)
+        ClickBook(RightX, 100)
+        Ui(Sub()
+               Assert.Equal(2, DlgAnimation.AnimSeite)
+               Assert.Equal(Color.Red.ToArgb(), AnimBack.GetPixel(26, 26).ToArgb())
+               Assert.Equal(Color.Blue.ToArgb(), AnimBack.GetPixel(16 + PabeierWidth + 10, 26).ToArgb())
+           End Sub)
+        ClickBook(RightX, 100)
+        Ui(Sub()
+               Assert.Equal(4, DlgAnimation.AnimSeite)
+               Assert.NotEqual(Color.Red.ToArgb(), AnimBack.GetPixel(26, 26).ToArgb())
+           End Sub)
+        ClickBook(20, 100)
+        Ui(Sub()
+               Assert.Equal(2, DlgAnimation.AnimSeite)
+               Assert.Equal(Color.Red.ToArgb(), AnimBack.GetPixel(26, 26).ToArgb())
+           End Sub)
+        ClickBook(20, 100)
+        ClickBook(20, 100)
+        Ui(Sub()
+               Assert.Equal(1, DlgAnimation.AnimSeite)
+               Assert.True(ClosedLeft)
+               Draw2Pict(1) : Draw2Pict(2)
+               DlgAnimation.ButtonOk.PerformClick()
+           End Sub)
+    End Sub
+
+    ' Page 0 (the right page once the book is open) holds a sound, a movie, a Teo sound and a link.
+    Private Shared Sub ObjectsOnPageZero()
+        Ui(Sub()
+               ObjIs(0, 5) = 10 : Suffix(0, 5) = ".wav"
+               ObjX0(0, 5) = 10 : ObjY0(0, 5) = 10 : ObjX1(0, 5) = 60 : ObjY1(0, 5) = 60
+               ObjIs(0, 6) = 3 : Suffix(0, 6) = ".avi" : ObjDt(0, 6) = "0,0,0,0,0,120,90"
+               ObjX0(0, 6) = 100 : ObjY0(0, 6) = 10 : ObjX1(0, 6) = 150 : ObjY1(0, 6) = 60
+               ObjIs(0, 7) = 14 : Suffix(0, 7) = ".wav" : ObjDt(0, 7) = "2,8"
+               ObjX0(0, 7) = 10 : ObjY0(0, 7) = 100 : ObjX1(0, 7) = 60 : ObjY1(0, 7) = 150
+               ObjIs(0, 8) = 15 : ObjDt(0, 8) = "0"
+               ObjIs(0, 9) = 11 : ObjDt(0, 9) = "no such file"
+               ObjX0(0, 9) = 100 : ObjY0(0, 9) = 100 : ObjX1(0, 9) = 150 : ObjY1(0, 9) = 150
+               ObjIs(0, 10) = 14 : Suffix(0, 10) = ".wav" : ObjDt(0, 10) = "1,11"
+               ObjX0(0, 10) = 200 : ObjY0(0, 10) = 100 : ObjX1(0, 10) = 250 : ObjY1(0, 10) = 150
+               ObjIs(0, 11) = 15 : ObjDt(0, 11) = "0"
+           End Sub)
+        Wav(Path.Combine(Items, "PMB5.wav"), 200)
+        Wav(Path.Combine(Items, "PMB7.wav"), 100)
+        Wav(Path.Combine(Items, "PMB10.wav"), 100)
+        File.WriteAllBytes(Path.Combine(Items, "PMB6.avi"), New Byte(99) {})
+    End Sub
+
+    <Fact>
+    Public Sub ClicksOnObjectsInTheOpenBookPlayThem()
+        OpenAnimation()
+        ObjectsOnPageZero()
+        Dim PageX As Integer = 16 + PabeierWidth
+        ClickBook(DeckelWidth - 20, 100)
+        ' The sound.
+        Ui(Sub() DlgMovie.SndIsOver = False)
+        ClickBook(PageX + 30, 16 + 30)
+        Ui(Sub()
+               Assert.EndsWith("PMB5.wav", DlgMovie.MP.FileName)
+               ' A Teo sound further on the page does not turn the page after the click.
+               Assert.Equal(1, DlgAnimation.AnimSeite)
+           End Sub)
+        WaitUntil(Function() Ui(Function() DlgMovie.SndIsOver))
+        ' The movie, at its own size (ObjDt fields 6 and 7) in the middle of the view.
+        ClickBook(PageX + 120, 16 + 30)
+        Ui(Sub()
+               Assert.EndsWith("PMB6.avi", DlgMovie.MP.FileName)
+               Assert.True(DlgMovie.Visible)
+               Assert.Equal(New Size(120, 90), DlgMovie.MP.Size)
+           End Sub)
+        WaitUntil(Function() Ui(Function() Not DlgMovie.Visible))
+        ' The Teo sound.
+        Ui(Sub() DlgMovie.SndIsOver = False)
+        ClickBook(PageX + 30, 16 + 120)
+        Ui(Sub() Assert.EndsWith("PMB7.wav", DlgMovie.MP.FileName))
+        WaitUntil(Function() Ui(Function() DlgMovie.SndIsOver))
+        ' A link to a file that is not there opens nothing, and the click does not turn the page.
+        ClickBook(PageX + 120, 16 + 120)
+        Ui(Sub()
+               Assert.Equal(1, DlgAnimation.AnimSeite)
+               Assert.False(ClosedLeft)
+           End Sub)
+        ' The Teo launcher over the page, its menu, and its top band: all Teo sounds in their order.
+        Dim Played As New List(Of String)
+        Ui(Sub()
+               Raise(DlgAnimation.Deckel, "MouseMove", Mouse(PageX + 100, 200))
+               Assert.True(DlgAnimation.CanLaunchTeo.Visible)
+               Raise(DlgAnimation.CanLaunchTeo, "MouseEnter", EventArgs.Empty)
+               Assert.True(DlgAnimation.CanCtxt.Visible)
+               AddHandler DlgMovie.MP.EndOfStream, Sub(s, e) Played.Add(Path.GetFileName(DlgMovie.MP.FileName))
+               Raise(DlgAnimation.CanCtxt, "MouseDown", Mouse(10, 10))
+               Assert.False(DlgAnimation.CanCtxt.Visible)
+           End Sub)
+        Assert.Equal({"PMB10.wav", "PMB7.wav"}, Played.ToArray())
+        Ui(Sub()
+               For O As Integer = 5 To 11
+                   ObjIs(0, O) = 0 : ObjDt(0, O) = ""
+               Next
+               DlgAnimation.ButtonOk.PerformClick()
+           End Sub)
+    End Sub
+End Class
