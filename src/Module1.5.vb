@@ -72,13 +72,12 @@ Partial Module Module1
         Return imageToDraw
     End Function
     ''' <summary>
-    ''' Returns s up to and including its last backslash, so "C:\dir\file.txt" gives "C:\dir\".
-    ''' Forward slashes are not treated as separators.
+    ''' Returns s up to and including its last backslash or slash, so "C:\dir\file.txt" gives "C:\dir\".
     ''' </summary>
     Public Function GetPath(ByVal s As String) As String
         Dim p As Integer = VB.Len(s)
         While p >= 1
-            If VB.Mid(s, p, 1) = "\" Then
+            If VB.Mid(s, p, 1) = "\" Or VB.Mid(s, p, 1) = "/" Then
                 GetPath = VB.Left(s, p)
                 ' Setting p to 0 ends the loop, and the decrement below leaves it at -1, which
                 ' tells the check after the loop that a backslash was found.

@@ -305,7 +305,7 @@ Partial Module Module1
         ' decrement then leaves it at -1. Only a string without a backslash ends the loop at
         ' exactly 0 and is returned whole; an empty string also returns unchanged.
         While laenge >= 1
-            If Mid(s, laenge, 1) = "\" Then
+            If Mid(s, laenge, 1) = "\" Or Mid(s, laenge, 1) = "/" Then
                 GetNameWithoutPath = Mid(s, laenge + 1, Len(s) - laenge)
                 laenge = 0
             End If

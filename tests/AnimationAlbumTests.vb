@@ -232,4 +232,120 @@ Public Class AnimationAlbumTests
                DlgAnimation.ButtonOk.PerformClick()
            End Sub)
     End Sub
+    ' A tile of the cover or paper palette, or its load tile (2, 2) answered with a picture file.
+    Private Shared Sub PickTile(ByVal Palette As PictureBox, ByVal X As Integer, ByVal Y As Integer, Optional ByVal Picture As String = Nothing)
+        Dim Stepped = UiBegin(Sub() Raise(Palette, "MouseDown", Mouse(4 + 68 * X + 30, 4 + 68 * Y + 30)))
+        If Picture IsNot Nothing Then AnswerFileDialog(Picture)
+        UiEnd(Stepped)
+    End Sub
+
+    <Fact>
+    Public Sub CoverMotifAndPaperRewriteTheCoverAndBackPaperFiles()
+        OpenAnimation()
+        Dim Red As String = Path.Combine(Home, "red.bmp"), Blue As String = Path.Combine(Home, "blue.bmp")
+        SolidPicture(Red, Color.Red, 64)
+        SolidPicture(Blue, Color.Blue, 100)
+        Dim CoverFile As String = Path.Combine(Items, "Cover"), PaperFile As String = Path.Combine(Items, "BackPaper")
+        Ui(Sub()
+               Raise(DlgAnimation.CanCov, "Click", EventArgs.Empty)
+               Assert.True(DlgAnimation.CanCover.Visible)
+           End Sub)
+        PickTile(DlgAnimation.CanCover, 2, 2, Red)
+        Assert.Equal(Color.Red.ToArgb(), Pixel(CoverFile, 100, 100))
+        Ui(Sub()
+               Assert.False(DlgAnimation.CanCover.Visible)
+               Assert.True(ClosedLeft)
+               Assert.Equal(Color.Red.ToArgb(), AnimBack.GetPixel(DeckelWidth \ 2 + 100, 100).ToArgb())
+               Raise(DlgAnimation.CanCov, "Click", EventArgs.Empty)
+           End Sub)
+        PickTile(DlgAnimation.CanCover, 0, 0)
+        Assert.Equal(Color.White.ToArgb(), Pixel(CoverFile, 100, 100))
+        ' The paper: a loaded picture is scaled to 64 x 64 and tiled; the book opens on it.
+        Ui(Sub()
+               Raise(DlgAnimation.CanPap, "Click", EventArgs.Empty)
+               Assert.True(DlgAnimation.CanPaper.Visible)
+           End Sub)
+        PickTile(DlgAnimation.CanPaper, 2, 2, Blue)
+        Assert.Equal(Color.Blue.ToArgb(), Pixel(PaperFile, 100, 100))
+        Ui(Sub()
+               Assert.False(ClosedLeft)
+               Assert.Equal(1, DlgAnimation.AnimSeite)
+               Raise(DlgAnimation.CanPap, "Click", EventArgs.Empty)
+           End Sub)
+        PickTile(DlgAnimation.CanPaper, 1, 0)
+        Assert.Equal(Color.White.ToArgb(), Pixel(PaperFile, 100, 100))
+        Ui(Sub() DlgAnimation.ButtonOk.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub CoverTextIsSavedToAnimtext()
+        OpenAnimation()
+        Ui(Sub()
+               Raise(DlgAnimation.CanText, "Click", EventArgs.Empty)
+               Assert.True(DlgAnimation.WstAnim.Visible)
+               Assert.True(DlgTextPalette.Visible)
+               Assert.Equal(1, TextIsEdited)
+               DlgAnimation.WstAnim.Text = "Cover words"
+           End Sub)
+        ' Drawing the text on the cover needs the USER32 text rendering of issue 9.
+        Try
+            Ui(Sub() DlgAnimation.BvbOk.PerformClick())
+        Catch Ex As Exception When TypeOf Ex.GetBaseException() Is DllNotFoundException
+        End Try
+        Ui(Sub()
+               Assert.Equal(0, TextIsEdited)
+               Dim Saved As New RichTextBox
+               Saved.LoadFile(ItemsPath & "Animtext")
+               Assert.Equal("Cover words", Saved.Text.TrimEnd())
+               TextIsEdited = 0
+               DlgTextPalette.Hide()
+               DeletePath(ItemsPath & "Animtext")
+               DlgAnimation.ButtonOk.PerformClick()
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesAnMbaFileWithPagesCoverAndMedia()
+        OpenAnimation()
+        Ui(Sub()
+               ObjIs(3, 4) = 10 : Suffix(3, 4) = ".wav"
+           End Sub)
+        Wav(Path.Combine(Items, "PMB304.wav"), 50)
+        Dim Target As String = Path.Combine(Home, "Export test")
+        Directory.CreateDirectory(Target)
+        Dim Stepped = UiBegin(Sub() Raise(DlgAnimation.CanLoad, "Click", EventArgs.Empty))
+        AnswerFileDialog(Path.Combine(Target, "Book.MBA"))
+        UiEnd(Stepped)
+        Ui(Sub()
+               ObjIs(3, 4) = 0
+               Assert.False(DlgWait.Visible)
+               Assert.Equal(100, DlgWait.ProgressBar1.Value)
+               DlgAnimation.ButtonOk.PerformClick()
+           End Sub)
+        ' Header: two length bytes and the name; then per file a name length byte, the name,
+        ' "Type", "Crat", four zero bytes, a big-endian length and the content.
+        Dim Bytes As Byte() = File.ReadAllBytes(Path.Combine(Target, "Book.MBA"))
+        Dim Ascii As Text.Encoding = Text.Encoding.GetEncoding(28591)
+        Dim Pos As Integer = 2 + Bytes(0) * 256 + Bytes(1)
+        Assert.Equal("MiniBook Mac Animation v03", Ascii.GetString(Bytes, 2, Pos - 2))
+        Dim Packed As New Dictionary(Of String, Byte())
+        Do While Pos < Bytes.Length
+            Dim Name As String = Ascii.GetString(Bytes, Pos + 1, Bytes(Pos))
+            Pos += 1 + Bytes(Pos)
+            Assert.Equal("TypeCrat", Ascii.GetString(Bytes, Pos, 8))
+            Dim Length As Integer = (CInt(Bytes(Pos + 13)) << 16) + (CInt(Bytes(Pos + 14)) << 8) + Bytes(Pos + 15)
+            Pos += 16
+            Packed(Name) = Bytes.Skip(Pos).Take(Length).ToArray()
+            Pos += Length
+        Loop
+        Dim Exported As String = Path.Combine(Docs, "Export data")
+        For Each Name As String In Directory.GetFiles(Exported).Select(Function(F) Path.GetFileName(F))
+            Assert.Equal(File.ReadAllBytes(Path.Combine(Exported, Name)), Packed(Name))
+        Next
+        For Each Name As String In {"Page0.jpg", "Page11.jpg", "Background.jpg", "Cover.jpg", "BackPaper.jpg", "PMB304.mp3", "MB Data", "MBanimData"}
+            Assert.True(Packed.ContainsKey(Name), Name)
+        Next
+        Assert.Equal(MaxPage + 6, Packed.Count)
+        Assert.Equal("12", Ascii.GetString(Packed("MBanimData")).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)(6).Trim())
+    End Sub
 End Class
