@@ -348,4 +348,130 @@ Public Class AnimationAlbumTests
         Assert.Equal(MaxPage + 6, Packed.Count)
         Assert.Equal("12", Ascii.GetString(Packed("MBanimData")).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)(6).Trim())
     End Sub
+    Private Shared ReadOnly Album As String = Path.Combine(Docs, "MBAlbum")
+
+    ' A page drag as the user makes it: the press starts the 400 ms drag timer, whose tick starts
+    ' the system drag; here the drop is raised on the target directly.
+    Private Shared Sub Drag(ByVal Source As PictureBox, ByVal DragTimer As Timer, ByVal Target As Control)
+        Ui(Sub()
+               Raise(Source, "MouseDown", Mouse(20, 20))
+               DragTimer.Enabled = False
+               Drop(Target, Source.Image)
+           End Sub)
+    End Sub
+
+    ' Main page 1 (index 0) holds a red picture and a header; the Default album is shown.
+    Private Shared Sub PictureOnPageOneAndAlbumOpen()
+        Ui(Sub()
+               If Not LastAlbum = "Default" Then DlgAlbum.FNames.SelectedIndex = DlgAlbum.FNames.Items.IndexOf("Default")
+               DlgAlbum.CkBNoCopy.Checked = False
+               For P As Integer = 0 To 47
+                   If P = 0 Or P > 23 Then
+                       Header(P) = "" : Footer(P) = ""
+                       For O As Integer = 0 To 99
+                           ObjIs(P, O) = 0 : ObjDt(P, O) = ""
+                       Next
+                   End If
+               Next
+               SolidPicture(ItemsPath & "PMB3.bmp", Color.Red, 50)
+               ObjIs(0, 3) = 1 : Suffix(0, 3) = ".bmp"
+               ObjX0(0, 3) = 0 : ObjY0(0, 3) = 0 : ObjX1(0, 3) = 100 : ObjY1(0, 3) = 100
+               Header(0) = "Head"
+               Draw2Pict(0)
+               ModuleInit.InitMain()
+               MainForm.MainAffichePages()
+               MainForm.mnuAlbum.PerformClick()
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AlbumShowsPages24To47AndScrolls()
+        PictureOnPageOneAndAlbumOpen()
+        SolidPicture(Path.Combine(Album, "Default", "ThumB37.bmp"), Color.Red, 40)
+        Ui(Sub()
+               Assert.True(DlgAlbum.Visible)
+               Assert.Equal("Default", DlgAlbum.FNames.Text)
+               ' The blank album pages have no header or footer (no "#ERROR 448#" from the first save).
+               Assert.True(Enumerable.Range(24, 24).All(Function(P) Header(P) = "" And Footer(P) = ""))
+               Assert.EndsWith(" 1", DlgAlbum.StTPage0.Text)
+               DlgAlbum.ScB.Value = 1
+               Assert.EndsWith(" 13", DlgAlbum.StTPage0.Text)
+               Assert.EndsWith(" 24", DlgAlbum.StTPage11.Text)
+               Assert.Equal(Color.Red.ToArgb(), CType(DlgAlbum.CanA1.Image, Bitmap).GetPixel(5, 5).ToArgb())
+               DlgAlbum.ScB.Value = 0
+               Assert.NotEqual(Color.Red.ToArgb(), CType(DlgAlbum.CanA1.Image, Bitmap).GetPixel(5, 5).ToArgb())
+               Draw2Pict(37)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub APageIsStoredInTheAlbumAndRetrieved()
+        PictureOnPageOneAndAlbumOpen()
+        ' Store: main page 1 dragged onto album slot 3 (album page index 26).
+        Drag(MainForm.CanM1, MainForm.Timer1, DlgAlbum.CanA2)
+        Ui(Sub()
+               Assert.Equal(1, ObjIs(26, 0))
+               Assert.Equal("Head", Header(26))
+               Assert.True(File.Exists(Path.Combine(Album, "Default", "PMB2600.bmp")))
+               Assert.Equal(Color.Red.ToArgb(), CType(DlgAlbum.CanA2.Image, Bitmap).GetPixel(5, 5).ToArgb())
+               ' Main page 1 emptied, then the album page dragged back onto it.
+               ObjIs(0, 3) = 0 : Header(0) = "" : Draw2Pict(0) : MainForm.MainAffichePages()
+           End Sub)
+        Drag(DlgAlbum.CanA2, DlgAlbum.Timer1, MainForm.CanM1)
+        Ui(Sub()
+               Assert.Equal(1, ObjIs(0, 0))
+               Assert.Equal("Head", Header(0))
+               Assert.True(File.Exists(ItemsPath & "PMB0.bmp"))
+               Assert.Equal(Color.Red.ToArgb(), CType(MainForm.CanM1.Image, Bitmap).GetPixel(MainForm.CanM1.Width \ 4, MainForm.CanM1.Height \ 4).ToArgb())
+               ' With "no copy" ticked, header and footer stay behind.
+               ObjIs(0, 0) = 0 : Header(0) = ""
+               DlgAlbum.CkBNoCopy.Checked = True
+           End Sub)
+        Drag(DlgAlbum.CanA2, DlgAlbum.Timer1, MainForm.CanM1)
+        Ui(Sub()
+               Assert.Equal(1, ObjIs(0, 0))
+               Assert.Equal("", Header(0))
+               ' A plain click on a slot (press and release) drops nothing.
+               ObjIs(0, 0) = 0
+               Raise(DlgAlbum.CanA2, "MouseDown", Mouse(20, 20))
+               Raise(DlgAlbum.CanA2, "MouseUp", Mouse(20, 20))
+               DlgAlbum.Timer1.Enabled = False
+               Drop(MainForm.CanM1, DlgAlbum.CanA2.Image)
+               Assert.Equal(0, ObjIs(0, 0))
+               DlgAlbum.CkBNoCopy.Checked = False
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AlbumsSwitchAndAreSavedAndReadAgain()
+        PictureOnPageOneAndAlbumOpen()
+        ' A second album, as File > Import leaves one: the album data and its page pictures.
+        Dim Second As String = Path.Combine(Album, "Second")
+        Directory.CreateDirectory(Second)
+        For Each F As String In Directory.GetFiles(Path.Combine(Album, "Default"))
+            File.Copy(F, Path.Combine(Second, Path.GetFileName(F)), True)
+        Next
+        Drag(MainForm.CanM1, MainForm.Timer1, DlgAlbum.CanA5)
+        Ui(Sub()
+               Assert.Equal(1, ObjIs(29, 0))
+               MainForm.mnuAlbum.PerformClick()
+               Assert.Equal({"Default", "Second"}, DlgAlbum.FNames.Items.Cast(Of String).OrderBy(Function(N) N).ToArray())
+               ' Switching saves the album left and reads the one chosen.
+               DlgAlbum.FNames.SelectedIndex = DlgAlbum.FNames.Items.IndexOf("Second")
+               Assert.Equal("Second", LastAlbum)
+               Assert.Equal(0, ObjIs(29, 0))
+               Assert.NotEqual(Color.Red.ToArgb(), CType(DlgAlbum.CanA5.Image, Bitmap).GetPixel(5, 5).ToArgb())
+               DlgAlbum.FNames.SelectedIndex = DlgAlbum.FNames.Items.IndexOf("Default")
+               Assert.Equal("Default", LastAlbum)
+               Assert.Equal(1, ObjIs(29, 0))
+               Assert.Equal("Head", Header(29))
+               Assert.Equal(Color.Red.ToArgb(), CType(DlgAlbum.CanA5.Image, Bitmap).GetPixel(5, 5).ToArgb())
+               ' The album left was written to its folder; closed and reopened, the album shows it again.
+               Assert.Contains("""Head""", File.ReadAllText(Path.Combine(Album, "Default", "PMB0001")))
+               DlgAlbum.Close()
+               MainForm.mnuAlbum.PerformClick()
+               Assert.Equal(1, ObjIs(29, 0))
+               Assert.Equal(Color.Red.ToArgb(), CType(DlgAlbum.CanA5.Image, Bitmap).GetPixel(5, 5).ToArgb())
+           End Sub)
+    End Sub
 End Class
