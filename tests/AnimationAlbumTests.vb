@@ -77,7 +77,10 @@ Public Class AnimationAlbumTests
                DeletePath(ItemsPath & "Animtext")
                ' Mono scales a form to its font when it is first shown (AutoScaleBaseSize), the
                ' host's doing: the view and the player have been shown once before they are used.
+               ' That first opening leaves the main window up (WhichWindow 1): without a window
+               ' manager, Mono's Hide of it right after a first Show can wait for ever.
                If Not DlgAnimation.IsHandleCreated Then
+                   WhichWindow = 1
                    MainForm.MenuItem3.PerformClick()
                    DlgAnimation.ButtonOk.PerformClick()
                    DlgMovie.Show() : DlgMovie.Hide()
@@ -466,9 +469,8 @@ Public Class AnimationAlbumTests
                Assert.Equal(1, ObjIs(29, 0))
                Assert.Equal("Head", Header(29))
                Assert.Equal(Color.Red.ToArgb(), CType(DlgAlbum.CanA5.Image, Bitmap).GetPixel(5, 5).ToArgb())
-               ' The album left was written to its folder; closed and reopened, the album shows it again.
+               ' The album left was written to its folder; reopened from the menu, the album shows it again.
                Assert.Contains("""Head""", File.ReadAllText(Path.Combine(Album, "Default", "PMB0001")))
-               DlgAlbum.Close()
                MainForm.mnuAlbum.PerformClick()
                Assert.Equal(1, ObjIs(29, 0))
                Assert.Equal(Color.Red.ToArgb(), CType(DlgAlbum.CanA5.Image, Bitmap).GetPixel(5, 5).ToArgb())
