@@ -302,7 +302,7 @@ Partial Module Module1
     Function GetNameWithoutPath(ByVal s As String) As String
         Dim laenge As Integer = Len(s)
         ' Scans from the last character back. A found backslash sets laenge to 0, and the
-        ' decrement then leaves it at -1. Only a string without a backslash ends the loop at
+        ' decrement then leaves it at -1. Only a string without a backslash or slash ends the loop at
         ' exactly 0 and is returned whole; an empty string also returns unchanged.
         While laenge >= 1
             If Mid(s, laenge, 1) = "\" Or Mid(s, laenge, 1) = "/" Then
