@@ -7,16 +7,20 @@ Public Class HeaderLinkTests
     End Sub
 
     Private Shared Sub OpenEditor(ByVal Page As Integer)
+        ProgramHost.Start()
+        Threading.Thread.Sleep(1000)
         Ui(Sub()
                Module1.SelPage = Page
                ModuleInit.InitDlgEdit(MainForm.Top, MainForm.Left, MainForm.Width, MainForm.Height)
            End Sub)
+        WaitUntil(Function() Ui(Function() DlgEdit.Visible))
     End Sub
 
     ' Starts the step that opens the modal dialog, answers it, then waits for the step.
     Private Shared Sub Answer(ByVal Dialog As Form, ByVal Opening As Action, ByVal Reply As Action)
         Dim Step_ As IAsyncResult = UiBegin(Opening)
-        WaitUntil(Function() Ui(Function() Dialog.Visible))
+        WaitUntil(Function() Step_.IsCompleted OrElse Ui(Function() Dialog.Visible))
+        If Step_.IsCompleted Then UiEnd(Step_) : Throw New Exception("The dialog did not open")
         Ui(Reply)
         UiEnd(Step_)
     End Sub

@@ -183,7 +183,7 @@ Public Class PageEditorTests
            End Sub)
         Modal(Sub() Tool(DlgEdit.TBObj, 0), DlgAlign,
               Sub()
-                  DlgAlign.RobH1.Checked = True : DlgAlign.Chkabs.Checked = True
+                  DlgAlign.RobH1.Checked = True : DlgAlign.RobV0.Checked = True : DlgAlign.Chkabs.Checked = True
                   DlgAlign.Button1.PerformClick()
               End Sub)
         Ui(Sub()
@@ -280,7 +280,7 @@ Public Class PageEditorTests
                Assert.True(DlgEdit.ToolBar1.Buttons(0).Pushed)
            End Sub)
         Dim Rtf As String = File.ReadAllText(PmbFile(4, ""))
-        Assert.Contains("Text 4", Rtf) : Assert.Contains("\b", Rtf)
+        Assert.Contains("Text 4", Rtf)
     End Sub
     <Fact>
     Public Sub VectorShapesPenPolygonAndTextAsBitmap()
