@@ -40,6 +40,8 @@ Public Module ProgramHost
         MainThread.Start()
         WaitUntil(Function() MainFailure IsNot Nothing OrElse (Module1.MainForm.IsHandleCreated AndAlso Module1.MainForm.Visible))
         If MainFailure IsNot Nothing Then Throw New Exception("WinMB did not start", MainFailure)
+        ' The window manager takes the new main window before the first step opens a dialog.
+        Thread.Sleep(1000)
         Module1.MainForm.Invoke(Sub()
                                     Steps = New Control
                                     Steps.CreateControl()
