@@ -7,8 +7,6 @@ Public Class HeaderLinkTests
     End Sub
 
     Private Shared Sub OpenEditor(ByVal Page As Integer)
-        ProgramHost.Start()
-        Threading.Thread.Sleep(1000)
         Ui(Sub()
                Module1.SelPage = Page
                ModuleInit.InitDlgEdit(MainForm.Top, MainForm.Left, MainForm.Width, MainForm.Height)
