@@ -241,7 +241,9 @@ Partial Public Class Form1
         Dim g As Graphics = e.Graphics
         g.TranslateTransform(e.MarginBounds.Left, e.MarginBounds.Top)
         g.ScaleTransform(k, k)
-        ' The back side holds the second half of the sheet's cells.
+        ' The back side holds the second half of the sheet's cells. The print dialog's Back page
+        ' prints it alone, its Front page the front alone.
+        If DlgDruckenF0.RobRV1.Checked Then PrintBack = True
         If PrintBack Then First = 2 * Rows
         For c = First To First + 2 * Rows - 1
             FrmPageVue.SheetCell(WhatMiniBook, c, col, row)
@@ -265,7 +267,7 @@ Partial Public Class Form1
                 DrawHF(g, x0, y0, page)
             End If
         Next c
-        PrintBack = Not PrintBack
+        PrintBack = Not PrintBack And Not DlgDruckenF0.RobRV0.Checked
         e.HasMorePages = PrintBack
     End Sub
 
@@ -383,6 +385,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub DoMenuVuePrint()
+        ' The view shown already stays; the rest would show it and then hide it.
+        If WhichWindow = 2 Then Exit Sub
         If WhatMiniBook = 0 Then
             'empiler VuePrint
             F0PrintVue.Top = Top
@@ -569,7 +573,8 @@ Partial Public Class Form1
 
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
-        WhichCan(TimerIndex).DoDragDrop(WhichCan(TimerIndex).Image, System.Windows.Forms.DragDropEffects.Copy)
+        ' Offered as a Bitmap: Mono registers a bare image under its type name only.
+        WhichCan(TimerIndex).DoDragDrop(New DataObject(DataFormats.Bitmap, WhichCan(TimerIndex).Image), System.Windows.Forms.DragDropEffects.Copy)
 
         UndoFlag = False
 

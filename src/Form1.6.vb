@@ -9,6 +9,7 @@ Partial Public Class Form1
 	Inherits System.Windows.Forms.Form
 
 	Private Sub DoMenuVueGlobale()
+		If WhichWindow = 1 Then Exit Sub
 		
 		If WhatMiniBook = 0 Then
 			F0GlobalVue.Top = Me.Top
@@ -107,6 +108,7 @@ Partial Public Class Form1
 	End Sub
 
 	Private Sub DoMenuVueA4()
+		If WhichWindow = 3 Then Exit Sub
 		
 		If WhatMiniBook = 0 Then
 			F0A4Vue.Top = Me.Top

@@ -56,6 +56,8 @@ Partial Public Class Form1
                 If VB.Right(sFile, 2) = "F4" Then WhatMiniBook = 4
 
 
+                ' As the album list's switch: the album shown is saved before rows 24-47 are replaced.
+                DlgAlbum.SaveOldAlbum()
                 oFs = CreateObject("Scripting.FileSystemObject")
                 Dim DestFolder As String = DocPath & "\MBAlbum\" & GetNameFromPath(OpenFileDlg.FileName)
 

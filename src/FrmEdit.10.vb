@@ -228,7 +228,9 @@ Partial Public Class FrmEdit
 		' The source is disposed before saving so its file is no longer locked.
 		tImage.Dispose()
 		
-		' The flip is done in place on TempBMP.
+		' The flip is done on a copy of TempBMP: libgdiplus leaves a flip undone on a bitmap a
+		' Graphics has drawn into.
+		PB.Image = TempBMP.Clone()
 		PB.Image.RotateFlip(System.Drawing.RotateFlipType.RotateNoneFlipX) ' RotateNoneFlipX
 		PB.Refresh()
 		
@@ -254,6 +256,7 @@ Partial Public Class FrmEdit
 		
 		tImage.Dispose()
 		
+		PB.Image = TempBMP.Clone()
 		PB.Image.RotateFlip(System.Drawing.RotateFlipType.RotateNoneFlipY) ' RotateNoneFlipY
 		PB.Refresh()
 		

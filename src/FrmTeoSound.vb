@@ -315,7 +315,11 @@ Public Class FrmTeoSound
             BvbBmpD = New Bitmap(DragBox.Width, DragBox.Height)
             DragBox.Image = BvbBmpD
             Gp = Graphics.FromImage(BvbBmpD)
-            BvbBmp = Bitmap.FromFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + SndObjPtr(SelectedSound))) & "pict.bmp")
+            ' As UpdateSnds draws the tiles: a sound without a picture shows ImgTeo's image 2.
+            If FileDoesExist(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + SndObjPtr(SelectedSound))) & "pict.bmp") Then
+                BvbBmp = Bitmap.FromFile(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + SndObjPtr(SelectedSound))) & "pict.bmp")
+            Else : BvbBmp = DataForm.ImgTeo.Images(2)
+            End If
             Gp.DrawImage(BvbBmp, New Rectangle(0, 0, DragBox.Width, DragBox.Height))
             Gp.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, DragBox.Width - 1, DragBox.Height - 1))
             BvbBmp.Dispose()

@@ -52,6 +52,9 @@ Public Class FrmTextPalette
 
 
             'Absätze
+            ' Mono's RichTextBox throws here when the caret is on a wrapped or second line; the
+            ' alignment buttons then keep their state.
+            Try
             If ActiveWastefield.SelectionAlignment = HorizontalAlignment.Left Then
                 BvbJustL.BackColor = SystemColors.ControlDark
                 BvbJustM.BackColor = SystemColors.Control
@@ -67,6 +70,8 @@ Public Class FrmTextPalette
                 BvbJustM.BackColor = SystemColors.Control
                 BvbJustR.BackColor = SystemColors.ControlDark
             End If
+            Catch ex As NullReferenceException
+            End Try
 
             'Indexed
             If ActiveWastefield.SelectionCharOffset < 0 Then

@@ -346,8 +346,11 @@ Partial Module Module1
         If ObjIs(page, Ptr) = 14 Then
             If page > 23 Then
                 imge = New Bitmap(DocPath & "\MBAlbum\" & DlgAlbum.FNames.Text & "\PMB" & LTrim(Str(100 * page + Ptr)) & "pict.bmp")
-            Else
+            ElseIf FileDoesExist(ItemsPath & "PMB" & LTrim(Str(100 * page + Ptr)) & "pict.bmp") Then
                 imge = New Bitmap(ItemsPath & "PMB" & LTrim(Str(100 * page + Ptr)) & "pict.bmp")
+            Else
+                ' As the Teo window's tiles: a sound without a picture shows ImgTeo's image 2.
+                imge = DataForm.ImgTeo.Images(2)
             End If
             ' A type 14 object always draws with white transparent, and its file name ends in
             ' pict.bmp instead of a stored suffix.

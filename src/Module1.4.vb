@@ -20,7 +20,9 @@ Partial Module Module1
             ' DrawImage. A 100x40 box becomes a 500x200 bitmap with every font five times larger.
             If Print2Printer Then
                 t2p = New Bitmap(dx * 5, dy * 5)
-                For ii = 0 To Len(MainForm.EdFM.Text)
+                ' From the last character to the first: under Mono a character's new font moves the
+                ' selection of the characters after it, and the place past the end has no font.
+                For ii = Len(MainForm.EdFM.Text) - 1 To 0 Step -1
                     MainForm.EdFM.SelectionStart = ii
                     MainForm.EdFM.SelectionLength = 1
                     xF = MainForm.EdFM.SelectionFont

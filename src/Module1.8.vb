@@ -18,7 +18,7 @@ Partial Module Module1
         ' 9:VktiPolygon
         ' 12:Text
 
-        If dx <> 0 And dy <> 0 Then
+        If dx <> 0 Or dy <> 0 Then
             ' PenSize 0 means no outline. For modes 4 and 8 that means nothing is drawn.
             If PenSize > 0 Then
                 If mode = 4 Then

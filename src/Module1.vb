@@ -299,6 +299,8 @@ Partial Module Module1
             Dim DeskFileName As String
             VectPoMuster = New Bitmap(128, 128)
             VectPiMuster = New Bitmap(128, 128)
+            ' A book opened below keeps the path LoadMiniBook gives it.
+            SavePath = DesktopFolderPath + GlobalTitle
             ' The second argument is the name after the last backslash. "C:\Books\Cat.bpc" gives
             ' "Cat.bpc". With no backslash, InStrRev returns 0 and the whole string is used.
             DeskFileName = ExtractString(Command())
@@ -322,7 +324,6 @@ Partial Module Module1
                     Draw2Pict(X)
                 Next
             End If
-            SavePath = DesktopFolderPath + GlobalTitle
             UndoFlag = False
             ModuleInit.InitMain()
             ' Mono leaves the other windows disabled after a dialog that ends by hiding itself.

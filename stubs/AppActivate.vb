@@ -1,6 +1,6 @@
 ' Stand-in for the Windows host's part of Visual Basic's AppActivate(Title): bring another program's
 ' top-level window whose title starts with Title to the front. Mono's runtime looks only at its own
-' process's windows; this one asks the X server (libX11) for all top-level windows and makes the
+' process's windows; this one asks the X server (libX11) for all windows and makes the
 ' match the active window, as a window manager does, so that program's form is activated. Without
 ' a match it fails as the runtime does (ArgumentException).
 Imports System.Runtime.InteropServices
@@ -21,19 +21,8 @@ Public Module HostWindows
         Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
         Dim Found As IntPtr = IntPtr.Zero
         If Display <> IntPtr.Zero Then
-            Dim Root, Parent, Children As IntPtr
-            Dim Count As Integer
-            XQueryTree(Display, XDefaultRootWindow(Display), Root, Parent, Children, Count)
-            For i As Integer = 0 To Count - 1
-                Dim Window As IntPtr = Marshal.ReadIntPtr(Children, i * IntPtr.Size)
-                Dim Name As IntPtr
-                If XFetchName(Display, Window, Name) <> 0 AndAlso Name <> IntPtr.Zero Then
-                    If Marshal.PtrToStringAnsi(Name).StartsWith(Title, StringComparison.OrdinalIgnoreCase) Then Found = Window
-                    XFree(Name)
-                End If
-                If Found <> IntPtr.Zero Then Exit For
-            Next
-            If Children <> IntPtr.Zero Then XFree(Children)
+            Dim Root As IntPtr = XDefaultRootWindow(Display)
+            Found = FindWindow(Display, Root, Title)
             If Found <> IntPtr.Zero Then
                 ' 33 is the X atom WINDOW; 0 replaces the property.
                 XChangeProperty(Display, Root, XInternAtom(Display, "_NET_ACTIVE_WINDOW", False), New IntPtr(33), 32, 0, New IntPtr() {Found}, 1)
@@ -44,4 +33,25 @@ Public Module HostWindows
         End If
         If Found = IntPtr.Zero Then Throw New ArgumentException("Process '" & Title & "' was not found.")
     End Sub
+
+    ' The first window under Parent, at any depth (a window manager puts the program's window
+    ' inside its frame), whose title starts with Title.
+    Public Function FindWindow(ByVal Display As IntPtr, ByVal Parent As IntPtr, ByVal Title As String) As IntPtr
+        Dim Root, Above, Children As IntPtr
+        Dim Count As Integer
+        Dim Found As IntPtr = IntPtr.Zero
+        XQueryTree(Display, Parent, Root, Above, Children, Count)
+        For i As Integer = 0 To Count - 1
+            Dim Window As IntPtr = Marshal.ReadIntPtr(Children, i * IntPtr.Size)
+            Dim Name As IntPtr
+            If XFetchName(Display, Window, Name) <> 0 AndAlso Name <> IntPtr.Zero Then
+                If Marshal.PtrToStringAnsi(Name).StartsWith(Title, StringComparison.OrdinalIgnoreCase) Then Found = Window
+                XFree(Name)
+            End If
+            If Found = IntPtr.Zero Then Found = FindWindow(Display, Window, Title)
+            If Found <> IntPtr.Zero Then Exit For
+        Next
+        If Children <> IntPtr.Zero Then XFree(Children)
+        Return Found
+    End Function
 End Module

@@ -278,6 +278,8 @@ Public Class FileMenuTests
         Finish(Step_)
         Dim Book As String = PageData()
         NewBook(1, "12", "Current")
+        ' A page stored in the album shown (Default) since it was last switched.
+        Ui(Sub() Header(26) = "Stored")
         Dim Bar As New List(Of Integer)
         Ui(Sub() AddHandler DlgWait.ProgressBar1.Invalidated, Sub() Bar.Add(DlgWait.ProgressBar1.Value))
         Step_ = UiBegin(Sub() MainForm.mnuImport.PerformClick())
@@ -293,6 +295,9 @@ Public Class FileMenuTests
                Assert.Equal("Head #", Header(24))
                Assert.Equal(0, ObjIs(0, 0))
                Assert.True(DlgAlbum.Visible)
+               ' Back to Default: the import saved it first, with the stored page.
+               DlgAlbum.FNames.SelectedIndex = DlgAlbum.FNames.Items.IndexOf("Default")
+               Assert.Equal("Stored", Header(26))
            End Sub)
         ' The bar moves while the files are unpacked, before the renaming from 54 on.
         Assert.Contains(Bar, Function(v) v > 1 And v < 54)
@@ -319,23 +324,16 @@ Public Class FileMenuTests
     Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal Name As String) As IntPtr
     Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
     Private Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal Display As IntPtr) As IntPtr
-    Private Declare Function XQueryTree Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Window As IntPtr, ByRef Root As IntPtr, ByRef Parent As IntPtr, ByRef Children As IntPtr, ByRef Count As Integer) As Integer
-    Private Declare Function XFetchName Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Window As IntPtr, ByRef Name As IntPtr) As Integer
     Private Declare Function XInternAtom Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Name As String, ByVal OnlyIfExists As Boolean) As IntPtr
     Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Keysym As IntPtr) As Byte
     Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal Propagate As Boolean, ByVal Mask As IntPtr, ByVal Ev As Long()) As Integer
     Private Declare Function XFlush Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
+    Private Declare Function XCreateSimpleWindow Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Parent As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal Width As Integer, ByVal Height As Integer, ByVal Border As Integer, ByVal BorderColor As IntPtr, ByVal Background As IntPtr) As IntPtr
+    Private Declare Function XMapWindow Lib "libX11.so.6" (ByVal Display As IntPtr, ByVal Window As IntPtr) As Integer
+    Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (ByVal Display As IntPtr, ByVal Keycode As Integer, ByVal Press As Boolean, ByVal Delay As IntPtr) As Integer
 
     Private Shared Function XWindow(ByVal Display As IntPtr, ByVal TitleStart As String) As IntPtr
-        Dim Root, Parent, Children As IntPtr
-        Dim Count As Integer
-        XQueryTree(Display, XDefaultRootWindow(Display), Root, Parent, Children, Count)
-        For i As Integer = 0 To Count - 1
-            Dim Window As IntPtr = Runtime.InteropServices.Marshal.ReadIntPtr(Children, i * IntPtr.Size)
-            Dim Name As IntPtr
-            If XFetchName(Display, Window, Name) <> 0 AndAlso Runtime.InteropServices.Marshal.PtrToStringAnsi(Name).StartsWith(TitleStart) Then Return Window
-        Next
-        Return IntPtr.Zero
+        Return HostWindows.FindWindow(Display, XDefaultRootWindow(Display), TitleStart)
     End Function
 
     ' Closes the window as its close box does, then presses a key (Return, Escape) in the message box that asks.
@@ -367,14 +365,15 @@ Public Class FileMenuTests
         Return Process.Start(Info)
     End Function
 
+    ' The book's path is passed in quotes, as the Windows shell and the README's start command do.
     Private Shared Function StartCopy(ByVal ChildHome As String, ByVal DisplayName As String, ByVal Book As String) As Process
-        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WinMB.exe") & """ """ & Book & """") With {.UseShellExecute = False}
+        Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WinMB.exe") & """ '""" & Book & """'") With {.UseShellExecute = False}
         Info.EnvironmentVariables("HOME") = ChildHome
         Info.EnvironmentVariables("DISPLAY") = DisplayName
         Return Process.Start(Info)
     End Function
 
-    ' Saves the program's book under a name with a space (Mono then quotes it on a command line)
+    ' Saves the program's book under a name without a space (Mono quotes one with a space itself)
     ' and returns the name and the page data file it packed.
     Private Shared Function SavedBook(ByVal Folder As String, ByVal Name As String) As String
         Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuSaveAs.PerformClick())
@@ -387,30 +386,46 @@ Public Class FileMenuTests
     Public Sub CommandLineOpensABookAndASecondStartHandsItsBookOver()
         Dim Folder As String = Fresh("startup")
         MakeBook("First")
-        Dim First As String = SavedBook(Folder, "First book")
+        Dim First As String = SavedBook(Folder, "FirstBook")
         NewBook(3, "16", "Second")
         Ui(Sub() Header(2) = "Second")
-        Dim Second As String = SavedBook(Folder, "Second book")
+        Dim Second As String = SavedBook(Folder, "SecondBook")
         Dim ChildHome As String = Fresh("startup-home")
         Dim ChildItems As String = ChildHome & "/MiniBook files/MBtemp/PMB0001"
         Dim X As Process = StartX()
-        Dim Running As Process = Nothing
+        Dim Running As Process = Nothing, Manager As Process = Nothing
         Try
             Dim DisplayName As String = ":" & X.StandardOutput.ReadLine().Trim()
-            Running = StartCopy(ChildHome, DisplayName, Folder & "/First book.BPC")
+            Dim Manage As New ProcessStartInfo("openbox") With {.UseShellExecute = False}
+            Manage.EnvironmentVariables("DISPLAY") = DisplayName
+            Manager = Process.Start(Manage)
+            Running = StartCopy(ChildHome, DisplayName, Folder & "/FirstBook.BPC")
             Dim Display As IntPtr = XOpenDisplay(DisplayName)
-            WaitUntil(Function() XWindow(Display, "MiniBook - First book") <> IntPtr.Zero, 60)
-            XCloseDisplay(Display)
+            WaitUntil(Function() XWindow(Display, "MiniBook - FirstBook") <> IntPtr.Zero, 60)
             Assert.Equal(First, File.ReadAllText(ChildItems))
+            ' File > Save (Ctrl+S, typed on the X server's keyboard) writes the book it opened.
+            Dim Saved As Date = File.GetLastWriteTime(Folder & "/FirstBook.BPC")
+            Threading.Thread.Sleep(1500)
+            For Each Key As Integer In {&HFFE3, &H73, -&H73, -&HFFE3}
+                XTestFakeKeyEvent(Display, XKeysymToKeycode(Display, New IntPtr(Math.Abs(Key))), Key > 0, IntPtr.Zero)
+            Next
+            XFlush(Display)
+            WaitUntil(Function() File.GetLastWriteTime(Folder & "/FirstBook.BPC") > Saved)
+            ' The user's next window (a terminal, a file manager) takes the focus.
+            XMapWindow(Display, XCreateSimpleWindow(Display, XDefaultRootWindow(Display), 0, 0, 200, 100, 0, IntPtr.Zero, IntPtr.Zero))
+            XFlush(Display)
+            Threading.Thread.Sleep(1000)
 
             ' The second copy leaves the document to the running one, which loads it when activated.
-            Dim SecondCopy As Process = StartCopy(ChildHome, DisplayName, Folder & "/Second book.BPC")
+            Dim SecondCopy As Process = StartCopy(ChildHome, DisplayName, Folder & "/SecondBook.BPC")
             Assert.True(SecondCopy.WaitForExit(60000))
             WaitUntil(Function() File.ReadAllText(ChildItems) = Second)
             Assert.False(File.Exists(ChildHome & "/MiniBook files/OpenDoc"))
             Assert.False(Running.HasExited)
+            XCloseDisplay(Display)
         Finally
             If Running IsNot Nothing AndAlso Not Running.HasExited Then Running.Kill()
+            If Manager IsNot Nothing Then Manager.Kill()
             X.Kill()
         End Try
     End Sub
@@ -420,7 +435,7 @@ Public Class FileMenuTests
         Dim Folder As String = Fresh("quit")
         NewBook(3, "16", "Quit")
         Ui(Sub() Header(2) = "Kept")
-        Dim Book As String = SavedBook(Folder, "Quit book")
+        Dim Book As String = SavedBook(Folder, "QuitBook")
         Dim ChildHome As String = Fresh("quit-home")
         Dim Docs As String = ChildHome & "/MiniBook files"
         Directory.CreateDirectory(Docs)
@@ -429,9 +444,9 @@ Public Class FileMenuTests
         Dim Running As Process = Nothing
         Try
             Dim DisplayName As String = ":" & X.StandardOutput.ReadLine().Trim()
-            Running = StartCopy(ChildHome, DisplayName, Folder & "/Quit book.BPC")
+            Running = StartCopy(ChildHome, DisplayName, Folder & "/QuitBook.BPC")
             Dim Display As IntPtr = XOpenDisplay(DisplayName)
-            WaitUntil(Function() XWindow(Display, "MiniBook - Quit book") <> IntPtr.Zero, 60)
+            WaitUntil(Function() XWindow(Display, "MiniBook - QuitBook") <> IntPtr.Zero, 60)
             XCloseDisplay(Display)
             Threading.Thread.Sleep(1000)
             ' The box is titled in English: the start read language 2 from MiniBook.frp. Escape

@@ -262,6 +262,9 @@ Public Class ImageDialogTests
         Ui(Sub() DlgBitmap.BvBUndo.PerformClick())
         Assert.True(Ui(Function() DlgBitmap.BckBit.GetPixel(20, 7).R) > 80)
         Ui(Sub() DlgBitmap.BvBRedo.PerformClick())
+        ' The pipette picks the light grey at the ramp's right end; the pencil draws it on the black half.
+        Stroke(3, 39, 2, 39, 2)
+        Stroke(2, 10, 22, 30, 22)
         Ui(Sub() DlgBitmap.PushOk.PerformClick())
         Assert.True(Ui(Function() DlgEdit.Visible))
         Dim p As Bitmap = Saved(n)
@@ -269,6 +272,7 @@ Public Class ImageDialogTests
             Assert.True(p.GetPixel(x, 7).R < 40, "stroke at " & x)
         Next
         Assert.True(p.GetPixel(20, 2).R > 80, "above the stroke")
+        Assert.InRange(CInt(p.GetPixel(20, 22).R), 140, 200)
         ShownOnPage(n, 0.5, 7 / 29)
         CloseEditor()
     End Sub
@@ -294,8 +298,9 @@ Public Class ImageDialogTests
         Stroke(6, 5, 5, 40, 30)
         Stroke(9, 4, 15, 4, 15)
         Dim p As Bitmap = Ui(Function() New Bitmap(DlgBitmap.BckBit))
-        ' The blank placeholder palettes draw the second colour of the default outline: black.
-        Assert.True(p.GetPixel(20, 5).R < 40 And p.GetPixel(5, 10).R < 40, "rectangle")
+        ' The rectangle is drawn in the outline's plain colour.
+        Dim Outline As Integer = Ui(Function() Module1.OutColor.ToArgb())
+        Assert.True(p.GetPixel(20, 5).ToArgb() = Outline And p.GetPixel(5, 10).ToArgb() = Outline, "rectangle")
         Assert.True(p.GetPixel(5, 18).R > 200, "erased")
         Assert.True(p.GetPixel(45, 35).R > 200, "outside stays white")
         Ui(Sub()

@@ -220,6 +220,9 @@ Public Class PageEditorTests
                Assert.Equal(2, ObjIs(0, Slot))
                Assert.Equal(3, TextIsEdited)
                Assert.True(DlgEdit.EdF.Visible And DlgTextPalette.Visible)
+               ' The palette follows the caret onto a second line.
+               DlgEdit.EdF.Text = "Hi" & vbLf & "there"
+               DlgEdit.EdF.Select(5, 0)
                DlgEdit.EdF.Text = "Hello"
                DlgEdit.EdF.SelectAll()
                DlgTextPalette.BvbG.PerformClick()
@@ -294,6 +297,9 @@ Public Class PageEditorTests
                Tool(DlgEdit.ToolBar1, 3) : Tool(DlgEdit.vTB, 0)
                Drag(30, 150, 180, 150)
                Assert.Equal(4, ObjIs(0, 1)) : Assert.Equal(30, ObjX0(0, 1)) : Assert.Equal(180, ObjX1(0, 1))
+               ' It shows in the outline's plain first colour, blue.
+               DlgEdit.Repaint()
+               Assert.Equal(Color.Blue.ToArgb(), DlgEdit.BackDrag.GetPixel(100, 150).ToArgb())
                ' Pen size of the selected ellipse, clamped to 127.
                Mouse("MouseDown", 80, 70) : Mouse("MouseUp", 80, 70)
                Assert.Equal("0", Selected())
@@ -340,15 +346,17 @@ Public Class PageEditorTests
                Assert.Equal("1", ObjDt(0, 3))
            End Sub)
         Pick(Sub() Tool(DlgEdit.TBImg, 0), DlgEdit.CMnuMirror, DlgEdit.mnuHorizontal)
-        ' The mirrored picture is PMB3.bmp now (libgdiplus 6.1 leaves flips undone, so only the file is checked).
+        ' The mirrored picture is PMB3.bmp now, blue on the left.
         Ui(Sub() Assert.Equal(".bmp", Suffix(0, 3)))
-        Assert.True(File.Exists(PmbFile(3, ".bmp")))
+        Using b As New Bitmap(PmbFile(3, ".bmp"))
+            Assert.True(b.GetPixel(10, 30).B > 200 And b.GetPixel(90, 30).R > 200)
+        End Using
         File.Delete(PmbFile(3, ".jpg"))
         ' Rotation by 90 turns the picture and its frame.
         Pick(Sub() Tool(DlgEdit.TBImg, 2), DlgEdit.MnuRotate, DlgEdit.MenuItem1)
         Using b As New Bitmap(PmbFile(3, ".bmp"))
             Assert.Equal(60, b.Width) : Assert.Equal(100, b.Height)
-            Assert.True(b.GetPixel(30, 10).R > 200 And b.GetPixel(30, 90).B > 200)
+            Assert.True(b.GetPixel(30, 10).B > 200 And b.GetPixel(30, 90).R > 200)
         End Using
         Ui(Sub()
                Assert.True(ObjY1(0, 3) - ObjY0(0, 3) > ObjX1(0, 3) - ObjX0(0, 3))

@@ -326,6 +326,26 @@ Public Class SoundTests
         End Try
     End Sub
 
+    ' A Teo sound given no picture is picked, and the page editor's Ok places it on the page.
+    <Fact>
+    Public Sub TeoSoundWithoutAPictureIsPickedAndPlaced()
+        OpenTeo()
+        ' Neither a picture nor a caption is left from another test's sound (a caption's measuring
+        ' trips over Mono's selection).
+        File.Delete(ItemFile(0, 0, "pict.bmp"))
+        Ui(Sub() DlgTeoSound.EdfSnd.Text = "")
+        RecordTeo()
+        Ui(Sub() DlgTeoSound.BvBNewSnd.PerformClick())
+        Drag(DlgTeoSound.CanSnd, New Point(40, 40), DlgTeoSound.CanSnd, New Point(40, 40))
+        Ui(Sub()
+               DlgTeoSound.PubCancel.PerformClick()
+               DlgEdit.Pub1.PerformClick()
+               Assert.True(MainForm.Visible)
+               Assert.False(DlgEdit.Visible)
+               Assert.Equal(14, Module1.ObjIs(0, 0))
+           End Sub)
+    End Sub
+
     ' Answers FrmInput, opened by a library button, with a name.
     Private Shared Sub LibraryButton(ByVal Button As Button, ByVal Name As String)
         Modal(DlgInput, Sub() Button.PerformClick(),

@@ -69,4 +69,20 @@ Public Class StartTests
                Assert.Equal(2, Module1.Seite)
            End Sub)
     End Sub
+
+    ' The forms keep the sizes the code gives them (MONO_MWF_SCALING=disable, as Windows scales
+    ' nothing for the forms' 5 x 13 font): the pages fit the main window and the editor's page is
+    ' the book's from its first opening.
+    <Fact>
+    Public Sub CanvasesAreAsWideAsTheirPagesFromTheFirstShowing()
+        Ui(Sub()
+               ModuleInit.InitMain()
+               Assert.Equal(Module1.MaxPrWidth + 2, MainForm.CanM1.Width)
+               Assert.True(MainForm.RectangleToScreen(MainForm.ClientRectangle).Contains(MainForm.CanM1.RectangleToScreen(MainForm.CanM1.ClientRectangle)))
+               MainForm.mnuTravail.PerformClick()
+               Assert.Equal(Module1.MaxPrWidth + 2, DlgEdit.CanE.Width)
+               DlgEdit.Hide()
+               MainForm.Show()
+           End Sub)
+    End Sub
 End Class

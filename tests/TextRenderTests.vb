@@ -114,4 +114,24 @@ Public Class TextRenderTests
         Assert.InRange(Green.Top, 4, 14)
         Assert.InRange(Green.Height, 12, 30)
     End Sub
+
+    ' For the printer, DrawText renders each character of a text at five times its size, once.
+    <Fact>
+    Public Sub PrintedTextEnlargesEveryCharacterOnce()
+        Dim Sizes As Single() = Ui(Function()
+                                       Dim Text As String = Path.Combine(Home, "print.rtf")
+                                       File.WriteAllText(Text, Rtf("DejaVu Sans", 56, Color.Black, "ONE 15"))
+                                       Print2Printer = True
+                                       Try
+                                           DrawText(Graphics.FromImage(New Bitmap(200, 100)), Text, 0, 0, 200, 100)
+                                       Finally
+                                           Print2Printer = False
+                                       End Try
+                                       Return Enumerable.Range(0, 6).Select(Function(i)
+                                                                                MainForm.EdFM.Select(i, 1)
+                                                                                Return MainForm.EdFM.SelectionFont.Size
+                                                                            End Function).ToArray()
+                                   End Function)
+        Assert.Equal({140.0F, 140.0F, 140.0F, 140.0F, 140.0F, 140.0F}, Sizes)
+    End Sub
 End Class

@@ -81,6 +81,9 @@ Public Class ViewsAndPrintTests
                AssertColor(Color.Lime, CellColor(V, 2), "page 3")
                AssertColor(Color.Blue, CellColor(V, 6), "page 7")
                AssertColor(Color.Yellow, CellColor(V, 11), "page 12")
+               ' View > print again keeps the view.
+               MainForm.mnuPrintVue.PerformClick()
+               Assert.True(V.Visible)
                ' The view's menu is the main window's: View > normal goes back.
                Assert.NotNull(V.Menu)
                V.Menu.MenuItems(2).MenuItems(0).PerformClick()
@@ -96,6 +99,7 @@ Public Class ViewsAndPrintTests
         Ui(Sub()
                MainForm.mnuGlobalVue.PerformClick()
                Dim V As FrmPageVue = F1GlobalVue
+               MainForm.mnuGlobalVue.PerformClick()
                Assert.True(V.Visible)
                Assert.Equal(1, V.ScB.Maximum)
                Assert.Equal(8, V.CellPage(7))
@@ -138,6 +142,7 @@ Public Class ViewsAndPrintTests
     Public Sub A4ViewOfBookOneOpensTheF2Form()
         MakeBook(1, 12, 5)
         Ui(Sub()
+               MainForm.mnuA4Vue.PerformClick()
                MainForm.mnuA4Vue.PerformClick()
                Assert.True(F2A4Vue.Visible)
                Assert.False(F1A4Vue.Visible)
@@ -198,7 +203,10 @@ Public Class ViewsAndPrintTests
                Footer(1) = "MiniBook #"
                FooterF(1) = 1
            End Sub)
+        ' Neither side chosen: both print.
         Dim Pages As List(Of Bitmap) = PrintPages(Sub()
+                                                      DlgDruckenF0.RobRV0.Checked = False
+                                                      DlgDruckenF0.RobRV1.Checked = False
                                                       DlgDruckenF0.EdfCopies.Text = "1"
                                                       Assert.Equal(3, DlgDruckenF0.BvBFeuille.Items.Count)
                                                       DlgDruckenF0.BvBFeuille.SelectedIndex = 2
@@ -227,23 +235,27 @@ Public Class ViewsAndPrintTests
     End Sub
 
     <Fact>
-    Public Sub SheetChoiceCopiesAndCancel()
-        MakeBook(0, 20, 1, 13)
+    Public Sub SheetChoiceSideCopiesAndCancel()
+        MakeBook(0, 20, 1, 13, 7)
+        ' The dialog starts at the front page: two copies of sheet 2's front.
         Dim Pages As List(Of Bitmap) = PrintPages(Sub()
+                                                      DlgDruckenF0.RobRV0.Checked = True
                                                       DlgDruckenF0.BvBFeuille.SelectedIndex = 1
                                                       DlgDruckenF0.EdfCopies.Text = "2"
                                                       DlgDruckenF0.CmdOk.PerformClick()
                                                   End Sub)
-        Assert.Equal(4, Pages.Count)
+        Assert.Equal(2, Pages.Count)
         AssertColor(Color.Lime, SideColor(Pages(0), 0, 0), "copy 1, page 13")
-        AssertColor(Color.Lime, SideColor(Pages(2), 0, 0), "copy 2, page 13")
+        AssertColor(Color.Lime, SideColor(Pages(1), 0, 0), "copy 2, page 13")
+        ' The back page of sheet 1 alone.
         Pages = PrintPages(Sub()
+                               DlgDruckenF0.RobRV1.Checked = True
                                DlgDruckenF0.EdfCopies.Text = "1"
                                DlgDruckenF0.BvBFeuille.SelectedIndex = 0
                                DlgDruckenF0.CmdOk.PerformClick()
                            End Sub)
-        Assert.Equal(2, Pages.Count)
-        AssertColor(Color.Red, SideColor(Pages(0), 0, 0), "page 1")
+        Assert.Equal(1, Pages.Count)
+        AssertColor(Color.Blue, SideColor(Pages(0), 0, 0), "page 7")
         Pages = PrintPages(Sub() DlgDruckenF0.PuB1.PerformClick())
         Assert.Empty(Pages)
     End Sub
