@@ -220,9 +220,9 @@ Public Class PageEditorTests
                Assert.Equal(2, ObjIs(0, Slot))
                Assert.Equal(3, TextIsEdited)
                Assert.True(DlgEdit.EdF.Visible And DlgTextPalette.Visible)
-               ' The palette follows the caret onto a second line.
-               DlgEdit.EdF.Text = "Hi" & vbLf & "there"
-               DlgEdit.EdF.Select(5, 0)
+               ' The palette follows the caret onto a wrapped line.
+               DlgEdit.EdF.Text = "Hello world, a text long enough to wrap in its box"
+               DlgEdit.EdF.Select(45, 0)
                DlgEdit.EdF.Text = "Hello"
                DlgEdit.EdF.SelectAll()
                DlgTextPalette.BvbG.PerformClick()
