@@ -618,7 +618,11 @@ Partial Public Class FrmEdit
                                     ' before positive numbers. The bitmap is disposed right after
                                     ' drawing, which releases the file lock a file-loaded Bitmap
                                     ' holds.
-                                    CanP = New Bitmap(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + i)) & "pict.bmp")
+                                    ' As the Teo window's tiles: without a picture, ImgTeo's image 2.
+                                    If FileDoesExist(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + i)) & "pict.bmp") Then
+                                        CanP = New Bitmap(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + i)) & "pict.bmp")
+                                    Else : CanP = DataForm.ImgTeo.Images(2)
+                                    End If
                                     ' White pixels become transparent so the page background shows
                                     ' through.
                                     CanP.MakeTransparent(Color.White)

@@ -64,7 +64,11 @@ Partial Public Class FrmEdit
                     End If
 
                     If ObjIs(SelPage - 1, i) = 14 Then '----- Design
-                        ObjIGr = New Bitmap(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + i)) & "pict.bmp")
+                        ' As the Teo window's tiles: without a picture, ImgTeo's image 2.
+                        If FileDoesExist(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + i)) & "pict.bmp") Then
+                            ObjIGr = New Bitmap(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + i)) & "pict.bmp")
+                        Else : ObjIGr = DataForm.ImgTeo.Images(2)
+                        End If
                         ' White becomes transparent so white areas of the design don't cover items
                         ' beneath it in the composite.
                         ObjIGr.MakeTransparent(Color.White)
