@@ -13,6 +13,13 @@ Public Class FrmF0Drucken
     ''' </summary>
     Public MyFeuilles As Integer
 
+    Public Sub New()
+        InitializeComponent()
+        ' Mono sizes a form whose ControlBox is turned off before its title is set as if it had no
+        ' title bar, which then takes the buttons' place; the designer's client area is set again.
+        ClientSize = ClientSize
+    End Sub
+
     Private Sub FrmF0Drucken_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Left = (Screen.PrimaryScreen.Bounds.Width - Me.Width) \ 2
         Me.Top = (Screen.PrimaryScreen.Bounds.Height - Me.Height) \ 2

@@ -8,6 +8,8 @@
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ' As FrmF0Drucken's: the designer's client area again, with the title bar Mono left out.
+        ClientSize = ClientSize
 
     End Sub
 

@@ -71,10 +71,10 @@ Public Class StartTests
     End Sub
 
     ' The forms keep the sizes the code gives them (MONO_MWF_SCALING=disable, as Windows scales
-    ' nothing for the forms' 5 x 13 font): the pages fit the main window and the editor's page is
-    ' the book's from its first opening.
+    ' nothing for the forms' 5 x 13 font): the pages fit the main window, the editor's page is
+    ' the book's from its first opening, the print and recording dialogs show their buttons whole.
     <Fact>
-    Public Sub CanvasesAreAsWideAsTheirPagesFromTheFirstShowing()
+    Public Sub FormsKeepTheSizesTheCodeGivesThem()
         Ui(Sub()
                ModuleInit.InitMain()
                Assert.Equal(Module1.MaxPrWidth + 2, MainForm.CanM1.Width)
@@ -83,6 +83,12 @@ Public Class StartTests
                Assert.Equal(Module1.MaxPrWidth + 2, DlgEdit.CanE.Width)
                DlgEdit.Hide()
                MainForm.Show()
+               For Each Dialog As Form In {DlgDruckenF0, DlgRecordSnd}
+                   Dialog.Show()
+                   Application.DoEvents()
+                   Assert.True(Dialog.Controls.OfType(Of Button)().All(Function(b) b.Bottom <= Dialog.ClientSize.Height), Dialog.Name)
+                   Dialog.Hide()
+               Next
            End Sub)
     End Sub
 End Class
