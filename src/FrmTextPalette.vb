@@ -52,8 +52,8 @@ Public Class FrmTextPalette
 
 
             'Absätze
-            ' Mono's RichTextBox throws here when the caret is on a wrapped or second line; the
-            ' alignment buttons then keep their state.
+            ' Mono's RichTextBox throws here when the caret is on a wrapped line; the alignment
+            ' buttons then keep their state.
             Try
             If ActiveWastefield.SelectionAlignment = HorizontalAlignment.Left Then
                 BvbJustL.BackColor = SystemColors.ControlDark
