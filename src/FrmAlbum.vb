@@ -164,7 +164,8 @@ Partial Public Class FrmAlbum
         AffichePages()
     End Sub
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        WhichCan(TimerIndex).DoDragDrop(WhichCan(TimerIndex).Image, DragDropEffects.Copy)
+        ' Offered as a Bitmap: Mono registers a bare image under its type name only.
+        WhichCan(TimerIndex).DoDragDrop(New DataObject(DataFormats.Bitmap, WhichCan(TimerIndex).Image), DragDropEffects.Copy)
         UndoFlag = False
         Timer1.Enabled = False
     End Sub

@@ -420,7 +420,8 @@ Public Class AnimationAlbumTests
                ' Main page 1 emptied, then the album page dragged back onto it.
                ObjIs(0, 3) = 0 : Header(0) = "" : Draw2Pict(0) : MainForm.MainAffichePages()
            End Sub)
-        Drag(DlgAlbum.CanA2, DlgAlbum.Timer1, MainForm.CanM1)
+        MouseDrag(Ui(Function() DlgAlbum.CanA2.PointToScreen(New Point(20, 20))), Ui(Function() MainForm.CanM1.PointToScreen(New Point(40, 40))))
+        WaitUntil(Function() Ui(Function() ObjIs(0, 0) = 1), 10)
         Ui(Sub()
                Assert.Equal(1, ObjIs(0, 0))
                Assert.Equal("Head", Header(0))

@@ -230,12 +230,6 @@ Public Class MainWindowTests
 
     ' Holding the button on a page starts the drag (Timer1 then calls DoDragDrop); dropping on the
     ' other page copies the objects there. The mouse is the X server's (XTest), as a user's.
-    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal Name As String) As IntPtr
-    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
-    Private Declare Function XFlush Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
-    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal Display As IntPtr, ByVal Screen As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal Delay As IntPtr) As Integer
-    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal Display As IntPtr, ByVal Button As Integer, ByVal Press As Boolean, ByVal Delay As IntPtr) As Integer
-
     <Fact>
     Public Sub DraggingAPageOntoAnotherCopiesItsObjects()
         Dim From, Dest As Point
@@ -244,19 +238,7 @@ Public Class MainWindowTests
                From = MainForm.CanM0.PointToScreen(New Point(3, 3))
                Dest = MainForm.CanM1.PointToScreen(New Point(40, 40))
            End Sub)
-        Dim Display As IntPtr = XOpenDisplay(Environment.GetEnvironmentVariable("DISPLAY"))
-        XTestFakeMotionEvent(Display, -1, From.X, From.Y, IntPtr.Zero)
-        XTestFakeButtonEvent(Display, 1, True, IntPtr.Zero)
-        XFlush(Display)
-        Threading.Thread.Sleep(1000)
-        For i As Integer = 1 To 10
-            XTestFakeMotionEvent(Display, -1, From.X + (Dest.X - From.X) * i \ 10, From.Y + (Dest.Y - From.Y) * i \ 10, IntPtr.Zero)
-            XFlush(Display)
-            Threading.Thread.Sleep(100)
-        Next
-        XTestFakeButtonEvent(Display, 1, False, IntPtr.Zero)
-        XFlush(Display)
-        XCloseDisplay(Display)
+        MouseDrag(From, Dest)
         WaitUntil(Function() Ui(Function() Module1.ObjIs(2, 0) = 1), 10)
         Ui(Sub()
                Assert.Equal(Module1.ObjX1(1, 0), Module1.ObjX1(2, 0))

@@ -88,4 +88,27 @@ Public Module ProgramHost
         WaitUntil(Function() Ui(Function() Application.OpenForms.Cast(Of Form)().All(Function(Window) Window.Enabled) OrElse
                                            Application.OpenForms.Cast(Of Form)().Any(Function(Window) Window.Modal AndAlso Window.Visible)))
     End Sub
+
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal Name As String) As IntPtr
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
+    Private Declare Function XFlush Lib "libX11.so.6" (ByVal Display As IntPtr) As Integer
+    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal Display As IntPtr, ByVal Screen As Integer, ByVal X As Integer, ByVal Y As Integer, ByVal Delay As IntPtr) As Integer
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal Display As IntPtr, ByVal Button As Integer, ByVal Press As Boolean, ByVal Delay As IntPtr) As Integer
+
+    ' A drag with the X server's mouse (XTest), as a user's: press, hold past the drag timer, move, release.
+    Public Sub MouseDrag(ByVal From As Point, ByVal Dest As Point)
+        Dim Display As IntPtr = XOpenDisplay(Environment.GetEnvironmentVariable("DISPLAY"))
+        XTestFakeMotionEvent(Display, -1, From.X, From.Y, IntPtr.Zero)
+        XTestFakeButtonEvent(Display, 1, True, IntPtr.Zero)
+        XFlush(Display)
+        Threading.Thread.Sleep(1000)
+        For i As Integer = 1 To 10
+            XTestFakeMotionEvent(Display, -1, From.X + (Dest.X - From.X) * i \ 10, From.Y + (Dest.Y - From.Y) * i \ 10, IntPtr.Zero)
+            XFlush(Display)
+            Threading.Thread.Sleep(100)
+        Next
+        XTestFakeButtonEvent(Display, 1, False, IntPtr.Zero)
+        XFlush(Display)
+        XCloseDisplay(Display)
+    End Sub
 End Module
