@@ -357,28 +357,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub mnuNormal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuNormal.Click
-        ' Back to the two-page view from the view WhichWindow names.
-        If WhichWindow = 1 Then
-            F0GlobalVue.Hide()
-            F1GlobalVue.Hide()
-            F2GlobalVue.Hide()
-            F3GlobalVue.Hide()
-            F4GlobalVue.Hide()
-        End If
-        If WhichWindow = 2 Then
-            F0PrintVue.Hide()
-            F1PrintVue.Hide()
-            F2PrintVue.Hide()
-            F3PrintVue.Hide()
-            F4PrintVue.Hide()
-        End If
-        If WhichWindow = 3 Then
-            F0A4Vue.Hide()
-            F1A4Vue.Hide()
-            F2A4Vue.Hide()
-            F3A4Vue.Hide()
-            F4A4Vue.Hide()
-        End If
+        ' Back to the two-page view from whichever page view is shown.
+        For Each View As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If TypeOf View Is FrmPageVue Then View.Hide()
+        Next
         MainAffichePages()
         Show()
         WhichWindow = 0

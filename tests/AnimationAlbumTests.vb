@@ -75,16 +75,6 @@ Public Class AnimationAlbumTests
                    Draw2Pict(P)
                Next
                DeletePath(ItemsPath & "Animtext")
-               ' Mono scales a form to its font when it is first shown (AutoScaleBaseSize), the
-               ' host's doing: the view and the player have been shown once before they are used.
-               ' That first opening leaves the main window up (WhichWindow 1): without a window
-               ' manager, Mono's Hide of it right after a first Show can wait for ever.
-               If Not DlgAnimation.IsHandleCreated Then
-                   WhichWindow = 1
-                   MainForm.MenuItem3.PerformClick()
-                   DlgAnimation.ButtonOk.PerformClick()
-                   DlgMovie.Show() : DlgMovie.Hide()
-               End If
                MainForm.MenuItem3.PerformClick()
            End Sub)
     End Sub

@@ -209,10 +209,6 @@ Public Class SoundTests
         BitConverter.GetBytes(50000).CopyTo(Avi, 32)
         BitConverter.GetBytes(6).CopyTo(Avi, 48)
         File.WriteAllBytes(ItemFile(0, 2, ".avi"), Avi)
-        ' Mono scales a form to its font when it is first shown (AutoScaleBaseSize); that is the
-        ' host's doing, so the player window has been shown once before its size is checked.
-        Ui(Sub() DlgMovie.Show())
-        Ui(Sub() DlgMovie.Hide())
         For Each NativeSize As Boolean In {True, False}
             Dim Shown As Size
             Dim Started As Date = Date.Now
