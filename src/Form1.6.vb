@@ -237,7 +237,7 @@ Partial Public Class Form1
 				OFiles.DeleteFolder(DocPath & "\MiniUndo")
 			End If
 			If OFiles.FolderExists(DocPath & "\Export data") Then
-				OFiles.DeleteFolder(DocPath & "\MBtemp")
+				OFiles.DeleteFolder(DocPath & "\Export data")
 			End If
 			If OFiles.FolderExists(DocPath & "\MBtemp") Then
 				' Kill raises an error when no file matches, so it runs only if the folder has at

@@ -440,6 +440,7 @@ Public Class FileMenuTests
         Dim Docs As String = ChildHome & "/MiniBook files"
         Directory.CreateDirectory(Docs)
         File.WriteAllLines(Docs & "/MiniBook.frp", {"2", "2", "0"})
+        Directory.CreateDirectory(Docs & "/Export data")
         Dim X As Process = StartX()
         Dim Running As Process = Nothing
         Try
@@ -464,7 +465,7 @@ Public Class FileMenuTests
         Dim Saved As List(Of String) = BpcContents(Docs & "/MB Default.BPC")
         Assert.Equal("MB4Win V03F3", Saved(0))
         Assert.Contains("PMB0001", Saved)
-        For Each Gone As String In {"MBAlbum", "MiniClip", "MiniUndo"}
+        For Each Gone As String In {"MBAlbum", "MiniClip", "MiniUndo", "Export data"}
             Assert.False(Directory.Exists(Docs & "/" & Gone), Gone)
         Next
         Assert.Empty(Directory.GetFiles(Docs & "/MBtemp"))
