@@ -49,12 +49,14 @@ Partial Public Class Form1
             grHTML.Clear(Color.FromArgb(224, 224, 224))
             grHTML.DrawImage(DataForm.RechtsU.Image, 0, 0)
             BMP.Save(folder & "\Right.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            grHTML.Dispose()
             BMP.Dispose()
             BMP = New Bitmap(DataForm.LinksU.Width, DataForm.LinksU.Height)
             grHTML = Drawing.Graphics.FromImage(BMP)
             grHTML.Clear(Color.FromArgb(224, 224, 224))
             grHTML.DrawImage(DataForm.LinksU.Image, 0, 0)
             BMP.Save(folder & "\Left.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            grHTML.Dispose()
             BMP.Dispose()
 
 
@@ -219,11 +221,11 @@ Partial Public Class Form1
                  "<td width=" & Str(MaxPrWidth) & ">&nbsp;</td>" & vbCr & _
                  "</tr>" & vbCr
 
-            ' The back arrow on the last page goes to DP(k\2). For example, k = 5 goes to DP2, the
-            ' spread holding pages 3 and 4.
+            ' The back arrow on the last page goes to DP(k\2), or to the start page when k = 1.
+            ' For example, k = 5 goes to DP2, the spread holding pages 3 and 4.
             cta = cta & _
                   "<tr>" & vbCr & _
-                  "<td width=" & Str(MaxPrWidth) & "><center><a href=" & """" & "DP" & LTrim(Str(k \ 2)) & ".htm" & """" & "><img SRC=" & """" & "Left.jpg" & """" & "border=0" & "></a></center></td>" & vbCr & _
+                  "<td width=" & Str(MaxPrWidth) & "><center><a href=" & """" & IIf(k = 1, "!Start!", "DP" & LTrim(Str(k \ 2))) & ".htm" & """" & "><img SRC=" & """" & "Left.jpg" & """" & "border=0" & "></a></center></td>" & vbCr & _
                   "<td width=" & Str(MaxPrWidth) & ">&nbsp;</td>" & vbCr & _
                   "</tr>" & vbCr
 
