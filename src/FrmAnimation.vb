@@ -546,6 +546,7 @@ Public Class FrmAnimation
                     g = Graphics.FromImage(Motiv)
                     g.Clear(Color.FromArgb(250, 250, 250))
                     g.DrawImage(xTemp, New Rectangle((64 - x) \ 2, (64 - y) \ 2, x, y), New Rectangle(0, 0, xTemp.Width, xTemp.Height), GraphicsUnit.Pixel)
+                    xTemp.Dispose()
                 End If
             End If
         Else
@@ -610,6 +611,7 @@ Public Class FrmAnimation
                     g = Graphics.FromImage(xTemp2)
                     g.Clear(Color.FromArgb(250, 250, 250))
                     g.DrawImage(xTemp, New Rectangle((64 - x) \ 2, (64 - y) \ 2, x, y), New Rectangle(0, 0, xTemp.Width, xTemp.Height), GraphicsUnit.Pixel)
+                    xTemp.Dispose()
                     CanPap.BackgroundImage = xTemp2
 
                     xTemp = New Bitmap(PabeierWidth, PabeierHeight)
@@ -695,7 +697,7 @@ Public Class FrmAnimation
                 End If
                 If Len(p) < 4 Then
                     p = p & ".MBA"
-                ElseIf Strings.Right(p, 4) <> ".MBA" Then
+                ElseIf UCase(Strings.Right(p, 4)) <> ".MBA" Then
                     p = p & ".MBA"
                 End If
                 DlgAnimation.Refresh()
@@ -738,10 +740,10 @@ Public Class FrmAnimation
                         If ObjDt(TopPage, xr) = "1" Then
                             drawbulle = 100 * cnt + 100
                             AfficheBulles(e.X)
+                            cnt = 99
                         Else
                             gotThem = False
                         End If
-                        cnt = 99
                     End If
                 End If
                 If Not gotThem Then
@@ -935,7 +937,7 @@ Public Class FrmAnimation
             For cnt = 0 To 99
                 If ObjIs(TopPage, cnt) = 14 Then
                     xr = Val(nthfield(ObjDt(TopPage, cnt), 2))
-                    If ObjDt(SelPage, xr) = "1" Then
+                    If ObjDt(TopPage, xr) = "1" Then
                         DrawTeoBox(g, ObjX0(TopPage, xr) + lrActif, ObjY0(TopPage, xr), ObjX1(TopPage, xr) - ObjX0(TopPage, xr), ObjY1(TopPage, xr) - ObjY0(TopPage, xr))
                         DrawText(g, ItemsPath & "PMB" & LTrim(Str(100 * TopPage + xr)), ObjX0(TopPage, xr) + 2 + lrActif, ObjY0(TopPage, xr) + 2, ObjX1(TopPage, xr) - ObjX0(TopPage, xr), ObjY1(TopPage, xr) - ObjY0(TopPage, xr))
                     End If
@@ -943,7 +945,7 @@ Public Class FrmAnimation
             Next cnt
         End If
         If drawbulle > 2 Then
-            xr = Val(nthfield(ObjDt(SelPage, (drawbulle - 100) \ 100), 2))
+            xr = Val(nthfield(ObjDt(TopPage, (drawbulle - 100) \ 100), 2))
             If ObjDt(TopPage, xr) = "1" Then
                 DrawTeoBox(g, ObjX0(TopPage, xr) + lrActif, ObjY0(TopPage, xr), ObjX1(TopPage, xr) - ObjX0(TopPage, xr), ObjY1(TopPage, xr) - ObjY0(TopPage, xr))
                 DrawText(g, ItemsPath & "PMB" & LTrim(Str(100 * TopPage + xr)), ObjX0(TopPage, xr) + 2 + lrActif, ObjY0(TopPage, xr) + 2, ObjX1(TopPage, xr) - ObjX0(TopPage, xr), ObjY1(TopPage, xr) - ObjY0(TopPage, xr))
