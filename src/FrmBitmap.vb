@@ -247,9 +247,9 @@ Public Class FrmBitmap
 
     Private Sub FixGetPict()
         Dim Graph As Graphics
-        ' Only a positive x0S counts as a floating selection. Subtracting BitLeft and BitTop turns
-        ' canvas coordinates into bitmap coordinates.
-        If x0S > 0 Then
+        ' Only an x0S of 0 or more, with GetPict set, counts as a floating selection. Subtracting
+        ' BitLeft and BitTop turns canvas coordinates into bitmap coordinates.
+        If x0S >= 0 AndAlso GetPict IsNot Nothing Then
             Graph = Graphics.FromImage(BckBit)
             Graph.DrawImage(GetPict, xd - BitLeft, yd - BitTop)
             ' Clearing the rectangle ends the selection, so the timer, the hit test and a second
@@ -550,15 +550,12 @@ Public Class FrmBitmap
                             If TBbitmap.Buttons(9).Pushed Then
                                 DoIt = 5
                                 Dim Graph As Graphics = Graphics.FromImage(BckDrag)
-                                Graph.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.White), New Rectangle((x1 + 1) \ Fact, y1 \ Fact, 8 \ Fact, 8 \ Fact))
+                                Graph.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.White), New Rectangle(x1 + 1, y1, 8 \ Fact, 8 \ Fact))
                                 CanBit.Refresh()
                             Else
                                 If TBbitmap.Buttons(4).Pushed Then
 
                                     Cursor.Current = Cursors.WaitCursor
-                                    ' The undo step is saved before filling, so it holds the
-                                    ' picture as it was before this fill.
-                                    SetUndo()
                                     Dim Graph As Graphics
                                     ' The fill source is a 128 by 128 tile built from the same
                                     ' settings shown in CanFillFill.
@@ -594,6 +591,9 @@ Public Class FrmBitmap
                                         Next
                                     Next
                                     FloodFill(0 - BitLeft + e.X / Fact + ZoffX, 0 - BitTop + e.Y / Fact + ZoffY)
+                                    ' The undo step is saved after filling, so it holds the
+                                    ' picture with this fill.
+                                    SetUndo()
                                     Graph = Graphics.FromImage(BckDrag)
                                     Graph.DrawImage(BckBit, New Rectangle(0, 0, BckDrag.Width, BckDrag.Height), _
                                         New Rectangle(0 - BitLeft, 0 - BitTop, BckDrag.Width, BckDrag.Height), _
@@ -647,6 +647,7 @@ Public Class FrmBitmap
                     End If
                     CanBit.Refresh()
                 End If
+                Graph.Dispose()
             End If
             xs = x1 : ys = y1
         End If
@@ -659,8 +660,9 @@ Public Class FrmBitmap
                     Graph.DrawImage(BckBit, New Rectangle(0, 0, BckDrag.Width, BckDrag.Height), _
                         New Rectangle(0 - BitLeft, 0 - BitTop, BckDrag.Width, BckDrag.Height), _
                         GraphicsUnit.Pixel)
-                    Graph.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), x0, y0, x1 - x0, y1 - y0)
+                    Graph.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), Math.Min(x0, x1), Math.Min(y0, y1), Math.Abs(x1 - x0), Math.Abs(y1 - y0))
                     CanBit.Refresh()
+                    Graph.Dispose()
                 End If
                 xs = x1 : ys = y1
                 ' Leaves before the cursor update at the end, so the cursor keeps its shape while
@@ -689,6 +691,7 @@ Public Class FrmBitmap
                         GraphicsUnit.Pixel)
                 Graph.DrawImage(GetPict, x1, y1)
                 CanBit.Refresh()
+                Graph.Dispose()
             End If
             xs = x1 : ys = y1
         End If
@@ -697,16 +700,17 @@ Public Class FrmBitmap
             x1 = XYCalc(e.X / Fact + ZoffX, 0, Me.Width) : y1 = XYCalc(e.Y / Fact + ZoffY, 0, Me.Height)
             If x1 <> xs Or y1 <> ys Then
                 ' The eraser square is 8 \ Fact pixels on a side: 8 at zoom 1 and 1 at zoom 8.
-                Graph.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.White), New Rectangle((x1 + 1) \ Fact, y1 \ Fact, 8 \ Fact, 8 \ Fact))
+                Graph.FillRectangle(New System.Drawing.SolidBrush(System.Drawing.Color.White), New Rectangle(x1 + 1, y1, 8 \ Fact, 8 \ Fact))
                 CanBit.Refresh()
             End If
+            Graph.Dispose()
             xs = x1 : ys = y1
         Else
             If DoIt = 4 Then
                 x1 = XYCalc(e.X / Fact + ZoffX, 0, Me.Width) : y1 = XYCalc(e.Y / Fact + ZoffY, 0, Me.Height)
                 If x1 <> xs Or y1 <> ys Then
-                    ' Each stamp moves the pen origin to the new point.
-                    DrawPen() : x0 = x1 : y0 = y1
+                    ' The pen origin moves to the new point before each stamp.
+                    x0 = x1 : y0 = y1 : DrawPen()
                 End If
                 xs = x1 : ys = y1
             Else
@@ -721,7 +725,6 @@ Public Class FrmBitmap
                 If TBbitmap.Buttons(2).Pushed Then
                     CanBit.Cursor = curSteft : CursorTransparent = 1
                 End If
-                CursorTransparent = 1
                 If TBbitmap.Buttons(4).Pushed Then
                     CanBit.Cursor = curDeppen : CursorTransparent = 1
                 End If
@@ -781,6 +784,7 @@ Public Class FrmBitmap
             ' The dab is centred on x0, y0 and goes into BckDrag only; MouseUp copies it into
             ' BckBit.
             Graph.DrawImage(BitmapP, x0 - PenSize \ 2, y0 - PenSize \ 2)
+            Graph.Dispose()
         End If
         CanBit.Refresh()
     End Sub
@@ -834,10 +838,12 @@ Public Class FrmBitmap
                 TBbitmap.Buttons(3).Pushed = False : TBbitmap.Buttons(2).Pushed = True
             Else
                 If TBbitmap.Buttons(1).Pushed Then
-                    WasDragged = 0
-                    xd = x1 : yd = y1
-                    x0S = xd : y0S = yd : x1S = xd + GetPict.Width : y1S = yd + GetPict.Height
-                    BitmapIsEmpty = False
+                    If x0S >= 0 AndAlso GetPict IsNot Nothing Then
+                        WasDragged = 0
+                        xd = x1 : yd = y1
+                        x0S = xd : y0S = yd : x1S = xd + GetPict.Width : y1S = yd + GetPict.Height
+                        BitmapIsEmpty = False
+                    End If
                 Else
                     Graph = Graphics.FromImage(BckBit)
                     ' Commit step for shapes, pen and eraser. BckDrag, which holds the preview, is
@@ -848,7 +854,7 @@ Public Class FrmBitmap
                          New Rectangle(0, 0, BckDrag.Width, BckDrag.Height), _
                          GraphicsUnit.Pixel)
                     BitmapIsEmpty = False
-                    ' The fill tool takes its snapshot in MouseDown before filling, so no step is
+                    ' The fill tool takes its snapshot in MouseDown after filling, so no step is
                     ' added here for it.
                     If Not TBbitmap.Buttons(4).Pushed And Not TBbitmap.Buttons(0).Pushed Then SetUndo()
                 End If
@@ -954,10 +960,17 @@ Public Class FrmBitmap
             ' draws straight onto the control, so the next CanBit.Refresh wipes it.
             OldTimerMode = Not OldTimerMode
             If OldTimerMode Then
-                Graph.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle((x0S - ZoffX) * Fact, (y0S - ZoffY) * Fact, (x1S - x0S) * Fact, (y1S - y0S) * Fact))
+                Dim TickBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)
+                Dim TickPen As New Pen(TickBrush)
+                Graph.DrawRectangle(TickPen, New Rectangle((x0S - ZoffX) * Fact, (y0S - ZoffY) * Fact, (x1S - x0S) * Fact, (y1S - y0S) * Fact))
+                TickPen.Dispose() : TickBrush.Dispose()
             Else
-                Graph.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.Black, Color.White)), New Rectangle((x0S - ZoffX) * Fact, (y0S - ZoffY) * Fact, (x1S - x0S) * Fact, (y1S - y0S) * Fact))
+                Dim TickBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.Black, Color.White)
+                Dim TickPen As New Pen(TickBrush)
+                Graph.DrawRectangle(TickPen, New Rectangle((x0S - ZoffX) * Fact, (y0S - ZoffY) * Fact, (x1S - x0S) * Fact, (y1S - y0S) * Fact))
+                TickPen.Dispose() : TickBrush.Dispose()
             End If
+            Graph.Dispose()
         End If
     End Sub
 

@@ -308,8 +308,11 @@ Public Class ImageDialogTests
                Mouse(DlgBitmap.CanBit, "Down", 2, 2)
                Mouse(DlgBitmap.CanBit, "Up", 2, 2)
            End Sub)
+        ' A selection at the left edge is put back into the picture by Ok.
+        Stroke(0, 0, 0, 12, 12)
         Ui(Sub() DlgBitmap.PushOk.PerformClick())
         Assert.Equal(p.Size, Saved(m).Size)
+        Assert.Equal(Outline, Saved(m).GetPixel(5, 10).ToArgb())
         CloseEditor()
     End Sub
 End Class
