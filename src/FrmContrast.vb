@@ -112,9 +112,11 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
         pp = Graphics.FromImage(pTomp)
         pp.DrawImage(pBitmap, New PointF(0, 0))
         pBitmap.Dispose()
+        pp.Dispose()
 
         ' A blank destination. Pixels that a stage never writes keep the values this new bitmap
         ' starts with.
+        pOrigin.Dispose()
         pOrigin = New Bitmap(pTomp.Width, pTomp.Height)
         pBar.Visible = True
         Inc = 0
@@ -215,10 +217,13 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
             ' When a later stage follows, the result is copied into a fresh pTomp to be its
             ' source, and pOrigin becomes a fresh blank destination.
             If Val(TxtBright.Text) <> 0 Or SelFilter <> 0 Then
+                pTomp.Dispose()
                 pTomp = New Bitmap(pOrigin.Width, pOrigin.Height)
                 pp = Graphics.FromImage(pTomp)
                 pp.DrawImage(pOrigin, New PointF(0, 0))
+                pp.Dispose()
 
+                pOrigin.Dispose()
                 pOrigin = New Bitmap(pTomp.Width, pTomp.Height)
             End If
         End If
@@ -247,10 +252,13 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
             ' Advances the progress offset past the rows of this stage.
             Inc = Inc + pOrigin.Height
             If SelFilter <> 0 Then
+                pTomp.Dispose()
                 pTomp = New Bitmap(pOrigin.Width, pOrigin.Height)
                 pp = Graphics.FromImage(pTomp)
                 pp.DrawImage(pOrigin, New PointF(0, 0))
+                pp.Dispose()
 
+                pOrigin.Dispose()
                 pOrigin = New Bitmap(pTomp.Width, pTomp.Height)
             End If
         End If
@@ -258,12 +266,13 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
 
         'Smoth
         If SelFilter = 1 Then
-            pp = Graphics.FromImage(pTomp)
-            pp.DrawImage(pOrigin, 0, 0)
+            pp = Graphics.FromImage(pOrigin)
+            pp.DrawImage(pTomp, 0, 0)
+            pp.Dispose()
 
             B1 = 255 : R1 = 255 : G1 = 255
             ' The smooth, sharpen, emboss and spray loops write only interior pixels. The outer
-            ' 1-pixel frame of pOrigin stays as the blank bitmap was created.
+            ' 1-pixel frame of pOrigin keeps the copy of pTomp drawn before the loop.
             For Graph_y = 1 To pOrigin.Height - 2
                 pBar.Value = Inc + Graph_y
                 pBar.Refresh()
@@ -293,8 +302,9 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
         'Sharp
         If SelFilter = 2 Then
 
-            pp = Graphics.FromImage(pTomp)
-            pp.DrawImage(pOrigin, 0, 0)
+            pp = Graphics.FromImage(pOrigin)
+            pp.DrawImage(pTomp, 0, 0)
+            pp.Dispose()
             Gr = 24 ' Center weight
             BSize1 = 8
             For Graph_y = 1 To pOrigin.Height - 2
@@ -345,8 +355,9 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
         End If
         'Emboss
         If SelFilter = 4 Then
-            pp = Graphics.FromImage(pTomp)
-            pp.DrawImage(pOrigin, 0, 0)
+            pp = Graphics.FromImage(pOrigin)
+            pp.DrawImage(pTomp, 0, 0)
+            pp.Dispose()
 
             For Graph_y = 1 To pOrigin.Height - 2
                 pBar.Value = Inc + Graph_y
@@ -379,8 +390,9 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
         'Spray
         If SelFilter = 5 Then
 
-            pp = Graphics.FromImage(pTomp)
-            pp.DrawImage(pOrigin, 0, 0)
+            pp = Graphics.FromImage(pOrigin)
+            pp.DrawImage(pTomp, 0, 0)
+            pp.Dispose()
             SprayRange = 3
             For Graph_y = 1 To pOrigin.Height - 2
                 pBar.Value = Inc + Graph_y
@@ -405,10 +417,11 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
         'Soften
         If SelFilter = 6 Then
 
-            pp = Graphics.FromImage(pTomp)
-            pp.DrawImage(pOrigin, 0, 0)
+            pp = Graphics.FromImage(pOrigin)
+            pp.DrawImage(pTomp, 0, 0)
+            pp.Dispose()
 
-            ' Soften needs two pixels on each side, so a 2-pixel frame of pOrigin stays unwritten.
+            ' Soften needs two pixels on each side, so a 2-pixel frame of pOrigin keeps the copy of pTomp.
             For Graph_y = 2 To pOrigin.Height - 3
                 pBar.Value = Inc + Graph_y
                 pBar.Refresh()
@@ -577,6 +590,7 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
                 Next
             Next
         End If
+        pTomp.Dispose()
         CalcNewPict()
         pBar.Visible = False
         DlgContrast.Refresh()

@@ -117,6 +117,15 @@ Public Class ImageDialogTests
               End Sub)
         Assert.True(Spread(Saved(n), 5) > 90 + 20)
         ShownOnPage(n, 0.3, 0.35)
+        ' A filter writes only the inner pixels; the picture's border keeps its colours.
+        Modal(Sub() ClickTool(DlgEdit.TBImg, 3), DlgContrast,
+              Sub()
+                  DlgContrast.TrackBar1.Value = 0
+                  DlgContrast.CkBFilter0.Checked = True
+                  DlgContrast.Cmd2.PerformClick()
+                  DlgContrast.Button3.PerformClick()
+              End Sub)
+        Assert.True(Saved(n).GetPixel(20, 0).R > 60, "top border kept")
         CloseEditor()
     End Sub
 
