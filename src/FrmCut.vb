@@ -183,7 +183,9 @@ Public Class FrmCut
         Dim CorrMouse As Boolean
         ' Each move rebuilds the preview from pOrigin, so outlines from earlier positions do not
         ' remain.
+        Dim OldBit As Bitmap = BckBit
         BckBit = New Bitmap(CanPrev.Width, CanPrev.Height)
+        If OldBit IsNot Nothing AndAlso OldBit IsNot CanPrev.Image AndAlso OldBit IsNot pOrigin Then OldBit.Dispose()
         myPict.Image = BckBit
         LocOrigin = LocOrigin.FromImage(BckBit)
         LocOrigin.DrawImage(pOrigin, New Rectangle(xmin, ymin, xmax - xmin, ymax - ymin), New Rectangle(0, 0, pOrigin.Width, pOrigin.Height), GraphicsUnit.Pixel)
@@ -352,6 +354,8 @@ Public Class FrmCut
             CanPrev.Refresh()
             OldX = x1 : OldY = y0
         End If
+        LocOrigin.Dispose()
+        myPict.Dispose()
         ' Later tests override earlier ones, and the arrow is the fallback when no zone matched.
         ' The SizeAll cursor appears only when a move is possible.
         CorrMouse = False
@@ -434,12 +438,17 @@ Public Class FrmCut
         If MultiSel > 0 Then
             If TextIsEdited <> 1 Then
                 OldTimerMode = Not OldTimerMode
-                Dim cPnt As Graphics = CanPrev.CreateGraphics()
-                If OldTimerMode Then
-                    cPnt.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, y0, x1 - x0 - 1, y1 - y0 - 1))
-                Else
-                    cPnt.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.Black, Color.White)), New Rectangle(x0, y0, x1 - x0 - 1, y1 - y0 - 1))
-                End If
+                Using cPnt As Graphics = CanPrev.CreateGraphics()
+                    If OldTimerMode Then
+                        Using hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black), hp As New Pen(hb)
+                            cPnt.DrawRectangle(hp, New Rectangle(x0, y0, x1 - x0 - 1, y1 - y0 - 1))
+                        End Using
+                    Else
+                        Using hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.Black, Color.White), hp As New Pen(hb)
+                            cPnt.DrawRectangle(hp, New Rectangle(x0, y0, x1 - x0 - 1, y1 - y0 - 1))
+                        End Using
+                    End If
+                End Using
             End If
         End If
     End Sub
@@ -510,6 +519,7 @@ Public Class FrmCut
             End If
         End If
 
+        LocOrigin.Dispose()
         pOrigin = BckBit
         ' The file number is 100 * (SelPage - 1) + ObjPtr, e.g. page 3, object 5 gives PMB205.bmp.
         ' LTrim removes the leading space Str puts before positive numbers.
@@ -542,6 +552,7 @@ Public Class FrmCut
             pOrigin = New Bitmap(myOrigin.Width, myOrigin.Height)
             LocOrigin = LocOrigin.FromImage(pOrigin)
             LocOrigin.DrawImage(myOrigin, New Point(0, 0))
+            LocOrigin.Dispose()
             myOrigin.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp")
             myOrigin.Dispose()
             ReCenter(SelPage - 1, ObjPtr, pOrigin.Width, pOrigin.Height)
@@ -559,6 +570,7 @@ Public Class FrmCut
             pOrigin = New Bitmap(myOrigin.Width, myOrigin.Height)
             LocOrigin = LocOrigin.FromImage(pOrigin)
             LocOrigin.DrawImage(myOrigin, New Point(0, 0))
+            LocOrigin.Dispose()
             myOrigin.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp")
             myOrigin.Dispose()
             ReCenter(SelPage - 1, ObjPtr, pOrigin.Width, pOrigin.Height)
@@ -585,6 +597,7 @@ Public Class FrmCut
         Dim BckBit As New Bitmap(pOrigin.Width, pOrigin.Height)
         LocOrigin = LocOrigin.FromImage(BckBit)
         LocOrigin.DrawImage(pOrigin, New Point(0, 0))
+        LocOrigin.Dispose()
         BckBit.Save(ItemsPath & "UndoBitmap" & LTrim(Str(RedoUndoIcount)) & ".bmp")
         BckBit.Dispose()
         SetStatusRedoUndo()
