@@ -36,9 +36,11 @@ Public Class FrmDeform
             ' FromFile keeps the file open while the image lives. Copying into a new Bitmap and
             ' disposing tBit releases the file so a later SetUndo can write it again.
             tBit = Bitmap.FromFile(ItemsPath + "UndoBitmap" + LTrim(Str(Me.RedoUndoI)) + ".bmp")
+            If Not pOrigin Is Nothing Then pOrigin.Dispose()
             pOrigin = New Bitmap(tBit.Width, tBit.Height)
             gr = Graphics.FromImage(pOrigin)
             gr.DrawImage(tBit, New Point(0, 0))
+            gr.Dispose()
             ' Str puts a leading space before a positive number, and LTrim removes it. For SelPage
             ' 3 and ObjPtr 7 the file is PMB207.bmp.
             tBit.Save(ItemsPath + "PMB" + LTrim(Str(100 * (SelPage - 1) + ObjPtr)) + ".bmp")
@@ -55,9 +57,11 @@ Public Class FrmDeform
         If RedoUndoI - 1 >= 0 Then
             Me.RedoUndoI = Me.RedoUndoI - 1
             tBit = Bitmap.FromFile(ItemsPath + "UndoBitmap" + LTrim(Str(Me.RedoUndoI)) + ".bmp")
+            If Not pOrigin Is Nothing Then pOrigin.Dispose()
             pOrigin = New Bitmap(tBit.Width, tBit.Height)
             gr = Graphics.FromImage(pOrigin)
             gr.DrawImage(tBit, New Point(0, 0))
+            gr.Dispose()
             tBit.Save(ItemsPath + "PMB" + LTrim(Str(100 * (SelPage - 1) + ObjPtr)) + ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
             tBit.Dispose()
             ReCenter(SelPage - 1, ObjPtr, pOrigin.Width, pOrigin.Height)
@@ -70,6 +74,7 @@ Public Class FrmDeform
         Dim i, j As Integer
         Dim gr As Graphics
         Dim VFact, HFact As Single
+        If Not BckBit Is Nothing Then BckBit.Dispose()
         BckBit = New Bitmap(CanPrev.Width, CanPrev.Height)
         ' The preview fits the image inside the canvas less 8 pixels, and a factor is never below
         ' 1, so small images are not enlarged. For a 250x250 canvas and a 484x121 image, HFact is
@@ -93,6 +98,7 @@ Public Class FrmDeform
         ymax = ymin + j
         gr = Graphics.FromImage(BckBit)
         gr.DrawImage(pOrigin, New Rectangle(xmin, ymin, i + 1, j + 1), New Rectangle(0, 0, pOrigin.Width, pOrigin.Height), GraphicsUnit.Pixel)
+        gr.Dispose()
         ' The frame starts on the image bounds: 1 is top-left, 2 top-right, 3 bottom-right, 4
         ' bottom-left and 5 the centre.
         xs1 = xmin
@@ -167,7 +173,7 @@ Public Class FrmDeform
         If RobMode4.Checked Or RobMode5.Checked Then
             xs2 = xs3
             ys2 = ys1
-            ys3 = ys4
+            ys4 = ys3
             xs4 = xs1
             ys5 = ys1 + (ys3 - ys1) \ 2
             xs5 = xs1 + (xs2 - xs1) \ 2
@@ -355,26 +361,32 @@ Public Class FrmDeform
                 If e.Y < ys1 + 2 Then ys5 = ys1 + 2
                 If e.Y > ys3 - 2 Then ys5 = ys3 - 2
             End If
-            MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), xs1, ys1, xs2, ys2)
-            MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), xs2, ys2, xs3, ys3)
-            MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), xs3, ys3, xs4, ys4)
-            MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), xs4, ys4, xs1, ys1)
+            Dim OutlineBrush As New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)
+            Dim OutlinePen As New Pen(OutlineBrush)
+            MyGraphics.DrawLine(OutlinePen, xs1, ys1, xs2, ys2)
+            MyGraphics.DrawLine(OutlinePen, xs2, ys2, xs3, ys3)
+            MyGraphics.DrawLine(OutlinePen, xs3, ys3, xs4, ys4)
+            MyGraphics.DrawLine(OutlinePen, xs4, ys4, xs1, ys1)
             If RobMode4.Checked Then
-                MyGraphics.DrawEllipse(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(xs1, ys1, xs2 - xs1, ys4 - ys1))
+                MyGraphics.DrawEllipse(OutlinePen, New Rectangle(xs1, ys1, xs2 - xs1, ys4 - ys1))
             End If
             If RobMode5.Checked Then
                 ys = ys1 + (ys3 - ys1) / 2
-                MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), xs1, ys, xs5, ys5)
-                MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), xs2, ys, xs5, ys5)
+                MyGraphics.DrawLine(OutlinePen, xs1, ys, xs5, ys5)
+                MyGraphics.DrawLine(OutlinePen, xs2, ys, xs5, ys5)
                 ys = xs1 + (xs2 - xs1) / 2
-                MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), ys, ys1, xs5, ys5)
-                MyGraphics.DrawLine(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), ys, ys3, xs5, ys5)
+                MyGraphics.DrawLine(OutlinePen, ys, ys1, xs5, ys5)
+                MyGraphics.DrawLine(OutlinePen, ys, ys3, xs5, ys5)
             End If
+            OutlinePen.Dispose()
+            OutlineBrush.Dispose()
             ' During a drag the outline is copied straight to the control without handles. MouseUp
             ' then refreshes to bring the handles back.
+            MyGraphics.Dispose()
             MyGraphics = CanPrev.CreateGraphics
             MyGraphics.DrawImage(BckBit, 0, 0)
         End If
+        MyGraphics.Dispose()
         CanPrev.Cursor = Cursors.Arrow
         If e.X > xs3 - 5 And e.X < xs3 And e.Y > ys3 - 5 And e.Y < ys3 Then CanPrev.Cursor = Cursors.SizeNWSE
         'coin inferieur droit
@@ -434,6 +446,7 @@ Public Class FrmDeform
             gr.DrawLine(New Pen(Color.Black), Px1, 0, Px4, Tpict.Height - 1)
             gr.DrawLine(New Pen(Color.Black), Px2, 0, Px3, Tpict.Height - 1)
         End If
+        gr.Dispose()
         Tpicture = New Bitmap(PxW, PyW)
         gr = Graphics.FromImage(Tpicture)
         gr.Clear(Color.White)
@@ -485,12 +498,17 @@ Public Class FrmDeform
                 Next
                 ' The whole source row is stretched into the span between the two guide lines for
                 ' that row.
-                gr.DrawImage(pOrigin, New Rectangle(PtLeft, j, PtRight - PtLeft, 1), New Rectangle(0, j, PxW - 1, 1), GraphicsUnit.Pixel)
+                gr.DrawImage(pOrigin, New Rectangle(PtLeft, j, PtRight - PtLeft + 1, 1), New Rectangle(0, j, PxW, 1), GraphicsUnit.Pixel)
             Next
         End If
+        gr.Dispose()
+        pOrigin.Dispose()
         pOrigin = New Bitmap(PxW, PyW)
         gr = Graphics.FromImage(pOrigin)
         gr.DrawImage(Tpicture, 0, 0)
+        gr.Dispose()
+        Tpicture.Dispose()
+        Tpict.Dispose()
         Tpict = New Bitmap(PxW, PyW)
         gr = Graphics.FromImage(Tpict)
         gr.Clear(Color.White)
@@ -511,6 +529,7 @@ Public Class FrmDeform
             gr.DrawLine(New Pen(Color.Black), Px4, Py4, Px3, Py3)
             gr.DrawLine(New Pen(Color.Black), Px3, Py3, Tpict.Width - 1, Py3)
         End If
+        gr.Dispose()
         Tpicture = New Bitmap(PxW, PyW)
         gr = Graphics.FromImage(Tpicture)
         gr.Clear(Color.White)
@@ -551,15 +570,19 @@ Public Class FrmDeform
                     End If
                 Next
                 gr.DrawImage(pOrigin, _
-                             New Rectangle(j, PtTop, 1, PtBottom - PtTop), _
-                             New Rectangle(j, 0, 1, PyW - 1), _
+                             New Rectangle(j, PtTop, 1, PtBottom - PtTop + 1), _
+                             New Rectangle(j, 0, 1, PyW), _
                              GraphicsUnit.Pixel)
             Next
         End If
 
-        pOrigin = New Bitmap(pOrigin.Width, pOrigin.Height)
+        gr.Dispose()
+        Tpict.Dispose()
+        pOrigin.Dispose()
+        pOrigin = New Bitmap(PxW, PyW)
         gr = Graphics.FromImage(pOrigin)
         gr.DrawImage(Tpicture, 0, 0)
+        gr.Dispose()
         ' The warped picture replaces the page object's bitmap file. SetUndo runs next, so the new
         ' undo step holds this result.
         Tpicture.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp")
@@ -586,7 +609,8 @@ Public Class FrmDeform
             c2 = Color.Black
         End If
         Dim GCP As Graphics
-        Dim MyPen As New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, c1, c2))
+        Dim MyBrush As New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, c1, c2)
+        Dim MyPen As New Pen(MyBrush)
         GCP = CanPrev.CreateGraphics
         GCP.DrawLine(MyPen, xs1, ys1, xs2, ys2)
         GCP.DrawLine(MyPen, xs2, ys2, xs3, ys3)
@@ -600,6 +624,9 @@ Public Class FrmDeform
             GCP.DrawLine(MyPen, xs1 + (xs2 - xs1) \ 2, ys3, xs5, ys5)
             GCP.DrawRectangle(New Pen(Color.Black), New Rectangle(xs5 - 2, ys5 - 2, 4, 4))
         End If
+        MyPen.Dispose()
+        MyBrush.Dispose()
+        GCP.Dispose()
     End Sub
 
     Private Sub CanPrev_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles CanPrev.Paint

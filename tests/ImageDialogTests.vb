@@ -146,7 +146,8 @@ Public Class ImageDialogTests
         Assert.Equal(New Size(40, 30), p.Size)
         Assert.True(p.GetPixel(38, 28).R > 200, "corner left white")
         Assert.True(p.GetPixel(1, 22).R < 40, "black kept")
-        ShownOnPage(n, 0.3, 0.75)
+        Assert.True(p.GetPixel(0, 29).R < 40, "bottom row kept")
+        ShownOnPage(n, 0.6, 0.75)
         CloseEditor()
     End Sub
 
