@@ -37,6 +37,7 @@ Partial Public Class FrmEdit
 			DlgDeform.pOrigin = New Bitmap(tBitmap.Width, tBitmap.Height)
 			tg = Graphics.FromImage(DlgDeform.pOrigin)
 			tg.DrawImage(tBitmap, New PointF(0, 0))
+			tg.Dispose()
 			
 			' The undo copy must be saved before tBitmap is disposed.
 			tBitmap.Save(ItemsPath & "UndoBitmap0.bmp")
@@ -67,6 +68,7 @@ Partial Public Class FrmEdit
 			DlgContrast.pOrigin = New Bitmap(tBitmap.Width, tBitmap.Height)
 			tg = Graphics.FromImage(DlgContrast.pOrigin)
 			tg.DrawImage(tBitmap, New PointF(0, 0))
+			tg.Dispose()
 			
 			' The contrast dialog keeps its undo copy in a different file from the other image
 			' dialogs.
@@ -99,6 +101,7 @@ Partial Public Class FrmEdit
 			DlgVariations.pNew = New Bitmap(tBitmap.Width, tBitmap.Height)
 			tg = Graphics.FromImage(DlgVariations.pNew)
 			tg.DrawImage(tBitmap, New PointF(0, 0))
+			tg.Dispose()
 			tBitmap.Save(ItemsPath & "UndoBitmap0.bmp")
 			tBitmap.Dispose()
 
@@ -147,6 +150,7 @@ Partial Public Class FrmEdit
 			DlgCut.pOrigin = New Bitmap(tBitmap.Width, tBitmap.Height)
 			tg = Graphics.FromImage(DlgCut.pOrigin)
 			tg.DrawImage(tBitmap, New PointF(0, 0))
+			tg.Dispose()
 			
 			tBitmap.Save(ItemsPath & "UndoBitmap0.bmp")
 			tBitmap.Dispose()
@@ -225,6 +229,7 @@ Partial Public Class FrmEdit
 		tG = Graphics.FromImage(TempBMP)
 		tG.DrawImage(tImage, New PointF(0, 0))
 		
+		tG.Dispose()
 		' The source is disposed before saving so its file is no longer locked.
 		tImage.Dispose()
 		
@@ -236,6 +241,7 @@ Partial Public Class FrmEdit
 		
 		' The result is written explicitly in BMP format under a name ending in .bmp.
 		PB.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+		TempBMP.Dispose() : PB.Dispose()
 		Suffix(SelPage - 1, ObjPtr) = ".bmp"
 		TBImg.Buttons(0).Pushed = False : Repaint()
 	End Sub
@@ -257,10 +263,12 @@ Partial Public Class FrmEdit
 		tImage.Dispose()
 		
 		PB.Image = TempBMP.Clone()
+		tG.Dispose()
 		PB.Image.RotateFlip(System.Drawing.RotateFlipType.RotateNoneFlipY) ' RotateNoneFlipY
 		PB.Refresh()
 		
 		PB.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+		TempBMP.Dispose() : PB.Dispose()
 		Suffix(SelPage - 1, ObjPtr) = ".bmp"
 		TBImg.Buttons(0).Pushed = False : Repaint()
 	End Sub
