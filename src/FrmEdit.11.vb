@@ -83,7 +83,7 @@ Partial Public Class FrmEdit
             Next
             Draw2Pict(SelPage - 1)
             img = Image.FromFile(ItemsPath & "ThumB" & LTrim(Str(SelPage - 1)) & ".bmp")
-            Clipboard.SetDataObject(img)
+            Clipboard.SetDataObject(img, True)
             img.Dispose()
             For i = 0 To 99
                 ObjIs(SelPage - 1, i) = BackupIs(i)
@@ -498,7 +498,7 @@ Partial Public Class FrmEdit
         CanVectXY.Image = Dibg
         gb = gb.FromImage(Dibg)
         gb.Clear(Farw(25))
-        gb.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, Dibg.Width, Dibg.Height))
+        gb.DrawRectangle(Pens.Black, New Rectangle(0, 0, Dibg.Width, Dibg.Height))
 
         ' The 200×200 area at offset 5 is inset by half the pen width so the outline stays inside
         ' it. For example, PenSize 10 gives origin 10 and size 190.
@@ -507,17 +507,20 @@ Partial Public Class FrmEdit
         If PointIsSelected Then
             ' This is a 7×7 marker centred on the selected point: +5 for the canvas offset, -3 to
             ' centre it.
-            gb.DrawRectangle(New Pen(Color.Red), Dpoly(SelPoint).X + 5 - 3, Dpoly(SelPoint).Y + 5 - 3, 7, 7)
+            gb.DrawRectangle(Pens.Red, Dpoly(SelPoint).X + 5 - 3, Dpoly(SelPoint).Y + 5 - 3, 7, 7)
 
         End If
 
         ' The cross at 105 marks the centre of the drawing area (5 + 100), the origin used by
         ' EditX.
-        gb.DrawLine(New Pen(Color.Black), 105, 0, 105, 210)
-        gb.DrawLine(New Pen(Color.Black), 0, 105, 210, 105)
+        gb.DrawLine(Pens.Black, 105, 0, 105, 210)
+        gb.DrawLine(Pens.Black, 0, 105, 210, 105)
 
-        gb.DrawRectangle(New Pen(Color.Black), 0, 0, Dibg.Width - 1, Dibg.Height - 1)
+        gb.DrawRectangle(Pens.Black, 0, 0, Dibg.Width - 1, Dibg.Height - 1)
+        gb.Dispose()
+        Dim OldVectImg As Image = CanVect.BackgroundImage
         CanVect.BackgroundImage = Dibg
+        If OldVectImg IsNot Nothing Then OldVectImg.Dispose()
 
     End Sub
 
@@ -566,14 +569,19 @@ Partial Public Class FrmEdit
         ' palette; otherwise index InPal - 1 is used.
         If VectiMuster = 0 And VectiGrad = -1 Then
             If InPal > 0 Then
-                gb.FillRectangle(New TextureBrush(MakeColorMuster((InPal - 1), InColor, InColorPal)), New Rectangle(0, 0, CanInFill.Width, CanInFill.Height))
+                Using InBrush As New TextureBrush(MakeColorMuster((InPal - 1), InColor, InColorPal))
+                    gb.FillRectangle(InBrush, New Rectangle(0, 0, CanInFill.Width, CanInFill.Height))
+                End Using
             End If
         End If
         If VectiMuster > 0 Then gb.DrawImage(VectPiMuster, New Point(0, 0))
         If VectiGrad >= 0 Then GradPath(gb, VectiGrad, InColor, InColorPal, New RectangleF(0, 0, CanInFill.Width, CanInFill.Height), 10)
 
-        gb.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, CanInFill.Width - 1, CanInFill.Height - 1))
+        gb.DrawRectangle(Pens.Black, New Rectangle(0, 0, CanInFill.Width - 1, CanInFill.Height - 1))
+        gb.Dispose()
+        Dim OldInImg As Image = CanInFill.BackgroundImage
         CanInFill.BackgroundImage = Dibg
+        If OldInImg IsNot Nothing Then OldInImg.Dispose()
     End Sub
 
 End Class
