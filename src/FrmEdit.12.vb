@@ -32,9 +32,12 @@ Partial Public Class FrmEdit
             ' The palette texture is used only when neither a pattern nor a gradient is set, with
             ' VectoGrad -1 meaning no gradient. OutPal is 1-based, so OutPal - 1 is passed.
             If VectoMuster = 0 And VectoGrad = -1 Then
-                If OutPal > 0 Then vg.FillRectangle(New System.Drawing.TextureBrush( _
-                    MakeColorMuster(OutPal - 1, OutColor, OutColorPal)),
-                    New Rectangle(0, 0, CanOutFill.Width, CanOutFill.Height))
+                If OutPal > 0 Then
+                    Using tb As New System.Drawing.TextureBrush( _
+                    MakeColorMuster(OutPal - 1, OutColor, OutColorPal))
+                        vg.FillRectangle(tb, New Rectangle(0, 0, CanOutFill.Width, CanOutFill.Height))
+                    End Using
+                End If
             End If
 
             If VectoMuster > 0 Then vg.DrawImage(VectPoMuster, New Point(0, 0))
@@ -43,26 +46,34 @@ Partial Public Class FrmEdit
 
             ' The four white corner rectangles leave only a cross of pen-size width showing the
             ' fill. A 40 px box with PenSize 10 gets 15x15 corners and a 10 px cross.
-            vg.FillRectangle(New System.Drawing.SolidBrush(Color.White), New Rectangle(0, 0, _
+            Using wb As New System.Drawing.SolidBrush(Color.White)
+            vg.FillRectangle(wb, New Rectangle(0, 0, _
             (CanOutFill.Width - PenSize) \ 2, (CanOutFill.Height - PenSize) \ 2))
 
-            vg.FillRectangle(New System.Drawing.SolidBrush(Color.White), New Rectangle( _
+            vg.FillRectangle(wb, New Rectangle( _
             (CanOutFill.Width + PenSize) \ 2, 0, (CanOutFill.Width - PenSize) \ 2, _
             (CanOutFill.Height - PenSize) \ 2))
 
-            vg.FillRectangle(New System.Drawing.SolidBrush(Color.White), New Rectangle(0, _
+            vg.FillRectangle(wb, New Rectangle(0, _
             (CanOutFill.Height + PenSize) \ 2, (CanOutFill.Width - PenSize) \ 2, _
             (CanOutFill.Height - PenSize) \ 2))
 
-            vg.FillRectangle(New System.Drawing.SolidBrush(Color.White), New Rectangle( _
+            vg.FillRectangle(wb, New Rectangle( _
             (CanOutFill.Width + PenSize) \ 2, (CanOutFill.Height + PenSize) \ 2, _
             (CanOutFill.Width - PenSize) \ 2, (CanOutFill.Height - PenSize) \ 2))
+            End Using
 
-            vg.DrawRectangle(New System.Drawing.Pen(Color.Black), New Rectangle(0, 0,
+            Using bp As New System.Drawing.Pen(Color.Black)
+            vg.DrawRectangle(bp, New Rectangle(0, 0,
             CanOutFill.Width - 1, CanOutFill.Height - 1))
+            End Using
+            vg.Dispose()
 
+            Dim oldImage As System.Drawing.Image = CanOutFill.BackgroundImage
             CanOutFill.BackgroundImage = newImage
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
+        DrawArea.Dispose()
     End Sub
 
     Private Sub VectEdfPenSize_TextChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles EdfPenSize.TextChanged
@@ -185,6 +196,7 @@ Partial Public Class FrmEdit
     End Sub
 
     Private Sub ChkBitmap_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkBitmap.CheckedChanged
+        If ChkBitmap.Checked = False Then Exit Sub
         Dim pg As System.Drawing.Graphics
         Dim newImage As System.Drawing.Bitmap
         Dim BitmapArea As New PictureBox
@@ -237,6 +249,8 @@ Partial Public Class FrmEdit
             ' The file saved above is named PMB plus ObjPtr + 100 * (SelPage - 1), so page 2,
             ' object 7 gives PMB107.bmp. LTrim drops the space Str puts before positive numbers.
             BitmapArea.Dispose()
+            pg.Dispose()
+            newImage.Dispose()
             ' The object becomes type 1 with data "1", so it is handled as the saved bitmap from
             ' now on.
             ObjIs(SelPage - 1, ObjPtr) = 1
