@@ -235,7 +235,7 @@ Partial Public Class FrmEdit
             ' text is being edited.
             If TextIsEdited = 1 Or TextIsEdited = 3 Then Exit Sub
             If TextIsEdited = 2 Then
-                If Not ((X > X0Sel - 5 And X < X1Sel And Y > Y0Sel - 5) And Y < Y1Sel) And Not (Control.ModifierKeys = Keys.Shift) Then
+                If Not ((X > X0Sel - 5 And X < X1Sel And myTop > Y0Sel - 5) And myTop < Y1Sel) And Not (Control.ModifierKeys = Keys.Shift) Then
                     ToolBar1.Buttons(1).Pushed = False
                     ToolBar1.Buttons(0).Pushed = True
                     DlgTextPalette.Visible = False
@@ -572,10 +572,11 @@ Partial Public Class FrmEdit
         Dim HGraph As Graphics, RecF As RectangleF
         Dim i As Integer, PtD As Point
         Dim T() As String, CanP As Bitmap
+        Dim LabelFont As New Font("Arial", 8, FontStyle.Regular)
 
         HGraph = Graphics.FromImage(BackNT)
 
-        HGraph.FillRectangle(New SolidBrush(Color.White), New Rectangle(0, 0, BackNT.Width, BackNT.Height))
+        HGraph.FillRectangle(Brushes.White, New Rectangle(0, 0, BackNT.Width, BackNT.Height))
 
         If DrawBackground Then
             LoadBackgroundPattern()
@@ -598,17 +599,17 @@ Partial Public Class FrmEdit
                     ' 20 pixels below in a 150 by 200 box.
                     If ObjIs((SelPage - 1), i) = 3 Then
                         HGraph.DrawImage(.ImgMovie.Image, ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i))
-                        HGraph.DrawString(ObjDt((SelPage - 1), i), New Font("Arial", 8, FontStyle.Regular), New SolidBrush(Color.Black), New RectangleF(ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i) + 20, 150, 200))
+                        HGraph.DrawString(ObjDt((SelPage - 1), i), LabelFont, Brushes.Black, New RectangleF(ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i) + 20, 150, 200))
 
                     Else
                         If ObjIs((SelPage - 1), i) = 10 Then
                             HGraph.DrawImage(DataForm.imgSound.Image, ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i))
-                            HGraph.DrawString(ObjDt((SelPage - 1), i), New Font("Arial", 8, FontStyle.Regular), New SolidBrush(Color.Black), New RectangleF(ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i) + 20, 150, 200))
+                            HGraph.DrawString(ObjDt((SelPage - 1), i), LabelFont, Brushes.Black, New RectangleF(ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i) + 20, 150, 200))
 
                         Else
                             If ObjIs((SelPage - 1), i) = 11 Then
                                 HGraph.DrawImage(DataForm.imgLink.Image, ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i))
-                                HGraph.DrawString(ObjDt((SelPage - 1), i), New Font("Arial", 8, FontStyle.Regular), New SolidBrush(Color.Black), New RectangleF(ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i) + 20, 150, 200))
+                                HGraph.DrawString(ObjDt((SelPage - 1), i), LabelFont, Brushes.Black, New RectangleF(ObjX0(SelPage - 1, i), ObjY0(SelPage - 1, i) + 20, 150, 200))
 
                             Else
                                 If ObjIs((SelPage - 1), i) = 14 Then
@@ -650,10 +651,13 @@ Partial Public Class FrmEdit
 
         ' Header and footer are drawn last so they sit above every object.
         DrawHF(HGraph, 0, 0, SelPage - 1)
+        HGraph.Dispose()
+        LabelFont.Dispose()
         HGraph = Graphics.FromImage(BackDrag)
 
         ' BackDrag receives a copy of the finished body.
         HGraph.DrawImage(BackNT, New Point(0, 0))
+        HGraph.Dispose()
 
     End Sub
 
