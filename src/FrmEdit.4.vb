@@ -10,6 +10,10 @@ Partial Public Class FrmEdit
     Public Sub RepaintSelection()
         Dim CanvasE As Graphics = Graphics.FromImage(BackDrag)
         Dim SelIndex As Integer
+        Dim SelBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)
+        Dim SelPen As New Pen(SelBrush)
+        Dim WhiteBrush As New SolidBrush(Color.White)
+        Dim BlackBrush As New SolidBrush(Color.Black)
         ' The clean page is drawn first so frames from the previous repaint disappear.
         CanvasE.DrawImage(BackNT, New Point(0, 0))
         ' InitEnlarge sets OffsetX to 0, so the picture is drawn only once an offset has been set.
@@ -20,43 +24,43 @@ Partial Public Class FrmEdit
                     ' Subtracting 1 from width and height keeps the one-pixel pen inside the
                     ' object's bounds. For x0 = 10 and x1 = 20 the width is 9, so the frame covers
                     ' pixels 10 to 19.
-                    CanvasE.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(ObjX0(SelPage - 1, SelIndex), ObjY0(SelPage - 1, SelIndex), ObjX1(SelPage - 1, SelIndex) - ObjX0(SelPage - 1, SelIndex) - 1, ObjY1(SelPage - 1, SelIndex) - ObjY0(SelPage - 1, SelIndex) - 1))
+                    CanvasE.DrawRectangle(SelPen, New Rectangle(ObjX0(SelPage - 1, SelIndex), ObjY0(SelPage - 1, SelIndex), ObjX1(SelPage - 1, SelIndex) - ObjX0(SelPage - 1, SelIndex) - 1, ObjY1(SelPage - 1, SelIndex) - ObjY0(SelPage - 1, SelIndex) - 1))
                 End If
             Next SelIndex
-            CanvasE.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(X0Sel, Y0Sel, X1Sel - X0Sel - 1, Y1Sel - Y0Sel - 1))
+            CanvasE.DrawRectangle(SelPen, New Rectangle(X0Sel, Y0Sel, X1Sel - X0Sel - 1, Y1Sel - Y0Sel - 1))
             ' Each handle is a white 6 px square with a black 5 px square drawn on top of it
             ' afterwards, so the order matters: the white shows as a border around the black.
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X1Sel - 7, Y1Sel - 7, 6, 6))
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X0Sel + 1, Y0Sel + 1, 6, 6))
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X1Sel - 7, Y0Sel + 1, 6, 6))
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X0Sel + 1, Y1Sel - 7, 6, 6))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X1Sel - 7, Y1Sel - 7, 6, 6))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X0Sel + 1, Y0Sel + 1, 6, 6))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X1Sel - 7, Y0Sel + 1, 6, 6))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X0Sel + 1, Y1Sel - 7, 6, 6))
             ' The middle handles are centred on the box midpoint. For X0Sel = 10 and X1Sel = 50
             ' the midpoint is 30, so the white square spans 27 to 33 and the black one 28 to 32.
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 3, Y1Sel - 7, 7, 6))
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 3, Y0Sel + 1, 7, 6))
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X1Sel - 7, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 3, 6, 7))
-            CanvasE.FillRectangle(New SolidBrush(Color.White), New Rectangle(X0Sel + 1, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 3, 6, 7))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X1Sel - 6, Y1Sel - 6, 5, 5))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X0Sel + 1, Y0Sel + 1, 5, 5))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X1Sel - 6, Y0Sel + 1, 5, 5))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X0Sel + 1, Y1Sel - 6, 5, 5))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 2, Y1Sel - 6, 5, 5))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 2, Y0Sel + 1, 5, 5))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X1Sel - 6, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 2, 5, 5))
-            CanvasE.FillRectangle(New SolidBrush(Color.Black), New Rectangle(X0Sel + 1, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 2, 5, 5))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 3, Y1Sel - 7, 7, 6))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 3, Y0Sel + 1, 7, 6))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X1Sel - 7, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 3, 6, 7))
+            CanvasE.FillRectangle(WhiteBrush, New Rectangle(X0Sel + 1, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 3, 6, 7))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X1Sel - 6, Y1Sel - 6, 5, 5))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X0Sel + 1, Y0Sel + 1, 5, 5))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X1Sel - 6, Y0Sel + 1, 5, 5))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X0Sel + 1, Y1Sel - 6, 5, 5))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 2, Y1Sel - 6, 5, 5))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X1Sel - (X1Sel - X0Sel) \ 2 - 2, Y0Sel + 1, 5, 5))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X1Sel - 6, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 2, 5, 5))
+            CanvasE.FillRectangle(BlackBrush, New Rectangle(X0Sel + 1, Y1Sel - (Y1Sel - Y0Sel) \ 2 - 2, 5, 5))
 
             If MultiSel = 1 Then
                 If ObjIs(SelPage - 1, ObjPtr) = 14 Then
                     ' For type 14 the second field of ObjDt holds the index of another object on
                     ' the page, and that object gets its own frame.
                     SelIndex = CInt(Val(nthfield(ObjDt(SelPage - 1, ObjPtr), 2)))
-                    CanvasE.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(ObjX0(SelPage - 1, SelIndex), ObjY0(SelPage - 1, SelIndex), ObjX1(SelPage - 1, SelIndex) - ObjX0(SelPage - 1, SelIndex), ObjY1(SelPage - 1, SelIndex) - ObjY0(SelPage - 1, SelIndex)))
+                    CanvasE.DrawRectangle(SelPen, New Rectangle(ObjX0(SelPage - 1, SelIndex), ObjY0(SelPage - 1, SelIndex), ObjX1(SelPage - 1, SelIndex) - ObjX0(SelPage - 1, SelIndex), ObjY1(SelPage - 1, SelIndex) - ObjY0(SelPage - 1, SelIndex)))
                 End If
                 If ObjIs(SelPage - 1, ObjPtr) = 15 Then
                     For SelIndex = 0 To 99
-                        If ObjIs(SelPage - 1, ObjPtr) = 15 Then
+                        If ObjIs(SelPage - 1, SelIndex) = 14 Then
                             If Val(nthfield(ObjDt(SelPage - 1, SelIndex), 2)) = ObjPtr Then
-                                CanvasE.DrawRectangle(New Pen(New Drawing2D.HatchBrush(Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(ObjX0(SelPage - 1, SelIndex), ObjY0(SelPage - 1, SelIndex), ObjX1(SelPage - 1, SelIndex) - ObjX0(SelPage - 1, SelIndex), ObjY1(SelPage - 1, SelIndex) - ObjY0(SelPage - 1, SelIndex)))
+                                CanvasE.DrawRectangle(SelPen, New Rectangle(ObjX0(SelPage - 1, SelIndex), ObjY0(SelPage - 1, SelIndex), ObjX1(SelPage - 1, SelIndex) - ObjX0(SelPage - 1, SelIndex), ObjY1(SelPage - 1, SelIndex) - ObjY0(SelPage - 1, SelIndex)))
                                 ' Setting the counter to 99 ends the For after this pass, so only
                                 ' the first matching object is framed.
                                 SelIndex = 99
@@ -67,6 +71,11 @@ Partial Public Class FrmEdit
             End If
 
         End If
+        SelPen.Dispose()
+        SelBrush.Dispose()
+        WhiteBrush.Dispose()
+        BlackBrush.Dispose()
+        CanvasE.Dispose()
         CanE.Refresh()
     End Sub
 
@@ -143,8 +152,8 @@ Partial Public Class FrmEdit
                     For i = 0 To 3
                         vTB.Buttons(i).Pushed = (ObjIs(SelPage - 1, ObjPtr) - 4 = i)
                     Next i
-                    vTB.Buttons(5).Pushed = (ObjIs(SelPage - 1, ObjPtr) - 4 = i)
-                    vTB.Buttons(7).Pushed = (ObjIs(SelPage - 1, ObjPtr) - 4 = i)
+                    vTB.Buttons(5).Pushed = False
+                    vTB.Buttons(7).Pushed = False
                     VectDef = ObjDt(SelPage - 1, ObjPtr)
                     GetGlobalVectParameters(VectDef)
                     VectUpdateCanInFill()
