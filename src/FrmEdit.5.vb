@@ -20,6 +20,7 @@ Partial Public Class FrmEdit
         If MultiSel > 0 Then
             ' The +1 makes both selection edges inclusive. X0Sel 10 and X1Sel 60 give a 51-px-wide
             ' bitmap, with Xtemp = 50 later used to clamp moves.
+            If GetPict IsNot Nothing Then GetPict.Dispose()
             GetPict = New Bitmap(X1Sel - X0Sel + 1, Y1Sel - Y0Sel + 1)
             GetPictBox.Image = GetPict
             PGr = Graphics.FromImage(GetPict)
@@ -60,7 +61,9 @@ Partial Public Class FrmEdit
                     End If
                     If ObjIs(SelPage - 1, i) = 10 Then '---- Sound
                         PGr.DrawImage(DataForm.imgSound.Image, x0 - X0Sel, y0 - Y0Sel)
-                        PGr.DrawString(ObjDt(SelPage - 1, i), New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular), New System.Drawing.SolidBrush(System.Drawing.Color.Black), New System.Drawing.RectangleF(x0 - X0Sel, y0 - Y0Sel + 20, 150, 200))
+                        Using ItemFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular), ItemBrush As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+                            PGr.DrawString(ObjDt(SelPage - 1, i), ItemFont, ItemBrush, New System.Drawing.RectangleF(x0 - X0Sel, y0 - Y0Sel + 20, 150, 200))
+                        End Using
                     End If
 
                     If ObjIs(SelPage - 1, i) = 14 Then '----- Design
@@ -82,12 +85,16 @@ Partial Public Class FrmEdit
                     End If
                     If ObjIs(SelPage - 1, i) = 11 Then '---- Link
                         PGr.DrawImage(DataForm.imgLink.Image, x0 - X0Sel, y0 - Y0Sel)
-                        PGr.DrawString(ObjDt(SelPage - 1, i), New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular), New System.Drawing.SolidBrush(System.Drawing.Color.Black), New System.Drawing.RectangleF(x0 - X0Sel, y0 - Y0Sel + 20, 150, 200))
+                        Using ItemFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular), ItemBrush As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+                            PGr.DrawString(ObjDt(SelPage - 1, i), ItemFont, ItemBrush, New System.Drawing.RectangleF(x0 - X0Sel, y0 - Y0Sel + 20, 150, 200))
+                        End Using
                     End If
 
                     If ObjIs(SelPage - 1, i) = 3 Then '------- Movie
                         PGr.DrawImage(DataForm.ImgMovie.Image, x0 - X0Sel, y0 - Y0Sel)
-                        PGr.DrawString(ObjDt(SelPage - 1, i), New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular), New System.Drawing.SolidBrush(System.Drawing.Color.Black), New System.Drawing.RectangleF(x0 - X0Sel, y0 - Y0Sel + 20, 150, 200))
+                        Using ItemFont As New System.Drawing.Font("Arial", 8, System.Drawing.FontStyle.Regular), ItemBrush As New System.Drawing.SolidBrush(System.Drawing.Color.Black)
+                            PGr.DrawString(ObjDt(SelPage - 1, i), ItemFont, ItemBrush, New System.Drawing.RectangleF(x0 - X0Sel, y0 - Y0Sel + 20, 150, 200))
+                        End Using
                     End If
 
                     ' Types 4 to 8 are the simple vector shapes. Types 9 and 12 are handled below
@@ -146,6 +153,7 @@ Partial Public Class FrmEdit
 
                 End If
             Next
+            PGr.Dispose()
         End If
     End Sub
 
@@ -189,6 +197,7 @@ Partial Public Class FrmEdit
                         g = System.Drawing.Graphics.FromImage(BackDrag)
                         g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
                         g.DrawImage(GetPict, New System.Drawing.Point(x1, y1))
+                        g.Dispose()
                         CanE.Refresh()
                     End If
                     OldX = x1 : OldY = y1
@@ -211,7 +220,8 @@ Partial Public Class FrmEdit
                 If x1 <> OldX Or y1 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, y0, x1 - x0, y1 - y0))
+                    DrawHatchFrame(g, New Rectangle(x0, y0, x1 - x0, y1 - y0))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x1 : OldY = y1
@@ -230,7 +240,8 @@ Partial Public Class FrmEdit
                 If x0 <> OldX Or y1 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, Y0Sel, X1Sel - x0, y1 - Y0Sel))
+                    DrawHatchFrame(g, New Rectangle(x0, Y0Sel, X1Sel - x0, y1 - Y0Sel))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x0 : OldY = y1
@@ -248,7 +259,8 @@ Partial Public Class FrmEdit
                 If x0 <> OldX Or y0 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, y0, X1Sel - x0, Y1Sel - y0))
+                    DrawHatchFrame(g, New Rectangle(x0, y0, X1Sel - x0, Y1Sel - y0))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x0 : OldY = y0
@@ -263,7 +275,8 @@ Partial Public Class FrmEdit
                 If x1 <> OldX Or y0 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(X0Sel, y0, x1 - X0Sel, Y1Sel - y0))
+                    DrawHatchFrame(g, New Rectangle(X0Sel, y0, x1 - X0Sel, Y1Sel - y0))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x1 : OldY = y0
@@ -275,7 +288,8 @@ Partial Public Class FrmEdit
                 If x1 <> OldX Or y1 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(X0Sel, Y0Sel, x1 - X0Sel, Y1Sel - Y0Sel))
+                    DrawHatchFrame(g, New Rectangle(X0Sel, Y0Sel, x1 - X0Sel, Y1Sel - Y0Sel))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x1 : OldY = y1
@@ -287,7 +301,8 @@ Partial Public Class FrmEdit
                 If x0 <> OldX Or y1 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, Y0Sel, X1Sel - x0, Y1Sel - Y0Sel))
+                    DrawHatchFrame(g, New Rectangle(x0, Y0Sel, X1Sel - x0, Y1Sel - Y0Sel))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x0 : OldY = y1
@@ -298,7 +313,8 @@ Partial Public Class FrmEdit
                 If x1 <> OldX Or y1 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, Y0Sel, X1Sel - X0Sel, y1 - Y0Sel))
+                    DrawHatchFrame(g, New Rectangle(x0, Y0Sel, X1Sel - X0Sel, y1 - Y0Sel))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x1 : OldY = y1
@@ -306,11 +322,12 @@ Partial Public Class FrmEdit
             ' Only y0 follows the mouse. The right edge stays at X1Sel.
             If What2Do = 15 Then  ' resize top/right
                 x1 = X1Sel
-                y0 = XYCalc(Y, 1, y1 - 9)
+                y0 = XYCalc(Y, HFht + 1, y1 - 9)
                 If x1 <> OldX Or y0 <> OldY Then
                     g = System.Drawing.Graphics.FromImage(BackDrag)
                     g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
-                    g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, y0, X1Sel - X0Sel, Y1Sel - y0))
+                    DrawHatchFrame(g, New Rectangle(x0, y0, X1Sel - X0Sel, Y1Sel - y0))
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x1 : OldY = y0
@@ -327,10 +344,11 @@ Partial Public Class FrmEdit
                     ' Modes 1, 7, 9 and 10 use the normalised frame. Modes 11 and 12 draw from
                     ' x0,y0 as is, so an up or left drag gives them a negative width or height.
                     If What2Do = 1 Or What2Do = 7 Or What2Do = 9 Or What2Do = 10 Then
-                        g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(vpX, vpY, Wid, Hgt))
+                        DrawHatchFrame(g, New Rectangle(vpX, vpY, Wid, Hgt))
                     Else
-                        g.DrawRectangle(New System.Drawing.Pen(New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(x0, y0, x1 - x0, y1 - y0))
+                        DrawHatchFrame(g, New Rectangle(x0, y0, x1 - x0, y1 - y0))
                     End If
+                    g.Dispose()
                     CanE.Refresh()
                 End If
                 OldX = x1 : OldY = y1
@@ -353,10 +371,10 @@ Partial Public Class FrmEdit
 
             End If
 
-            ' This test runs after every mode. Mode 8 sets x1 and y1 but not OldX/OldY, so it
+            ' This test runs after every mode except 14 to 18. Mode 8 sets x1 and y1 but not OldX/OldY, so it
             ' reaches this preview. Blocks above that end with OldX = x1 : OldY = y1 leave it
             ' false.
-            If x1 <> OldX Or y1 <> OldY Then
+            If (What2Do < 14 Or What2Do > 18) AndAlso (x1 <> OldX Or y1 <> OldY) Then
                 g = System.Drawing.Graphics.FromImage(BackDrag)
                 g.DrawImage(BackNT, New System.Drawing.Point(0, 0))
 
@@ -388,9 +406,16 @@ Partial Public Class FrmEdit
                 End If
 
                 OldX = x1 : OldY = y1
+                g.Dispose()
                 CanE.Refresh()
             End If
         End If
+    End Sub
+
+    Private Sub DrawHatchFrame(ByVal g As System.Drawing.Graphics, ByVal r As Rectangle)
+        Using hb As New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black), p As New System.Drawing.Pen(hb)
+            g.DrawRectangle(p, r)
+        End Using
     End Sub
 
 End Class
