@@ -22,6 +22,7 @@ Partial Public Class FrmEdit
 
         G = Graphics.FromImage(DlgBitmap.BckBit)
         G.DrawImage(p, New PointF(0, 0))
+        G.Dispose()
         ' Written as undo step 0 before p is disposed below, because it cannot be saved
         ' afterwards.
         p.Save(ItemsPath & "UndoBitmap0.bmp")
