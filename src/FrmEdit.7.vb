@@ -237,8 +237,8 @@ Partial Public Class FrmEdit
 
             If What2Do = 9 Then 'Bitmap object
                 ' A tiny drag gives a page-sized picture inset by 4 pixels, keeping clear of the
-                ' HFht bands.
-                If x1 - x0 < 20 And y1 - y0 < 10 Then
+                ' HFht bands. So does a drag with no width or height, which Bitmap cannot take.
+                If (x1 - x0 < 20 And y1 - y0 < 10) Or x1 <= x0 Or y1 <= y0 Then
                     x0 = 4 : y0 = HFht + 4 : x1 = CanE.Width - 8 : y1 = CanE.Height - HFht - 8
                 End If
                 ObjPtr = PtrToNextFreeObject(SelPage - 1)
@@ -254,9 +254,11 @@ Partial Public Class FrmEdit
                 _PictureBox.Image = _Bitmap
                 _BitmapGraphics = Graphics.FromImage(_Bitmap)
                 _BitmapGraphics.Clear(System.Drawing.Color.White)
+                _BitmapGraphics.Dispose()
                 _PictureBox.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
                 Suffix(SelPage - 1, ObjPtr) = ".bmp"
                 InitDlgBitmap(_PictureBox.Image)
+                _PictureBox.Dispose()
                 For I = 0 To 9 : ToolBar1.Buttons(I).Pushed = IIf(I = 0, True, False) : Next
                 What2Do = 0 : DeSelectAll()
             End If
