@@ -9,15 +9,21 @@ Partial Public Class FrmEdit
         If MultiSel <= 0 Then Exit Sub
         If TextIsEdited = 1 Then Exit Sub
         OldTimerMode = Not OldTimerMode
-        With CanE.CreateGraphics
+        Using gTick As Graphics = CanE.CreateGraphics
+        With gTick
             If OldTimerMode = True Then
                 ' DrawRectangle covers width + 1 pixels, so the - 1 keeps the outline between
                 ' X0Sel and X1Sel - 1.
-                .DrawRectangle(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black)), New Rectangle(X0Sel, Y0Sel, X1Sel - X0Sel - 1, Y1Sel - Y0Sel - 1))
+                Using hb As New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.White, Color.Black), pn As New Pen(hb)
+                    .DrawRectangle(pn, New Rectangle(X0Sel, Y0Sel, X1Sel - X0Sel - 1, Y1Sel - Y0Sel - 1))
+                End Using
             Else
-                .DrawRectangle(New Pen(New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.Black, Color.White)), New Rectangle(X0Sel, Y0Sel, X1Sel - X0Sel - 1, Y1Sel - Y0Sel - 1))
+                Using hb As New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, Color.Black, Color.White), pn As New Pen(hb)
+                    .DrawRectangle(pn, New Rectangle(X0Sel, Y0Sel, X1Sel - X0Sel - 1, Y1Sel - Y0Sel - 1))
+                End Using
             End If
         End With
+        End Using
     End Sub
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         Rotation(90)
@@ -51,6 +57,7 @@ Partial Public Class FrmEdit
         If wenkel = 180 Then CanM.Image.RotateFlip(RotateFlipType.Rotate180FlipNone)
         CanM.Refresh()
         CanM.Image.Save(ItemsPath & "PMB" & LTrim(Str(100 * (SelPage - 1) + ObjPtr)) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+        gr.Dispose() : CanM.Dispose() : bmp.Dispose()
         Suffix(SelPage - 1, ObjPtr) = ".bmp"
         TBImg.Buttons(2).Pushed = False : Repaint()
     End Sub
@@ -80,10 +87,10 @@ Partial Public Class FrmEdit
         If ObjIs(SelPage - 1, ObjPtr) = 2 Then
             ' A text object holding nothing, or only a line break, is dropped by setting its type
             ' to 0.
-            If EdF.Text <> "" And EdF.Text <> vbCr Then
+            If EdF.Text <> "" And EdF.Text <> vbLf Then
                 ' Makes the text end in a line break by replacing the last character with itself
                 ' plus vbCr.
-                If Microsoft.VisualBasic.Right(EdF.Text, 1) <> vbCr Then
+                If Microsoft.VisualBasic.Right(EdF.Text, 1) <> vbLf Then
                     EdF.SelectionStart = Len(EdF.Text) - 1
                     EdF.SelectionLength = 1
                     EdF.SelectedText = EdF.SelectedText & vbCr
@@ -99,7 +106,7 @@ Partial Public Class FrmEdit
             ' file is saved in both cases.
             If EdF.Text <> "" Then
                 ObjDt(SelPage - 1, ObjPtr) = "1"
-                If Microsoft.VisualBasic.Right(EdF.Text, 1) <> vbCr Then
+                If Microsoft.VisualBasic.Right(EdF.Text, 1) <> vbLf Then
                     EdF.SelectionStart = Len(EdF.Text) - 1
                     EdF.SelectionLength = 1
                     EdF.SelectedText = EdF.SelectedText & vbCr
@@ -273,7 +280,7 @@ Partial Public Class FrmEdit
                 ' Setting jj = 0 ends the search, because Next then steps jj to -1.
                 If ObjIs(SelPage - 1, jj) <> 0 Then locptr = jj : jj = 0
             Next jj
-            Call Swap(locptr) : ObjPtr = locptr
+            If locptr <> ObjPtr Then Call Swap(locptr) : ObjPtr = locptr
             X0Sel = ObjX0(SelPage - 1, ObjPtr) : X1Sel = ObjX1(SelPage - 1, ObjPtr)
             Y0Sel = ObjY0(SelPage - 1, ObjPtr) : Y1Sel = ObjY1(SelPage - 1, ObjPtr)
         End If
