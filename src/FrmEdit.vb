@@ -73,7 +73,7 @@ Partial Public Class FrmEdit
     ''' </summary>
     Sub InitBackDrag()
         BackDrag = New Bitmap(MaxPrWidth, MaxPrHeight)
-        BackDragBox.Image = BackNT
+        BackDragBox.Image = BackDrag
     End Sub
 #End Region
 
