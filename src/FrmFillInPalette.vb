@@ -145,58 +145,69 @@ gehju2:
         ZCan.Image = ZBMP
         ZG = Graphics.FromImage(ZBMP)
         ZG.Clear(Farw(4))
-        ZG.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, ZBMP.Width, ZBMP.Height))
+        ZG.DrawRectangle(Pens.Black, New Rectangle(0, 0, ZBMP.Width, ZBMP.Height))
 
         For j = 0 To 3 'Vordergrundpalette
             For i = 0 To 9
-                ZG.DrawRectangle(New Pen(Color.Black), New Rectangle(4 + i * 22, 4 + j * 22, 18, 18)) 'Rahmen
-                ZG.FillRectangle(New TextureBrush(MakeColorMuster(i + 10 * j, c1, c2)), New Rectangle(5 + i * 22, 5 + j * 22, 17, 17))
+                ZG.DrawRectangle(Pens.Black, New Rectangle(4 + i * 22, 4 + j * 22, 18, 18)) 'Rahmen
+                Using cellBrush As New TextureBrush(MakeColorMuster(i + 10 * j, c1, c2))
+                    ZG.FillRectangle(cellBrush, New Rectangle(5 + i * 22, 5 + j * 22, 17, 17))
+                End Using
                 ' The selected cell gets two extra frames drawn just outside its border.
                 If Palette = (i + 10 * j + 1) Then 'Als geklickt kennzeichnen
-                    ZG.DrawRectangle(New Pen(Farw(10)), New Rectangle(3 + i * 22, 3 + j * 22, 20, 20))
-                    ZG.DrawRectangle(New Pen(Color.Blue), New Rectangle(2 + i * 22, 2 + j * 22, 22, 22)) 'Rahmen
+                    Using selPen As New Pen(Farw(10))
+                        ZG.DrawRectangle(selPen, New Rectangle(3 + i * 22, 3 + j * 22, 20, 20))
+                    End Using
+                    ZG.DrawRectangle(Pens.Blue, New Rectangle(2 + i * 22, 2 + j * 22, 22, 22)) 'Rahmen
                 End If
             Next i
         Next j
         CanPal.BackgroundImage = ZBMP
 
+        ZG.Dispose()
         ZBMP = New Bitmap(224, 92) 'Gradientenpalette
         ZCan.Image = ZBMP
         ZG = Graphics.FromImage(ZBMP)
         ZG.Clear(Farw(4))
-        ZG.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, ZBMP.Width, ZBMP.Height))
+        ZG.DrawRectangle(Pens.Black, New Rectangle(0, 0, ZBMP.Width, ZBMP.Height))
 
         For j = 0 To 2
             For i = 0 To 6
-                ZG.DrawRectangle(New Pen(Color.Black), New Rectangle(5 + i * 31, 4 + j * 29, 28, 26)) 'Rahmen
+                ZG.DrawRectangle(Pens.Black, New Rectangle(5 + i * 31, 4 + j * 29, 28, 26)) 'Rahmen
                 GradPath(ZG, j * 7 + i, c1, c2, New RectangleF(6 + i * 31, 5 + j * 29, 27, 25), 10)
                 If Gradient = (i + 7 * j + 1) Then 'Als geklickt kennzeichnen
-                    ZG.DrawRectangle(New Pen(Farw(10)), New Rectangle(4 + i * 31, 3 + j * 29, 30, 28))
-                    ZG.DrawRectangle(New Pen(Color.Blue), New Rectangle(3 + i * 31, 2 + j * 29, 32, 30)) 'Rahmen
+                    Using selPen As New Pen(Farw(10))
+                        ZG.DrawRectangle(selPen, New Rectangle(4 + i * 31, 3 + j * 29, 30, 28))
+                    End Using
+                    ZG.DrawRectangle(Pens.Blue, New Rectangle(3 + i * 31, 2 + j * 29, 32, 30)) 'Rahmen
                 End If
 
             Next i
         Next j
         CanGrad.BackgroundImage = ZBMP
 
+        ZG.Dispose()
         ZBMP = New Bitmap(224, 125) 'Musterpalette
         ZCan.Image = ZBMP
         ZG = Graphics.FromImage(ZBMP)
         ZG.Clear(Farw(4))
-        ZG.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, ZBMP.Width, ZBMP.Height))
+        ZG.DrawRectangle(Pens.Black, New Rectangle(0, 0, ZBMP.Width, ZBMP.Height))
         For j = 0 To 3
             For i = 0 To 5
                 ZG.DrawImage(MusterImage(i + 6 * j), New Rectangle(6 + i * 36, 4 + j * 30, 32, 26), New Rectangle(0, 0, 29, 26), GraphicsUnit.Pixel)
-                ZG.DrawRectangle(New Pen(Color.Black), New Rectangle(6 + i * 36, 4 + j * 30, 32, 26)) 'Rahmen
+                ZG.DrawRectangle(Pens.Black, New Rectangle(6 + i * 36, 4 + j * 30, 32, 26)) 'Rahmen
                 If Muster = (i + 6 * j + 1) Then 'Als geklickt kennzeichnen
-                    ZG.DrawRectangle(New Pen(Farw(10)), New Rectangle(5 + i * 36, 3 + j * 30, 31, 28))
-                    ZG.DrawRectangle(New Pen(Color.Blue), New Rectangle(4 + i * 36, 2 + j * 30, 33, 30)) 'Rahmen
+                    Using selPen As New Pen(Farw(10))
+                        ZG.DrawRectangle(selPen, New Rectangle(5 + i * 36, 3 + j * 30, 31, 28))
+                    End Using
+                    ZG.DrawRectangle(Pens.Blue, New Rectangle(4 + i * 36, 2 + j * 30, 33, 30)) 'Rahmen
                 End If
 
             Next i
         Next j
         SelFillGrad.BackgroundImage = ZBMP
 
+        ZG.Dispose()
         ZBMP = New Bitmap(CanSample.Width, CanSample.Height) 'PatternSample
         ZCan.Image = ZBMP
         ZG = Graphics.FromImage(ZBMP)
@@ -213,8 +224,10 @@ gehju2:
         ' only when neither a texture nor a gradient is set.
         If Muster = 0 And Gradient = 0 Then 'Standart-Palette
             If Palette > 0 Then
-                ZG.FillRectangle(New TextureBrush(MakeColorMuster(Palette - 1, c1, c2)), New Rectangle(0, 0, CanSample.Width, CanSample.Height))
-                BMPG.FillRectangle(New TextureBrush(MakeColorMuster(Palette - 1, c1, c2)), New Rectangle(0, 0, BckgrdPat.Width, BckgrdPat.Height))
+                Using sampleBrush As New TextureBrush(MakeColorMuster(Palette - 1, c1, c2))
+                    ZG.FillRectangle(sampleBrush, New Rectangle(0, 0, CanSample.Width, CanSample.Height))
+                    BMPG.FillRectangle(sampleBrush, New Rectangle(0, 0, BckgrdPat.Width, BckgrdPat.Height))
+                End Using
             End If
 
         End If
@@ -232,8 +245,10 @@ gehju2:
             GradPath(ZG, Gradient - 1, c1, c2, New RectangleF(0, 0, CanSample.Width, CanSample.Height), 10)
             GradPath(BMPG, Gradient - 1, c1, c2, New RectangleF(0, 0, BckgrdPat.Width, BckgrdPat.Height), 10)
         End If
-        ZG.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, ZBMP.Width - 1, ZBMP.Height - 1))
+        ZG.DrawRectangle(Pens.Black, New Rectangle(0, 0, ZBMP.Width - 1, ZBMP.Height - 1))
         CanSample.BackgroundImage = ZBMP
+        ZG.Dispose()
+        BMPG.Dispose()
     End Sub
 
     Private Sub CanPal_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CanPal.MouseDown
@@ -246,6 +261,7 @@ gehju2:
             Dim xp As Integer = x + y * 10
             If xp >= 0 And xp < 40 Then
                 Palette = xp + 1
+                OldPatternGrad = 0
                 Muster = 0
                 Gradient = 0
                 CanCol.BackgroundImage = MakeColorPalette(c1) 'Farbpalette aufmachen
@@ -264,6 +280,7 @@ gehju2:
         If x < 7 And y < 3 Then
             ' This gives values 1 to 21, matching GradPath index j*7 + i plus one.
             Gradient = x + y * 7 + 1
+            OldPatternGrad = 0
             Muster = 0
             Palette = 0
             CanCol.BackgroundImage = MakeColorPalette(c1) 'Farbpalette aufmachen
