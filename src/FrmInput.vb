@@ -27,7 +27,7 @@ Public Class FrmInput
 
         FsoTg = CreateObject("Scripting.FileSystemObject")
         TeoPictsFolderPath = DocPath & "\Teo pictures\" & EdFLibName.Text
-        If modus = 0 Then 'nieuwe lib aanmaken
+        If modus = 0 And Len(EdFLibName.Text) > 0 Then 'nieuwe lib aanmaken
             If Not FsoTg.FolderExists(TeoPictsFolderPath) Then FsoTg.CreateFolder(TeoPictsFolderPath)
             DlgTeoSound.BvbTeoPictLib.Text = EdFLibName.Text
             DlgTeoSound.BvbLibRename.Enabled = True

@@ -362,10 +362,13 @@ Public Class SoundTests
     End Sub
 
     <Fact>
-    Public Sub PictureLibrariesAreCreatedRenamedAndDeletedButNotRenamedToNothing()
+    Public Sub PictureLibrariesAreCreatedRenamedAndDeletedButNotCreatedOrRenamedWithoutAName()
         Dim Libraries As String = Path.Combine(Home, "MiniBook files", "Teo pictures")
         OpenTeo()
         Try
+            LibraryButton(DlgTeoSound.BvbLibCreate, "")
+            Assert.Equal("Standard", Ui(Function() DlgTeoSound.BvbTeoPictLib.Text))
+            Assert.False(Ui(Function() DlgTeoSound.BvbLibDelete.Enabled))
             LibraryButton(DlgTeoSound.BvbLibCreate, "Birds")
             Assert.True(Directory.Exists(Path.Combine(Libraries, "Birds")))
             Assert.Contains("Birds", Ui(Function() DlgTeoSound.BvbTeoPictLib.Items.Cast(Of String)().ToArray()))
