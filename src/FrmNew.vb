@@ -53,7 +53,7 @@ Public Class FrmNew
             If RoB4.Checked Then CBox.Text = 4
             If RoB5.Checked Then CBox.Text = 8
         End If
-        EdfName.Focus()
+        If Not CBox.Focused Then EdfName.Focus()
     End Sub
     Private Sub GrB1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GrB1.Enter
     End Sub
