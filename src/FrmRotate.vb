@@ -36,7 +36,9 @@ Public Class FrmRotate
             AH = SrcPict.Width * Math.Cos(angleRad) + SrcPict.Height * Math.Sin(angleRad)
             AW = SrcPict.Width * Math.Sin(angleRad) + SrcPict.Height * Math.Cos(angleRad)
         End If
+        Dim OldPict As Bitmap = RotPict
         RotPict = New Bitmap(AW, AH)
+        If Not OldPict Is SrcPict Then OldPict.Dispose()
         gdest = Graphics.FromImage(RotPict)
         gdest.Clear(Color.White)
         If Angle >= 0 And Angle <= 90 Then
@@ -61,6 +63,7 @@ Public Class FrmRotate
             gdest.RotateTransform(360 - Angle)
         End If
         gdest.DrawImage(SrcPict, New Point(0, 0))
+        gdest.Dispose()
         InitCanvas()
         WasRotated = True
         Me.CmdUndo.Enabled = True
@@ -100,10 +103,13 @@ Public Class FrmRotate
 
         aw = xx
         ah = yy
+        Dim OldPrev As Image = Me.CanPrev.Image
         dpict = New Bitmap(Me.CanPrev.Width, Me.CanPrev.Height)
         Me.CanPrev.Image = dpict
+        If Not OldPrev Is Nothing Then OldPrev.Dispose()
         g = Graphics.FromImage(dpict)
         g.DrawImage(RotPict, New Rectangle((Me.CanPrev.Width - aw) / 2 - 1, (Me.CanPrev.Height - ah) / 2 - 1, aw, ah))
+        g.Dispose()
         Me.CanPrev.Refresh()
         Me.Canvas2.Refresh()
     End Sub
@@ -163,6 +169,7 @@ Public Class FrmRotate
         Dim angleRad As Double
         Dim angle2 As Double
         Dim angle3 As Double
+        Dim greenPen As New Pen(Color.FromArgb(0, 155, 0))
         angle2 = 5.8195376981795865
         angle3 = 3.6052402625897932
         ' Negating the angle makes screen rotation counter-clockwise; at 90 the pointer ends at y
@@ -171,11 +178,11 @@ Public Class FrmRotate
         g = e.Graphics
         g.DrawImage(DataForm.AnglePict.Image, New Rectangle(0, 0, DataForm.AnglePict.Image.Width, DataForm.AnglePict.Image.Height))
         ' The 36x18 outline is centred on the pivot at (54, 41).
-        g.DrawRectangle(New Pen(Color.Blue), New Rectangle(36, 32, 36, 18))
+        g.DrawRectangle(Pens.Blue, New Rectangle(36, 32, 36, 18))
         x1 = 54 + 20 * Math.Cos(angleRad + angle2)
         y1 = 41 + 20 * Math.Sin(angleRad + angle2)
         x2 = 54 + 20 * Math.Cos(angleRad + angle3)
-        y2 = 41 + 21 * Math.Sin(angleRad + angle3)
+        y2 = 41 + 20 * Math.Sin(angleRad + angle3)
         x3 = 54 - 20 * Math.Cos(angleRad + angle2)
         y3 = 41 - 20 * Math.Sin(angleRad + angle2)
         x4 = 54 - 20 * Math.Cos(angleRad + angle3)
@@ -183,32 +190,34 @@ Public Class FrmRotate
 
         ' Right angles are drawn axis-aligned rather than from the rounded trigonometry.
         If Val(Me.TxtAngle.Text) = 180 Then
-            g.DrawRectangle(New Pen(Color.FromArgb(0, 155, 0)), New Rectangle(36, 32, 36, 18))
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), 54, 41, 28, 41)
+            g.DrawRectangle(greenPen, New Rectangle(36, 32, 36, 18))
+            g.DrawLine(greenPen, 54, 41, 28, 41)
         ElseIf Val(Me.TxtAngle.Text) = 0 Then
-            g.DrawRectangle(New Pen(Color.FromArgb(0, 155, 0)), New Rectangle(36, 32, 36, 18))
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), 54, 41, 80, 41)
+            g.DrawRectangle(greenPen, New Rectangle(36, 32, 36, 18))
+            g.DrawLine(greenPen, 54, 41, 80, 41)
         ElseIf Val(Me.TxtAngle.Text) = 270 Then
-            g.DrawRectangle(New Pen(Color.FromArgb(0, 155, 0)), New Rectangle(45, 23, 18, 36))
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), 54, 41, 54, 67)
+            g.DrawRectangle(greenPen, New Rectangle(45, 23, 18, 36))
+            g.DrawLine(greenPen, 54, 41, 54, 67)
         ElseIf Val(Me.TxtAngle.Text) = 90 Then
-            g.DrawRectangle(New Pen(Color.FromArgb(0, 155, 0)), New Rectangle(45, 23, 18, 36))
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), 54, 41, 54, 15)
+            g.DrawRectangle(greenPen, New Rectangle(45, 23, 18, 36))
+            g.DrawLine(greenPen, 54, 41, 54, 15)
         Else
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), x1, y1, x2, y2)
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), x2, y2, x3, y3)
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), x3, y3, x4, y4)
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), x4, y4, x1, y1)
+            g.DrawLine(greenPen, x1, y1, x2, y2)
+            g.DrawLine(greenPen, x2, y2, x3, y3)
+            g.DrawLine(greenPen, x3, y3, x4, y4)
+            g.DrawLine(greenPen, x4, y4, x1, y1)
             x1 = 54 + 26 * Math.Cos(angleRad)
             y1 = 41 + 26 * Math.Sin(angleRad)
-            g.DrawLine(New Pen(Color.FromArgb(0, 155, 0)), 54, 41, x1, y1)
+            g.DrawLine(greenPen, 54, 41, x1, y1)
         End If
-        g.DrawLine(New Pen(Color.Blue), 52, 41, 56, 41)
-        g.DrawLine(New Pen(Color.Blue), 54, 39, 54, 43)
+        g.DrawLine(Pens.Blue, 52, 41, 56, 41)
+        g.DrawLine(Pens.Blue, 54, 39, 54, 43)
+        greenPen.Dispose()
 
     End Sub
 
     Private Sub CmdUndo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdUndo.Click
+        If Not RotPict Is SrcPict Then RotPict.Dispose()
         RotPict = SrcPict
         InitCanvas()
         ' Setting Value in code raises no Scroll event, so the label is set here directly.
