@@ -326,8 +326,8 @@ Public Class FrmTextPalette
                 Dim AnfangSelStart, AnfangSelLen As Integer
                 Dim theFont As Font
                 theFont = ActiveWastefield.SelectionFont
-                ' The new font takes only the name and the slider size.
-                ActiveWastefield.SelectionFont = New System.Drawing.Font(theFont.Name, Val(LblFontSize.Text))
+                ' The new font takes the name and style of the selection and the slider size.
+                ActiveWastefield.SelectionFont = New System.Drawing.Font(theFont.Name, CSng(Val(LblFontSize.Text)), theFont.Style)
                 AnfangSelStart = ActiveWastefield.SelectionStart
                 AnfangSelLen = ActiveWastefield.SelectionStart + ActiveWastefield.SelectionLength
 
