@@ -70,9 +70,12 @@ Public Class FrmVariations
         ' Modus 1 replaces the full-size result pNew and repaints the main view. Any other value
         ' draws a centred preview into c.
         If modus = 1 Then
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             Dim g As Graphics = Graphics.FromImage(pNew)
             g.DrawImage(OriginalBm, 0, 0)
+            g.Dispose()
+            OriginalBm.Dispose()
             CanScroll.Refresh()
             Exit Sub
         Else
@@ -81,9 +84,12 @@ Public Class FrmVariations
 
             Dim g As Graphics = Graphics.FromImage(RetTempBm)
             g.DrawImage(OriginalBm, 0, 0)
-            g.FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
+            g.FillRectangle(Brushes.Black, New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
             ' Centres the thumbnail on black. An 80x60 thumbnail is drawn at (0, 10).
             g.DrawImage(OriginalBm, (CanPrev0.Width - OriginalBm.Width) \ 2, (CanPrev0.Height - OriginalBm.Height) \ 2)
+            g.Dispose()
+            OriginalBm.Dispose()
+            If c.BackgroundImage IsNot Nothing Then c.BackgroundImage.Dispose()
             c.BackgroundImage = RetTempBm
         End If
 
@@ -110,9 +116,12 @@ Public Class FrmVariations
         Next y
 
         If modus = 1 Then
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             Dim g As Graphics = Graphics.FromImage(pNew)
             g.DrawImage(OriginalBm, 0, 0)
+            g.Dispose()
+            OriginalBm.Dispose()
             CanScroll.Refresh()
             Exit Sub
         Else
@@ -121,8 +130,11 @@ Public Class FrmVariations
 
             Dim g As Graphics = Graphics.FromImage(RetTempBm)
             g.DrawImage(OriginalBm, 0, 0)
-            g.FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
+            g.FillRectangle(Brushes.Black, New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
             g.DrawImage(OriginalBm, (CanPrev0.Width - OriginalBm.Width) \ 2, (CanPrev0.Height - OriginalBm.Height) \ 2)
+            g.Dispose()
+            OriginalBm.Dispose()
+            If c.BackgroundImage IsNot Nothing Then c.BackgroundImage.Dispose()
             c.BackgroundImage = RetTempBm
         End If
 
@@ -150,9 +162,12 @@ Public Class FrmVariations
         Next y
 
         If modus = 1 Then
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             Dim g As Graphics = Graphics.FromImage(pNew)
             g.DrawImage(OriginalBm, 0, 0)
+            g.Dispose()
+            OriginalBm.Dispose()
             CanScroll.Refresh()
             Exit Sub
         Else
@@ -162,8 +177,11 @@ Public Class FrmVariations
 
             Dim g As Graphics = Graphics.FromImage(RetTempBm)
             g.DrawImage(OriginalBm, 0, 0)
-            g.FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
+            g.FillRectangle(Brushes.Black, New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
             g.DrawImage(OriginalBm, (CanPrev0.Width - OriginalBm.Width) \ 2, (CanPrev0.Height - OriginalBm.Height) \ 2)
+            g.Dispose()
+            OriginalBm.Dispose()
+            If c.BackgroundImage IsNot Nothing Then c.BackgroundImage.Dispose()
             c.BackgroundImage = RetTempBm
         End If
 
@@ -204,9 +222,12 @@ Public Class FrmVariations
         Next
 
         If modus = 1 Then
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             TempBm = Graphics.FromImage(pNew)
             TempBm.DrawImage(OriginalBm, 0, 0)
+            TempBm.Dispose()
+            OriginalBm.Dispose()
             CanScroll.Refresh()
             Exit Sub
         Else
@@ -215,8 +236,11 @@ Public Class FrmVariations
 
             Dim g As Graphics = Graphics.FromImage(RetTempBm)
             g.DrawImage(OriginalBm, 0, 0)
-            g.FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
+            g.FillRectangle(Brushes.Black, New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
             g.DrawImage(OriginalBm, (CanPrev0.Width - OriginalBm.Width) \ 2, (CanPrev0.Height - OriginalBm.Height) \ 2)
+            g.Dispose()
+            OriginalBm.Dispose()
+            If c.BackgroundImage IsNot Nothing Then c.BackgroundImage.Dispose()
             c.BackgroundImage = RetTempBm
         End If
 
@@ -309,9 +333,12 @@ Public Class FrmVariations
         Next
 
         If modus = 1 Then
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             TempBm = Graphics.FromImage(pNew)
             TempBm.DrawImage(OriginalBm, 0, 0)
+            TempBm.Dispose()
+            OriginalBm.Dispose()
             CanScroll.Refresh()
             Exit Sub
         Else
@@ -320,8 +347,11 @@ Public Class FrmVariations
 
             Dim g As Graphics = Graphics.FromImage(RetTempBm)
             g.DrawImage(OriginalBm, 0, 0)
-            g.FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
+            g.FillRectangle(Brushes.Black, New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
             g.DrawImage(OriginalBm, (CanPrev0.Width - OriginalBm.Width) \ 2, (CanPrev0.Height - OriginalBm.Height) \ 2)
+            g.Dispose()
+            OriginalBm.Dispose()
+            If c.BackgroundImage IsNot Nothing Then c.BackgroundImage.Dispose()
             c.BackgroundImage = RetTempBm
         End If
 
@@ -377,11 +407,15 @@ Public Class FrmVariations
                 OriginalBm.SetPixel(x, y, Color.FromArgb(Red, Green, Blue))
             Next
         Next
+        g.Dispose()
 
         If modus = 1 Then
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             g = Graphics.FromImage(pNew)
             g.DrawImage(OriginalBm, 0, 0)
+            g.Dispose()
+            OriginalBm.Dispose()
             CanScroll.Refresh()
             Exit Sub
         Else
@@ -390,8 +424,11 @@ Public Class FrmVariations
 
             g = Graphics.FromImage(RetTempBm)
             g.DrawImage(OriginalBm, 0, 0)
-            g.FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
+            g.FillRectangle(Brushes.Black, New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
             g.DrawImage(OriginalBm, (CanPrev0.Width - OriginalBm.Width) \ 2, (CanPrev0.Height - OriginalBm.Height) \ 2)
+            g.Dispose()
+            OriginalBm.Dispose()
+            If c.BackgroundImage IsNot Nothing Then c.BackgroundImage.Dispose()
             c.BackgroundImage = RetTempBm
         End If
     End Sub
@@ -429,11 +466,15 @@ Public Class FrmVariations
                 OriginalBm.SetPixel(x, y, Color.FromArgb(Red, Green, Blue))
             Next
         Next
+        g.Dispose()
 
         If modus = 1 Then
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             g = Graphics.FromImage(pNew)
             g.DrawImage(OriginalBm, 0, 0)
+            g.Dispose()
+            OriginalBm.Dispose()
             CanScroll.Refresh()
             Exit Sub
         Else
@@ -441,8 +482,11 @@ Public Class FrmVariations
 
             g = Graphics.FromImage(RetTempBm)
             g.DrawImage(OriginalBm, 0, 0)
-            g.FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
+            g.FillRectangle(Brushes.Black, New Rectangle(0, 0, RetTempBm.Width, RetTempBm.Height))
             g.DrawImage(OriginalBm, (CanPrev0.Width - OriginalBm.Width) \ 2, (CanPrev0.Height - OriginalBm.Height) \ 2)
+            g.Dispose()
+            OriginalBm.Dispose()
+            If c.BackgroundImage IsNot Nothing Then c.BackgroundImage.Dispose()
             c.BackgroundImage = RetTempBm
         End If
     End Sub
@@ -459,9 +503,11 @@ Public Class FrmVariations
 
             ' pNew is drawn as a separate copy, so the loaded bitmap can be disposed and its file
             ' released.
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             g = Graphics.FromImage(pNew)
             g.DrawImage(Workpict, New Point(0, 0))
+            g.Dispose()
             ' The restored step is written to the page's picture file at once, not only on OK.
             Workpict.Save(ItemsPath + "PMB" + LTrim(Str(100 * (SelPage - 1) + ObjPtr)) + ".bmp")
             Workpict.Dispose()
@@ -483,9 +529,11 @@ Public Class FrmVariations
 
             ' pNew is drawn as a separate copy, so the loaded bitmap can be disposed and its file
             ' released.
+            pNew.Dispose()
             pNew = New Bitmap(Workpict.Width, Workpict.Height)
             g = Graphics.FromImage(pNew)
             g.DrawImage(Workpict, New Point(0, 0))
+            g.Dispose()
             ' The restored step is written to the page's picture file at once, not only on OK.
             Workpict.Save(ItemsPath + "PMB" + LTrim(Str(100 * (SelPage - 1) + ObjPtr)) + ".bmp")
 
@@ -518,9 +566,11 @@ Public Class FrmVariations
         End If
 
         ' Preview filters read Workpict, so the thumbnail must exist before the calls below.
+        If Workpict IsNot Nothing Then Workpict.Dispose()
         Workpict = New Bitmap(WorkpictW, Workpicth)
         g = Graphics.FromImage(Workpict)
         g.DrawImage(pNew, New Rectangle(0, 0, Workpict.Width, Workpict.Height), New Rectangle(0, 0, pNew.Width, pNew.Height), GraphicsUnit.Pixel)
+        g.Dispose()
 
         ' Colour filters take modus before the delta. Brightness, contrast and sharpen take the
         ' factor before modus.
