@@ -2,7 +2,7 @@ Partial Module Module1
 
     Public Sub LoadMiniBook(ByVal wou As String, ByVal waat As String)
         Dim R, G, B As Byte
-        Dim TypF, TMP, WaitText As String
+        Dim TypF, TMP, WaitText, Kept As String
         Dim What As Byte
         Dim Lnth, [oF], nF, I, J, K As Integer
         Dim FileLength, Bull As Long
@@ -141,6 +141,7 @@ Partial Module Module1
                         ' only through this table, and any byte not listed is dropped from the
                         ' text.
                         TMP = ""
+                        Kept = ""
                         For K = 0 To Lnth - 1
                             FileGet(nF, What)
                             If What > 127 Then
@@ -166,6 +167,12 @@ Partial Module Module1
                                 If What = 178 Then TMP = TMP & Chr(243)
                             Else
                                 TMP = TMP & Chr(What)
+                            End If
+                            If Len(TMP) = K Then
+                                TMP = TMP & " "
+                                Kept = Kept & "0"
+                            Else
+                                Kept = Kept & "1"
                             End If
                         Next K
 
@@ -216,6 +223,13 @@ Partial Module Module1
                             Lnth = Get2Bytes(nF)
                         Next K
 
+                        For K = Len(Kept) - 1 To 0 Step -1
+                            If Mid(Kept, K + 1, 1) = "0" Then
+                                MainForm.EdFM.SelectionStart = K
+                                MainForm.EdFM.SelectionLength = 1
+                                MainForm.EdFM.SelectedText = ""
+                            End If
+                        Next K
                         FileClose(nF)
                         MainForm.EdFM.Enabled = False
                         ' The raw item file is replaced by the RichTextBox contents under the same
@@ -337,7 +351,7 @@ Partial Module Module1
         Dim What As Byte
 
         FileGet(Fnumber, What)
-        Get4Bytes = 16777216 * What
+        Get4Bytes = 16777216L * What
         FileGet(Fnumber, What)
         Get4Bytes = Get4Bytes + 65536 * What
         FileGet(Fnumber, What)
@@ -377,6 +391,7 @@ Partial Module Module1
                 pb.Width = p.Width / rey
                 pb.Height = p.Height / rey
             End If
+            pb.Image = New Bitmap(p, pb.Width, pb.Height)
 
             pb.SizeMode = PictureBoxSizeMode.StretchImage
         End If
@@ -388,11 +403,11 @@ Partial Module Module1
         Suffix(page - 1, ObjPtr) = ".bmp"
         SelObj(ObjPtr) = 1
         If LockedPaste = True Then
-            ' The locked size is taken as a percentage of the original image. For example,
+            ' The locked size is taken as a percentage of the saved image. For example,
             ' LockedX=50 on an 800-wide picture gives 400.
-            ReCenter(page - 1, ObjPtr, p.Width * LockedX / 100, p.Height * LockedY / 100)
+            ReCenter(page - 1, ObjPtr, pb.Image.Width * LockedX / 100, pb.Image.Height * LockedY / 100)
         Else
-            ReCenter(page - 1, ObjPtr, p.Width, p.Height)
+            ReCenter(page - 1, ObjPtr, pb.Image.Width, pb.Image.Height)
         End If
         ObjDt(page - 1, ObjPtr) = "0"
         Draw2Pict(page - 1)

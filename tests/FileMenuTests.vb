@@ -172,7 +172,8 @@ Public Class FileMenuTests
         Assert.Equal(Saved, PageData())
         Assert.Equal(".mp3", Ui(Function() Suffix(1, 1)))
         Using Pict As Image = Image.FromFile(Items & "/PMB0.jpg")
-            Assert.Equal(New Size(1200, 900), Pict.Size)
+            ' AddPicture fits the 1200x900 picture within 1100 pixels.
+            Assert.Equal(New Size(1100, 825), Pict.Size)
         End Using
     End Sub
 
