@@ -141,6 +141,7 @@ Partial Module Module1
         t = FreeFile()
         ' Ecriture du fichier de donnees
         FileOpen(t, DocPath & "\Export data\MB Data", OpenMode.Binary)
+        Try
         For i = 0 To 23
             u = Len(Header(i))
             ' Each value is written as two bytes, high byte first. For example, 300 is written as
@@ -222,7 +223,9 @@ Partial Module Module1
         FilePut(t, ch)
         ch = u And 255
         FilePut(t, ch)
-        FileClose(t)
+        Finally
+            FileClose(t)
+        End Try
     End Sub
 
     Public Sub DataSave(ByVal wou As String, ByVal vuwou As Integer)
