@@ -43,6 +43,7 @@ Partial Module Module1
             MainForm.EdFM.Enabled = False
             t2p.MakeTransparent(Color.White)
             g.DrawImage(t2p, New RectangleF(x0, y0, dx, dy), New RectangleF(0, 0, t2p.Width, t2p.Height), GraphicsUnit.Pixel)
+            g2.Dispose()
             t2p.Dispose()
         End If
     End Sub
@@ -57,6 +58,7 @@ Partial Module Module1
         Dim oooo As Integer
         nextfile = FreeFile()
         FileOpen(nextfile, wou & "PMB0001", OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
+        Try
         For ii = vuwou To vuwou + 23
             Header(ii) = ExtractString(LineInput(nextfile))
             HeaderF(ii) = Val(LineInput(nextfile))
@@ -77,7 +79,9 @@ Partial Module Module1
             HFht = Val(LineInput(nextfile))
             MaxPage = Val(LineInput(nextfile))
         End If
+        Finally
         FileClose(nextfile)
+        End Try
     End Sub
 
     ''' <summary>
@@ -289,6 +293,9 @@ Partial Module Module1
             pict.Image.Save(ThumB2)
 
         End If
+        gr.Dispose()
+        pict.Dispose()
+        pictBitmap.Dispose()
     End Sub
 
     ''' <summary>
@@ -349,6 +356,10 @@ Partial Module Module1
             strFormat.SetMeasurableCharacterRanges(strRanges)
             stringRegions = g.MeasureCharacterRanges(s, Txtfont, txtRect, strFormat)
             strRect = stringRegions(0).GetBounds(g)
+            For Each rg As Region In stringRegions
+                rg.Dispose()
+            Next
+            strFormat.Dispose()
 
             CharWidth = strRect.Width : CharHeight = strRect.Height
         Else
@@ -391,29 +402,36 @@ Partial Module Module1
         pct.Image = pictBitmap
         gr = Graphics.FromImage(pictBitmap)
         gr.Clear(ModuleInit.Farw(4))
-        gr.DrawRectangle(New Pen(Color.Black), New Rectangle(0, 0, pictBitmap.Width, pictBitmap.Height))
+        gr.DrawRectangle(Pens.Black, New Rectangle(0, 0, pictBitmap.Width, pictBitmap.Height))
         marked = False
         For j = 0 To 4
             For ii = 0 To 5
-                gr.DrawRectangle(New Pen(Color.Black), New Rectangle(5 + ii * 16, 5 + j * 16, 12, 12))
-                gr.FillRectangle(New SolidBrush(ModuleInit.Farw(6 * j + ii)), New Rectangle(6 + ii * 16, 6 + j * 16, 11, 11))
+                gr.DrawRectangle(Pens.Black, New Rectangle(5 + ii * 16, 5 + j * 16, 12, 12))
+                Using br As New SolidBrush(ModuleInit.Farw(6 * j + ii))
+                    gr.FillRectangle(br, New Rectangle(6 + ii * 16, 6 + j * 16, 11, 11))
+                End Using
                 If SelectedColor.ToArgb = ModuleInit.Farw(6 * j + ii).ToArgb Then
                     marked = True
-                    gr.DrawRectangle(New Pen(ModuleInit.Farw(10)), New Rectangle(4 + ii * 16, 4 + j * 16, 14, 14))
-                    gr.DrawRectangle(New Pen(System.Drawing.Color.Blue), New Rectangle(3 + ii * 16, 3 + j * 16, 16, 16))
+                    Using pn As New Pen(ModuleInit.Farw(10))
+                        gr.DrawRectangle(pn, New Rectangle(4 + ii * 16, 4 + j * 16, 14, 14))
+                    End Using
+                    gr.DrawRectangle(Pens.Blue, New Rectangle(3 + ii * 16, 3 + j * 16, 16, 16))
                 End If
             Next ii
 
         Next j
-        gr.FillRectangle(New SolidBrush(Color.Black), New Rectangle(86, 70, 10, 10))
-        gr.FillRectangle(New SolidBrush(Color.Red), New Rectangle(86, 70, 5, 5))
-        gr.FillRectangle(New SolidBrush(Color.Green), New Rectangle(86, 76, 5, 5))
-        gr.FillRectangle(New SolidBrush(Color.Blue), New Rectangle(92, 70, 5, 5))
-        gr.FillRectangle(New SolidBrush(Color.FromArgb(255, 255, 0)), New Rectangle(92, 76, 5, 5))
+        gr.FillRectangle(Brushes.Black, New Rectangle(86, 70, 10, 10))
+        gr.FillRectangle(Brushes.Red, New Rectangle(86, 70, 5, 5))
+        gr.FillRectangle(Brushes.Green, New Rectangle(86, 76, 5, 5))
+        gr.FillRectangle(Brushes.Blue, New Rectangle(92, 70, 5, 5))
+        gr.FillRectangle(Brushes.Yellow, New Rectangle(92, 76, 5, 5))
         If Not marked Then
-            gr.DrawRectangle(New Pen(ModuleInit.Farw(10)), New Rectangle(84, 68, 14, 14))
-            gr.DrawRectangle(New Pen(System.Drawing.Color.Blue), New Rectangle(83, 67, 16, 16))
+            Using pn As New Pen(ModuleInit.Farw(10))
+                gr.DrawRectangle(pn, New Rectangle(84, 68, 14, 14))
+            End Using
+            gr.DrawRectangle(Pens.Blue, New Rectangle(83, 67, 16, 16))
         End If
+        gr.Dispose()
 
         MakeColorPalette = pct.Image
     End Function
