@@ -51,6 +51,7 @@ Partial Module Module1
                 fig.DrawImage(Muster, New Rectangle(i, j, Muster.Width, Muster.Height))
             Next
         Next
+        fig.Dispose()
         FillPicture = PictToFill
     End Function
 
