@@ -26,8 +26,9 @@ Partial Module Module1
                     ' index n selects MusterImage(n-1). A gradient index of -1 or more is drawn as
                     ' well, independent of the pattern.
                     If VectoMuster = 0 And VectoGrad = -1 Then
-                        Dim pT0 As New TextureBrush(MakeColorMuster(OutPal - 1, OutColor, OutColorPal))
-                        g.DrawLine(New Pen(pT0, PenSize), x0, y0, (x0 + dx), (y0 + dy))
+                        Using pT0 As New TextureBrush(MakeColorMuster(OutPal - 1, OutColor, OutColorPal)), pn0 As New Pen(pT0, PenSize)
+                            g.DrawLine(pn0, x0, y0, (x0 + dx), (y0 + dy))
+                        End Using
                     End If
                     If VectoMuster > 0 Then
                         Dim pT0 As New TextureBrush(MusterImage(VectoMuster - 1))
@@ -48,7 +49,7 @@ Partial Module Module1
                         g.DrawLine(New Pen(pT0, PenSize), x0, (y0 + dy), (x0 + dx), y0)
                     End If
                     If VectoGrad > -1 Then
-                        GradPath(g, VectoGrad, OutColor, OutColorPal, New RectangleF(x0, (y0 + dx), x0 + dx, y0), 0)
+                        GradPath(g, VectoGrad, OutColor, OutColorPal, New RectangleF(x0, (y0 + dy), x0 + dx, y0), 0)
                     End If
                 End If
             End If
@@ -247,11 +248,11 @@ Partial Module Module1
                     ' xm0. Example: MaxPrWidth 600, text width 100, page 0 gives xm0 + 496.
                     xp0 = xm0 + ((page + 1) Mod 2) * (MaxPrWidth - tsize.Width - 4)
                     yp0 = ym0
-                    .DrawString(t, f, New SolidBrush(Color.Black), xp0, yp0)
+                    .DrawString(t, f, Brushes.Black, xp0, yp0)
                 Else
                     xp0 = xm0 + (MaxPrWidth - tsize.Width) \ 2
                     yp0 = ym0
-                    .DrawString(t, f, New SolidBrush(Color.Black), xp0, yp0)
+                    .DrawString(t, f, Brushes.Black, xp0, yp0)
                 End If
             End If
             If Footer(page) <> "" Then
@@ -263,13 +264,14 @@ Partial Module Module1
                     xp0 = xm0 + ((page + 1) Mod 2) * (MaxPrWidth - tsize.Width - 4)
                     ' Sits the footer 1 unit above the bottom of the printable height.
                     yp0 = ym0 + MaxPrHeight - tsize.Height - 1
-                    .DrawString(t, f, New SolidBrush(Color.Black), xp0, yp0)
+                    .DrawString(t, f, Brushes.Black, xp0, yp0)
                 Else
                     xp0 = xm0 + (MaxPrWidth - tsize.Width) \ 2
                     yp0 = ym0 + MaxPrHeight - tsize.Height - 1
-                    .DrawString(t, f, New SolidBrush(Color.Black), xp0, yp0)
+                    .DrawString(t, f, Brushes.Black, xp0, yp0)
                 End If
             End If
+            f.Dispose()
         End With
     End Sub
     ' Seitennummer einsetzen
@@ -327,6 +329,7 @@ Partial Module Module1
         With Graphics.FromImage(BackgroundPattern)
             .Clear(Color.White)
             .DrawImage(mbox, New Point(0, 0))
+            .Dispose()
         End With
         ' A bitmap loaded from a file keeps that file open until it is disposed.
         mbox.Dispose()
