@@ -81,7 +81,7 @@ Partial Module Module1
         dy = dy - 1
         ' Corner arcs use boxes 20% of the size; when 20% is 1 pixel or less, nothing is drawn.
         If 0.2F * dx > 1.0F And 0.2F * dy > 1.0F Then
-            Dim Path As New GraphicsPath
+            Using Path As New GraphicsPath
             Path.StartFigure()
             Path.AddArc(New Rectangle(x0, y0, CInt(0.2F * dx), CInt(0.2F * dy)), 180, 90)
             Path.AddArc(New Rectangle(CInt(x0 + 0.8F * dx), y0, CInt(0.2F * dx), CInt(0.2F * dy)), 270, 90)
@@ -93,8 +93,11 @@ Partial Module Module1
             Path.CloseFigure()
 
             ' Fill comes first so the outline is drawn on top.
-            g.FillPath(New SolidBrush(Color.FromArgb(255, 255, 110)), Path)
-            g.DrawPath(New Pen(Color.Black), Path)
+            Using Fill As New SolidBrush(Color.FromArgb(255, 255, 110)), Outline As New Pen(Color.Black)
+                g.FillPath(Fill, Path)
+                g.DrawPath(Outline, Path)
+            End Using
+            End Using
         End If
     End Sub
 
