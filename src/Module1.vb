@@ -254,10 +254,11 @@ Partial Module Module1
                             NewPict = New Bitmap(80, 80)
                             Grap = Graphics.FromImage(NewPict)
                             Grap.Clear(Color.White)
-                            rec1 = New Rectangle(1, 1, 80, 80)
+                            rec1 = New Rectangle(0, 0, 80, 80)
                             rec0 = New Rectangle(1 + (80 + 1) * X, 1 + (80 + 1) * Y, 80, 80)
                             Grap.DrawImage(DataForm.SonClipArt.Image, rec1, rec0, GraphicsUnit.Pixel)
                             NewPict.Save(TeoPictsFolderPath & "\TP" & LTrim(Str(X + 4 * Y)))
+                            Grap.Dispose()
                             NewPict.Dispose()
                         End If
                     Next
