@@ -306,6 +306,7 @@ Module ModuleAnimation
         grafik.DrawImage(BackMain, 0, 0)
 
         bg.Save(ItemsPath & "Background")
+        grafik.Dispose()
         bg.Dispose()
 
         'Das Cover und den Deckeltext rübertun
@@ -318,8 +319,9 @@ Module ModuleAnimation
         grafik.DrawImage(BackMain, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
         ' Without an Animtext file the cover keeps just the page look.
         If FSO.FileExists(ItemsPath & "Animtext") Then
-            DrawText(grafik, ItemsPath & "Animtext", 40, 20, PabeierWidth - 40, PabeierWidth - 40)
+            DrawText(grafik, ItemsPath & "Animtext", 40, 20, PabeierWidth - 40, PabeierHeight - 40)
         End If
+        grafik.Dispose()
 #Disable Warning
         bg = New Bitmap(Cover.Width, Cover.Height)
 #Enable Warning
@@ -327,6 +329,7 @@ Module ModuleAnimation
         grafik.DrawImage(Cover, 0, 0)
 
         bg.Save(ItemsPath & "Cover")
+        grafik.Dispose()
         bg.Dispose()
     End Sub
 
@@ -423,6 +426,8 @@ Module ModuleAnimation
                     DrawTeoBox(TextGrafik, 0, 0, ObjX1(x, j) - ObjX0(x, j), ObjY1(x, j) - ObjY0(x, j))
                     DrawText(TextGrafik, ItemsPath & "PMB" & LTrim(Str(100 * x + j)), 2, 2, ObjX1(x, j) - ObjX0(x, j), ObjY1(x, j) - ObjY0(x, j))
                     PicBox.Image.Save(DocPath & "\Export data\PTB" & LTrim(Str(100 * x + j)) & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                    TextGrafik.Dispose()
+                    GrafikDatei.Dispose()
                 End If
             Next j
         Next x
@@ -487,7 +492,9 @@ Module ModuleAnimation
 
         'Save Mac/PC-File ---------------------------------------------------
         MbData = FreeFile()
+        If System.IO.File.Exists(dest) Then System.IO.File.Delete(dest)
         FileOpen(MbData, dest, OpenMode.Binary)
+        Try
         PresetInhalt = InfoName
         FNL = Len(PresetInhalt)
         ' The info name length is stored as two bytes, high then low; 65,536 characters or more
@@ -549,15 +556,20 @@ Module ModuleAnimation
                 TestString = Space(FNL)
                 AnotherFile = FreeFile()
                 FileOpen(AnotherFile, ExportPath & "\" & testfile, OpenMode.Binary)
-                FileGet(AnotherFile, TestString)
-                FileClose(AnotherFile)
+                Try
+                    FileGet(AnotherFile, TestString)
+                Finally
+                    FileClose(AnotherFile)
+                End Try
                 FilePut(MbData, TestString)
             End If
         Next AFile
 
         DlgWait.ProgressBar1.Value = 100
 
-        FileClose(MbData)
+        Finally
+            FileClose(MbData)
+        End Try
         DlgWait.Hide()
     End Sub
 
