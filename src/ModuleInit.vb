@@ -14,7 +14,7 @@ Module ModuleInit
     ''' The A entry point takes ANSI strings. The return buffer must already hold at least
     ''' uReturnLength characters.
     ''' </summary>
-    Declare Function mciSendString Lib "winmm" Alias "mciSendStringA" (ByVal lpstrCommand As String, ByVal lpstrReturnString As String, ByVal uReturnLength As Long, ByVal hwndCallback As Long) As Long
+    Declare Function mciSendString Lib "winmm" Alias "mciSendStringA" (ByVal lpstrCommand As String, ByVal lpstrReturnString As String, ByVal uReturnLength As Integer, ByVal hwndCallback As IntPtr) As Integer
 
     ''' <summary>
     ''' This must run before any of the Init routines below, since they all read their captions from
