@@ -81,6 +81,8 @@ Module PrintText
         res = SendMessage(rtf.Handle, EM_FORMATRANGE, wpar, lpar)
         ' SendMessage is synchronous, so the buffer is no longer read once it returns.
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(lpar)
+        ' A null range frees the formatting information the control cached for the device.
+        SendMessage(rtf.Handle, EM_FORMATRANGE, IntPtr.Zero, IntPtr.Zero)
 
         ' The Graphics cannot be used again until its HDC is released.
         g.ReleaseHdc(hDC)
