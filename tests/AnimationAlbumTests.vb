@@ -280,11 +280,7 @@ Public Class AnimationAlbumTests
                Assert.Equal(1, TextIsEdited)
                DlgAnimation.WstAnim.Text = "Cover words"
            End Sub)
-        ' Drawing the text on the cover needs the USER32 text rendering of issue 9.
-        Try
-            Ui(Sub() DlgAnimation.BvbOk.PerformClick())
-        Catch Ex As Exception When TypeOf Ex.GetBaseException() Is DllNotFoundException
-        End Try
+        Ui(Sub() DlgAnimation.BvbOk.PerformClick())
         Ui(Sub()
                Assert.Equal(0, TextIsEdited)
                Dim Saved As New RichTextBox

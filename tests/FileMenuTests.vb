@@ -68,8 +68,7 @@ Public Class FileMenuTests
     End Sub
 
     ' A book of 8 pages (format F0) with a picture larger than the page on page 1, a rectangle
-    ' and a WAV sound on page 2, a header and a footer. No text object: drawing text needs the
-    ' USER32 stand-in of issue 9.
+    ' and a WAV sound on page 2, a header and a footer.
     Private Shared Sub MakeBook(ByVal Title As String)
         NewBook(1, "8", Title)
         Ui(Sub()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Drawing.Printing
 
-' Issue 5 (the fifteen page views) and issue 6 (printing).
+' The fifteen page views and printing.
 Public Class ViewsAndPrintTests
     Private Shared ReadOnly Tints As Color() = {Color.Red, Color.Lime, Color.Blue, Color.Yellow, Color.Magenta, Color.Cyan}
 
