@@ -813,7 +813,6 @@ Public Class FrmBitmap
                 Else
                     y0S = y0 : y1S = y1
                 End If
-                x0S = x0S : x1S = x1S : y0S = y0S : y1S = y1S
                 ' The cut area is copied into GetPict and left white in BckBit, so moving it
                 ' leaves a white hole behind.
                 GetPict = New Bitmap(x1S - x0S, y1S - y0S)
