@@ -314,14 +314,14 @@ Public Class AnimationAlbumTests
         ' Header: two length bytes and the name; then per file a name length byte, the name,
         ' "Type", "Crat", four zero bytes, a big-endian length and the content.
         Dim Bytes As Byte() = File.ReadAllBytes(Path.Combine(Target, "Book.MBA"))
-        Dim Ascii As Text.Encoding = Text.Encoding.GetEncoding(28591)
+        Dim Latin1 As Text.Encoding = Text.Encoding.GetEncoding(28591)
         Dim Pos As Integer = 2 + Bytes(0) * 256 + Bytes(1)
-        Assert.Equal("MiniBook Mac Animation v03", Ascii.GetString(Bytes, 2, Pos - 2))
+        Assert.Equal("MiniBook Mac Animation v03", Latin1.GetString(Bytes, 2, Pos - 2))
         Dim Packed As New Dictionary(Of String, Byte())
         Do While Pos < Bytes.Length
-            Dim Name As String = Ascii.GetString(Bytes, Pos + 1, Bytes(Pos))
+            Dim Name As String = Latin1.GetString(Bytes, Pos + 1, Bytes(Pos))
             Pos += 1 + Bytes(Pos)
-            Assert.Equal("TypeCrat", Ascii.GetString(Bytes, Pos, 8))
+            Assert.Equal("TypeCrat", Latin1.GetString(Bytes, Pos, 8))
             Dim Length As Integer = (CInt(Bytes(Pos + 13)) << 16) + (CInt(Bytes(Pos + 14)) << 8) + Bytes(Pos + 15)
             Pos += 16
             Packed(Name) = Bytes.Skip(Pos).Take(Length).ToArray()
@@ -335,7 +335,7 @@ Public Class AnimationAlbumTests
             Assert.True(Packed.ContainsKey(Name), Name)
         Next
         Assert.Equal(MaxPage + 6, Packed.Count)
-        Assert.Equal("12", Ascii.GetString(Packed("MBanimData")).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)(6).Trim())
+        Assert.Equal("12", Latin1.GetString(Packed("MBanimData")).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)(6).Trim())
     End Sub
     Private Shared ReadOnly Album As String = Path.Combine(Docs, "MBAlbum")
 

@@ -276,7 +276,6 @@ Public Class FileMenuTests
         Dim Step_ As IAsyncResult = UiBegin(Sub() MainForm.mnuSaveAs.PerformClick())
         AnswerFileDialog(Folder & "/Album")
         Finish(Step_)
-        Dim Book As String = PageData()
         NewBook(1, "12", "Current")
         ' A page stored in the album shown (Default) since it was last switched.
         Ui(Sub() Header(26) = "Stored")
@@ -435,7 +434,7 @@ Public Class FileMenuTests
         Dim Folder As String = Fresh("quit")
         NewBook(3, "16", "Quit")
         Ui(Sub() Header(2) = "Kept")
-        Dim Book As String = SavedBook(Folder, "QuitBook")
+        SavedBook(Folder, "QuitBook")
         Dim ChildHome As String = Fresh("quit-home")
         Dim Docs As String = ChildHome & "/MiniBook files"
         Directory.CreateDirectory(Docs)

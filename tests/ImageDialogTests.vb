@@ -217,7 +217,6 @@ Public Class ImageDialogTests
     <Fact>
     Public Sub ScaleResizesThePictureOnThePage()
         Dim n As Integer = EditPicture()
-        Dim x0 As Integer = Ui(Function() ObjX0(0, n))
         Modal(Sub() ClickTool(DlgEdit.TBObj, 2), DlgScale,
               Sub()
                   DlgScale.EdfScaleX.Text = "200" : DlgScale.EdfScaleY.Text = "200"

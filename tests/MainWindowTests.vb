@@ -121,7 +121,7 @@ Public Class MainWindowTests
 
     ' A page with Teo sounds gets the Teo button; it opens the pop-up, whose bands play the sounds
     ' or show the bubbles. In a middle spread with the right page selected the button must follow
-    ' the right page (survey S2).
+    ' the right page.
     <Fact>
     Public Sub TeoButtonOpensThePopUpWhoseBandsPlayOrShowBubbles()
         Ui(Sub()

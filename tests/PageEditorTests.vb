@@ -282,8 +282,7 @@ Public Class PageEditorTests
                Assert.Equal("", Selected())
                Assert.True(DlgEdit.ToolBar1.Buttons(0).Pushed)
            End Sub)
-        Dim Rtf As String = File.ReadAllText(PmbFile(4, ""))
-        Assert.Contains("Text 4", Rtf)
+        Assert.Contains("Text 4", File.ReadAllText(PmbFile(4, "")))
     End Sub
     <Fact>
     Public Sub VectorShapesPenPolygonAndTextAsBitmap()
