@@ -25,7 +25,7 @@ Partial Public Class Form1
         CanM0.AllowDrop = True
         CanM1.AllowDrop = True
         Dim AsmRscIn As Reflection.Assembly = Reflection.Assembly.GetEntryAssembly()
-        Dim ReExeName As String = AsmRscIn.GetName.Name.ToString
+        Dim ReExeName As String = AsmRscIn.GetName.Name
         Dim StRscIn As IO.Stream
         ' Cursors
         StRscIn = AsmRscIn.GetManifestResourceStream(ReExeName & ".deppen.cur")

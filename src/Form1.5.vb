@@ -19,7 +19,7 @@ Partial Public Class Form1
         PBoxTeoPopUp.Visible = False
 
         'affecte le canvas sur lequel est engage 'Down'
-        CanIndex = GetCanvasIndex(sender, "CanM", CInt(1))
+        CanIndex = GetCanvasIndex(sender, "CanM", 1)
         Selector(CanIndex)
         ShowHideTeo(CanIndex)
 
@@ -33,7 +33,7 @@ Partial Public Class Form1
         End If
 
         'affecte le canvas sur lequel est engage 'Down'
-        Selector(GetCanvasIndex(sender, "CanM", CInt(1)))
+        Selector(GetCanvasIndex(sender, "CanM", 1))
 
         'calcule s'il y a un objet sous la 'souris'
         Jfond = SelectedPage() - 1
@@ -184,7 +184,7 @@ Partial Public Class Form1
 
     Private Sub CanM0_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CanM1.DoubleClick, CanM0.DoubleClick
         'affecte le canvas sur lequel est engage 'Down()'
-        Selector(GetCanvasIndex(sender, "CanM", CInt(1)))
+        Selector(GetCanvasIndex(sender, "CanM", 1))
 
         SelPage = SelectedPage()
         InitDlgEdit(Top, Left, Width, Height)
@@ -584,7 +584,7 @@ Partial Public Class Form1
 
         If Not MouseWasUp Then
 
-            Selector(GetCanvasIndex(sender, "CanM", CInt(1)))
+            Selector(GetCanvasIndex(sender, "CanM", 1))
 
             If DragSourcePage <> SelectedPage() Then
                 If DragSourcePage = 0 Then

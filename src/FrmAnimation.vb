@@ -23,11 +23,11 @@ Public Class FrmAnimation
         CanLaunchTeo.Visible = False
         CanCtxt.Visible = False
         With Graphics.FromImage(AnimBack)
-            .FillRectangle(New SolidBrush(Color.Black), CType(New Rectangle(0, 0, DeckelWidth / 2, DeckelHeight), Rectangle))
+            .FillRectangle(New SolidBrush(Color.Black), New Rectangle(0, 0, DeckelWidth / 2, DeckelHeight))
             .DrawImage(Cover, DeckelWidth \ 2, 0)
         End With
         With Deckel.CreateGraphics
-            .DrawImage(AnimBack, CType(New Rectangle(0, 0, DeckelWidth, DeckelHeight), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+            .DrawImage(AnimBack, New Rectangle(0, 0, DeckelWidth, DeckelHeight), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
         End With
         Deckel.Refresh()
         ClosedLeft = True
@@ -47,7 +47,7 @@ Public Class FrmAnimation
                 Anim4Right = False
                 AnimLeft = New Bitmap(PabeierWidth, PabeierHeight)
                 With Graphics.FromImage(AnimLeft)
-                    .DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                    .DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                 End With
                 BookIsClosed = False
                 AnimSeite = AnimSeite - 2
@@ -59,11 +59,11 @@ Public Class FrmAnimation
                 Anim4Right = False
                 AnimLeft = New Bitmap(PabeierWidth, PabeierHeight)
                 With Graphics.FromImage(AnimLeft)
-                    .DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                    .DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                 End With
                 AnimRight = New Bitmap(PabeierWidth, PabeierHeight)
                 With Graphics.FromImage(AnimRight)
-                    .DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                    .DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                 End With
                 DrawNewBackground()
             End If
@@ -94,11 +94,11 @@ Public Class FrmAnimation
             Anim4Right = True
             AnimRight = New Bitmap(PabeierWidth, PabeierHeight)
             With Graphics.FromImage(AnimRight)
-                .DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                .DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
             End With
             AnimLeft = New Bitmap(PabeierWidth, PabeierHeight)
             With Graphics.FromImage(AnimLeft)
-                .DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                .DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
             End With
             If AnimSeite >= MaxPage + 2 Then
                 AnimSeite = MaxPage + 2
@@ -180,7 +180,7 @@ Public Class FrmAnimation
                     g.DrawImage(xTemp2, 16, 16)
                     AnimLeft = New Bitmap(PabeierWidth, PabeierHeight)
                     With Graphics.FromImage(AnimLeft)
-                        .DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                        .DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                     End With
                     CloseBookRight()
                 Else
@@ -211,7 +211,7 @@ Public Class FrmAnimation
                     g.DrawImage(Cover, 0, 0)
                     AnimRight = New Bitmap(PabeierWidth, PabeierHeight)
                     With Graphics.FromImage(AnimRight)
-                        .DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                        .DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                     End With
                     For i = 20 To DeckelWidth / 2 Step 50
                         g = Graphics.FromImage(AnimBack)
@@ -220,7 +220,7 @@ Public Class FrmAnimation
                         g.DrawImage(AnimRight, New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         g.DrawImage(xTemp2, New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2 - i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
@@ -231,20 +231,20 @@ Public Class FrmAnimation
                     g.DrawImage(AnimRight, New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
 
                     With Deckel.CreateGraphics
-                        .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                        .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                     End With
                     Deckel.Refresh()
                     WaitFor(200)
                     xTemp2 = New Bitmap(DeckelWidth \ 2, DeckelHeight)
                     g = Graphics.FromImage(xTemp2)
-                    g.DrawImage(BackMain, CType(New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), Rectangle), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
+                    g.DrawImage(BackMain, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
                     For i = 20 To MaxPrWidth Step 50
                         g = Graphics.FromImage(AnimBack)
                         g.FillRectangle(New SolidBrush(Color.Black), 0, 0, DeckelWidth \ 2, DeckelHeight)
                         g.DrawImage(xTemp2, New Rectangle(DeckelWidth \ 2 - i, 0, i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
 
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
@@ -252,7 +252,7 @@ Public Class FrmAnimation
                     g = Graphics.FromImage(AnimBack)
                     g.DrawImage(xTemp2, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
                     With Deckel.CreateGraphics
-                        .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                        .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                     End With
                     Deckel.Refresh()
                     ClosedLeft = False
@@ -263,22 +263,22 @@ Public Class FrmAnimation
                         g.DrawImage(AnimLeft, New Rectangle(8, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         g.DrawImage(AnimRight, New Rectangle(8 + PabeierWidth, 8, PabeierWidth - i, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
                     Next i
                     xTemp2 = New Bitmap(PabeierWidth, PabeierHeight)
                     g = Graphics.FromImage(xTemp2)
-                    g.DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                    g.DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
 
                     For i = 20 To MaxPrWidth Step 50
                         g = Graphics.FromImage(AnimBack)
                         g.DrawImage(LastView, 0, 0)
-                        g.DrawImage(AnimLeft, CType(New Rectangle(8, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                        g.DrawImage(AnimLeft, New Rectangle(8, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         g.DrawImage(xTemp2, New Rectangle(8 + PabeierWidth - i, 8, i, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
@@ -286,7 +286,7 @@ Public Class FrmAnimation
                     g = Graphics.FromImage(AnimBack)
                     g.DrawImage(LastView, 0, 0)
                     With Deckel.CreateGraphics
-                        .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                        .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                     End With
                     Deckel.Refresh()
                 End If
@@ -296,7 +296,7 @@ Public Class FrmAnimation
                     g.DrawImage(LastView, 0, 0)
                     xTemp2 = New Bitmap(DeckelWidth \ 2, DeckelHeight)
                     g = Graphics.FromImage(xTemp2)
-                    g.DrawImage(BackMain, CType(New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), Rectangle), New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
+                    g.DrawImage(BackMain, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
 
                     For i = 20 To DeckelWidth / 2 Step 50
                         g = Graphics.FromImage(AnimBack)
@@ -305,7 +305,7 @@ Public Class FrmAnimation
                         g.DrawImage(xTemp2, New Rectangle(i, 0, DeckelWidth \ 2 - i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
 
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
@@ -313,7 +313,7 @@ Public Class FrmAnimation
                     g = Graphics.FromImage(AnimBack)
                     g.FillRectangle(New SolidBrush(Color.Black), 0, 0, DeckelWidth \ 2, DeckelHeight)
                     With Deckel.CreateGraphics
-                        .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                        .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                     End With
                     Deckel.Refresh()
                     WaitFor(200)
@@ -329,7 +329,7 @@ Public Class FrmAnimation
                         g.DrawImage(xTemp2, New Rectangle(DeckelWidth \ 2, 0, i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
 
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
@@ -337,7 +337,7 @@ Public Class FrmAnimation
                     g = Graphics.FromImage(AnimBack)
                     g.DrawImage(xTemp2, New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
                     With Deckel.CreateGraphics
-                        .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                        .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                     End With
                     Deckel.Refresh()
                     ClosedLeft = True
@@ -345,24 +345,24 @@ Public Class FrmAnimation
                     For i = 20 To MaxPrWidth Step 50
                         g = Graphics.FromImage(AnimBack)
                         g.DrawImage(LastView, 0, 0)
-                        g.DrawImage(AnimRight, CType(New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
-                        g.DrawImage(AnimLeft, CType(New Rectangle(8 + i, 8, PabeierWidth - i, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                        g.DrawImage(AnimRight, New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                        g.DrawImage(AnimLeft, New Rectangle(8 + i, 8, PabeierWidth - i, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
                     Next i
                     xTemp2 = New Bitmap(PabeierWidth, PabeierHeight)
                     g = Graphics.FromImage(xTemp2)
-                    g.DrawImage(LastView, CType(New Rectangle(0, 0, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                    g.DrawImage(LastView, New Rectangle(0, 0, PabeierWidth, PabeierHeight), New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                     For i = 20 To MaxPrWidth Step 50
                         g = Graphics.FromImage(AnimBack)
                         g.DrawImage(LastView, 0, 0)
-                        g.DrawImage(AnimRight, CType(New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+                        g.DrawImage(AnimRight, New Rectangle(8 + PabeierWidth, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         g.DrawImage(xTemp2, New Rectangle(8 + PabeierWidth, 8, i, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
                         With Deckel.CreateGraphics
-                            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                         End With
                         Deckel.Refresh()
                         WaitFor(200)
@@ -370,7 +370,7 @@ Public Class FrmAnimation
                     g = Graphics.FromImage(AnimBack)
                     g.DrawImage(LastView, 0, 0)
                     With Deckel.CreateGraphics
-                        .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                        .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                     End With
                     Deckel.Refresh()
                 End If
@@ -381,45 +381,45 @@ Public Class FrmAnimation
     Private Sub OpenBookRight()
         Dim xTemp As New Bitmap(DeckelWidth \ 2, DeckelHeight), g As Graphics, i As Integer
         g = Graphics.FromImage(xTemp)
-        g.DrawImage(BackMain, CType(New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), Rectangle), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
+        g.DrawImage(BackMain, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
         g = Graphics.FromImage(AnimBack)
         g.DrawImage(BackMain, 0, 0)
-        g.DrawImage(AnimLeft, CType(New Rectangle(8, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+        g.DrawImage(AnimLeft, New Rectangle(8, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
         g.FillRectangle(New SolidBrush(Color.Black), DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight)
         For i = 20 To DeckelWidth / 2 Step 50
             g = Graphics.FromImage(AnimBack)
             g.DrawImage(BackMain, 0, 0)
-            g.DrawImage(AnimLeft, CType(New Rectangle(8, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+            g.DrawImage(AnimLeft, New Rectangle(8, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
             g.FillRectangle(New SolidBrush(Color.Black), DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight)
             g.DrawImage(xTemp, New Rectangle(i, 0, DeckelWidth \ 2 - i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
             With Deckel.CreateGraphics
-                .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
             End With
             Deckel.Refresh()
             WaitFor(200)
         Next i
         g = Graphics.FromImage(AnimBack)
         g.DrawImage(BackMain, 0, 0)
-        g.DrawImage(AnimLeft, CType(New Rectangle(8, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+        g.DrawImage(AnimLeft, New Rectangle(8, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
         g.FillRectangle(New SolidBrush(Color.Black), DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight)
         With Deckel.CreateGraphics
-            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
         End With
         Deckel.Refresh()
         WaitFor(200)
         xTemp = New Bitmap(DeckelWidth \ 2, DeckelHeight)
         g = Graphics.FromImage(xTemp)
-        g.DrawImage(BackMain, CType(New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), Rectangle), New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
+        g.DrawImage(BackMain, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
         g = Graphics.FromImage(AnimBack)
         g.DrawImage(BackMain, 0, 0)
-        g.DrawImage(AnimLeft, CType(New Rectangle(8, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+        g.DrawImage(AnimLeft, New Rectangle(8, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
 
         For i = 20 To MaxPrWidth Step 50
             g = Graphics.FromImage(AnimBack)
             g.FillRectangle(New SolidBrush(Color.Black), DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight)
             g.DrawImage(xTemp, New Rectangle(DeckelWidth \ 2, 0, i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
             With Deckel.CreateGraphics
-                .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
             End With
             Deckel.Refresh()
             WaitFor(200)
@@ -427,7 +427,7 @@ Public Class FrmAnimation
         g = Graphics.FromImage(AnimBack)
         g.DrawImage(xTemp, New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
         With Deckel.CreateGraphics
-            .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+            .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
         End With
         Deckel.Refresh()
 
@@ -438,16 +438,16 @@ Public Class FrmAnimation
         If Not BookIsClosed Then
             xTemp = New Bitmap(DeckelWidth \ 2, DeckelHeight)
             g = Graphics.FromImage(xTemp)
-            g.DrawImage(BackMain, CType(New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), Rectangle), New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
+            g.DrawImage(BackMain, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
             g = Graphics.FromImage(AnimBack)
             g.DrawImage(BackMain, 0, 0)
-            g.DrawImage(AnimLeft, CType(New Rectangle(8, 8, PabeierWidth, PabeierHeight), Rectangle), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
+            g.DrawImage(AnimLeft, New Rectangle(8, 8, PabeierWidth, PabeierHeight), New Rectangle(0, 0, PabeierWidth, PabeierHeight), GraphicsUnit.Pixel)
             For i = 20 To DeckelWidth / 2 Step 50
                 g = Graphics.FromImage(AnimBack)
                 g.FillRectangle(New SolidBrush(Color.Black), DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight)
                 g.DrawImage(xTemp, New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2 - i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
                 With Deckel.CreateGraphics
-                    .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                    .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                 End With
                 Deckel.Refresh()
                 WaitFor(200)
@@ -455,13 +455,13 @@ Public Class FrmAnimation
             g = Graphics.FromImage(AnimBack)
             g.DrawImage(xTemp, New Rectangle(DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight))
             With Deckel.CreateGraphics
-                .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
             End With
             Deckel.Refresh()
             WaitFor(200)
             xTemp = New Bitmap(DeckelWidth \ 2, DeckelHeight)
             g = Graphics.FromImage(xTemp)
-            g.DrawImage(BackMain, CType(New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), Rectangle), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
+            g.DrawImage(BackMain, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
             For i = 20 To MaxPrWidth Step 50
                 g = Graphics.FromImage(AnimBack)
                 g.FillRectangle(New SolidBrush(Color.Black), DeckelWidth \ 2, 0, DeckelWidth \ 2, DeckelHeight)
@@ -469,7 +469,7 @@ Public Class FrmAnimation
                 g.DrawImage(xTemp, New Rectangle(DeckelWidth \ 2 - i, 0, i, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
 
                 With Deckel.CreateGraphics
-                    .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                    .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
                 End With
                 Deckel.Refresh()
                 WaitFor(200)
@@ -477,7 +477,7 @@ Public Class FrmAnimation
             g = Graphics.FromImage(AnimBack)
             g.DrawImage(xTemp, New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), New Rectangle(0, 0, DeckelWidth \ 2, DeckelHeight), GraphicsUnit.Pixel)
             With Deckel.CreateGraphics
-                .DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+                .DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
             End With
             Deckel.Refresh()
 
@@ -494,7 +494,7 @@ Public Class FrmAnimation
     End Sub
 
     Private Sub Deckel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Deckel.Paint
-        e.Graphics.DrawImage(AnimBack, CType(New Rectangle(0, 0, Deckel.Width, Deckel.Height), Rectangle), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
+        e.Graphics.DrawImage(AnimBack, New Rectangle(0, 0, Deckel.Width, Deckel.Height), New Rectangle(0, 0, AnimBack.Width, AnimBack.Height), GraphicsUnit.Pixel)
     End Sub
 
     Private Sub CanPap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CanPap.Click

@@ -214,7 +214,7 @@ Public Class FrmCut
             If CkB1.Checked Then
                 Calcratio = MaxPrWidth / MaxPrHeight
                 CalcHght = y1 - y0
-                CalcWidt = CSng(Calcratio * CalcHght)
+                CalcWidt = Calcratio * CalcHght
                 If CalcWidt > x1 - x0 Then
                     CalcWidt = x1 - x0
                     CalcHght = (CalcWidt / Calcratio)

@@ -48,7 +48,7 @@ Public Class FrmF0Drucken
         If WhatMiniBook = 0 Then
             ' Twelve pages per sheet. MaxPage 12 gives 11 \ 12 = 0, so one sheet; 13 or more
             ' always gives two.
-            If Int((MaxPage - 1) \ 12) = 0 Then
+            If (MaxPage - 1) \ 12 = 0 Then
                 BvBFeuille.Items.Add(nthfield(LangRef(122), 1 + Sprooch) + " 1")
                 BvBFeuille.Text = nthfield(LangRef(122), 1 + Sprooch) + " 1"
                 MyFeuilles = 0
@@ -184,7 +184,7 @@ Public Class FrmF0Drucken
                 ' and prints sheets 0, 1 and 2.
                 For UnK = 2 To 5
                     If MyFeuilles = UnK Then
-                        If Int((MaxPage - 1) \ 4) >= UnK Then
+                        If (MaxPage - 1) \ 4 >= UnK Then
                             UnA = UnK : UnI = UnK
                         Else
                             UnA = 0 : UnI = UnK - 1
@@ -210,7 +210,7 @@ Public Class FrmF0Drucken
                 If MyFeuilles = 2 Then
                     ' Only when there are three sheets does MyFeuilles 2 mean the third sheet
                     ' alone (index 2). Otherwise it means sheets 0 and 1.
-                    If Int((MaxPage - 1) \ 8) = 2 Then
+                    If (MaxPage - 1) \ 8 = 2 Then
                         UnA = 2 : UnI = 2
                     Else
                         UnA = 0 : UnI = 1
@@ -249,7 +249,7 @@ Public Class FrmF0Drucken
                     UnA = 1 : UnI = 1
                 End If
                 If MyFeuilles = 2 Then
-                    If Int((MaxPage - 1) \ 8) = 2 Then
+                    If (MaxPage - 1) \ 8 = 2 Then
                         UnA = 2 : UnI = 2
                     Else
                         UnA = 0 : UnI = 1

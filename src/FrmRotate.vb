@@ -22,17 +22,17 @@ Public Class FrmRotate
         ' Past each quarter turn only the remainder is used, with width and height swapped on odd
         ' quarters so the box stays the rotated picture's bounds.
         If Angle > 90 And Angle <= 180 Then
-            angleRad = CInt(Angle - 90) * Math.PI / 180
+            angleRad = (Angle - 90) * Math.PI / 180
             AH = SrcPict.Width * Math.Cos(angleRad) + SrcPict.Height * Math.Sin(angleRad)
             AW = SrcPict.Width * Math.Sin(angleRad) + SrcPict.Height * Math.Cos(angleRad)
         End If
         If Angle > 180 And Angle <= 270 Then
-            angleRad = CInt(Angle - 180) * Math.PI / 180
+            angleRad = (Angle - 180) * Math.PI / 180
             AW = SrcPict.Width * Math.Cos(angleRad) + SrcPict.Height * Math.Sin(angleRad)
             AH = SrcPict.Width * Math.Sin(angleRad) + SrcPict.Height * Math.Cos(angleRad)
         End If
         If Angle > 270 And Angle <= 360 Then
-            angleRad = CInt(Angle - 270) * Math.PI / 180
+            angleRad = (Angle - 270) * Math.PI / 180
             AH = SrcPict.Width * Math.Cos(angleRad) + SrcPict.Height * Math.Sin(angleRad)
             AW = SrcPict.Width * Math.Sin(angleRad) + SrcPict.Height * Math.Cos(angleRad)
         End If

@@ -202,7 +202,7 @@ Public Class FrmVariations
         ' 300, clamped to 255.
         p = (factor + 100) / 100
         For i As Integer = 0 To 255
-            pixelTable(i) = CSng(i * p)
+            pixelTable(i) = i * p
             If pixelTable(i) > 255 Then pixelTable(i) = 255
             If pixelTable(i) < 0 Then pixelTable(i) = 0
         Next i
@@ -289,7 +289,7 @@ Public Class FrmVariations
         ' 200 becomes 220 and 50 becomes 40. Results may fall outside 0..255 and are handled
         ' below.
         For x = 0 To 255
-            BlurTable(x) = CSng((x - v) * p + v)
+            BlurTable(x) = (x - v) * p + v
         Next
 
         ' Contrast makes two passes over the picture, so the second pass is placed after the first

@@ -298,7 +298,7 @@ Partial Module Module1
             End If
             ' A picture object uses ObjDt as a flag. The value 1 makes white pixels transparent.
             If Val(ObjDt(page, Ptr)) = 1 Then imge.MakeTransparent(System.Drawing.Color.White)
-            g.DrawImage(DirectCast(imge, Image), New System.Drawing.RectangleF(CSng(xx0), CSng(yy0), CSng(xx1), CSng(yy1)))
+            g.DrawImage(imge, New System.Drawing.RectangleF(CSng(xx0), CSng(yy0), CSng(xx1), CSng(yy1)))
             ' Disposing releases the image file, which a Bitmap built from a path otherwise keeps
             ' locked.
             imge.Dispose()
@@ -358,7 +358,7 @@ Partial Module Module1
             ' A type 14 object always draws with white transparent, and its file name ends in
             ' pict.bmp instead of a stored suffix.
             imge.MakeTransparent(System.Drawing.Color.White)
-            g.DrawImage(DirectCast(imge, Image), New System.Drawing.RectangleF(CSng(xx0), CSng(yy0), CSng(xx1), CSng(yy1)))
+            g.DrawImage(imge, New System.Drawing.RectangleF(CSng(xx0), CSng(yy0), CSng(xx1), CSng(yy1)))
             imge.Dispose()
         End If
 
