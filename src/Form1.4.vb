@@ -403,7 +403,6 @@ Partial Public Class Form1
                     Dim outdata1 As String
                     count = Len(FileName)
                     FilePut(filnum, count)
-                    outdata1 = Space(count)
                     outdata1 = FileName
 
                     FilePut(filnum, outdata1, , False)

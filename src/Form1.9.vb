@@ -155,8 +155,7 @@ Partial Public Class Form1
                         FilePut(intFileNumber, aChar)
                         aChar = Ml Mod 256
                         FilePut(intFileNumber, aChar)
-                        Dim aString As String = Space(Len(sch))
-                        aString = sch
+                        Dim aString As String = sch
                         FilePut(intFileNumber, aString)
                         ' Size is stored as 4/3 of the point size in integer math, two bytes, high
                         ' byte first. For example, 12 pt gives 16 and 10.5 pt gives 14.

@@ -152,7 +152,6 @@ Partial Module Module1
             FilePut(t, ch)
             ch = u And 255
             FilePut(t, ch)
-            s = Space(Len(Header(i)))
             s = Header(i)
             ' No length prefix is written with the string itself, so the two bytes written just
             ' before it are what let a reader find where it ends.
@@ -167,7 +166,6 @@ Partial Module Module1
             FilePut(t, ch)
             ch = u And 255
             FilePut(t, ch)
-            s = Space(Len(Footer(i)))
             s = Footer(i)
             FilePut(t, s, , False)
             u = FooterF(i)
@@ -208,7 +206,6 @@ Partial Module Module1
                 FilePut(t, ch)
                 ch = u And 255
                 FilePut(t, ch)
-                s = Space(u)
                 s = ObjDt(i, j)
                 FilePut(t, s, , False)
             Next j

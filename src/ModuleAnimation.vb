@@ -503,7 +503,6 @@ Module ModuleAnimation
         FilePut(MbData, outByte)
         outByte = FNL And 255
         FilePut(MbData, outByte)
-        TestString = Space(Len(PresetInhalt))
         TestString = PresetInhalt
         FilePut(MbData, TestString)
 
@@ -524,7 +523,6 @@ Module ModuleAnimation
                 ' to 255 characters can be read back.
                 outByte = FNL And 255
                 FilePut(MbData, outByte) ' TMPfile hat Namen, FNL ist die Länge davon
-                TestString = Space(FNL)
                 TestString = testfile
                 FilePut(MbData, TestString)
 
