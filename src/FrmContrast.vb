@@ -599,8 +599,6 @@ Private Sub Cmd2_Click(ByVal sender As System.Object, ByVal e As System.EventArg
     End Sub
 
     Private Sub CalcNewPict()
-        Dim pTemp As Bitmap
-        pTemp = New Bitmap(CanPrev.Width, CanPrev.Height)
 
         Dim StLeft As Single
         Dim StTop As Single

@@ -682,11 +682,6 @@ Public Class FrmVariations
     End Sub
 
     Private Sub ScrollMeTo(ByVal x As Integer, ByVal y As Integer)
-        Dim Dy As Integer
-        Dim dx As Integer
-
-        Dy = y - CanT
-        dx = x - CanL
         CanT = y : CanL = x
         CanScroll.Refresh()
 

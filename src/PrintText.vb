@@ -68,17 +68,13 @@ Module PrintText
         fmtRng.rc = rc
         fmtRng.rcPage = rcPage
 
-        Dim res As IntPtr = IntPtr.Zero
-        Dim wpar As IntPtr = IntPtr.Zero
         ' A nonzero wParam makes EM_FORMATRANGE render, not just measure.
-        Dim res2 As New IntPtr(1)
-        wpar = res2
-        lpar = IntPtr.Zero
+        Dim wpar As New IntPtr(1)
 
         lpar = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(fmtRng))
         System.Runtime.InteropServices.Marshal.StructureToPtr(fmtRng, lpar, False)
 
-        res = SendMessage(rtf.Handle, EM_FORMATRANGE, wpar, lpar)
+        SendMessage(rtf.Handle, EM_FORMATRANGE, wpar, lpar)
         ' SendMessage is synchronous, so the buffer is no longer read once it returns.
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(lpar)
         ' A null range frees the formatting information the control cached for the device.
