@@ -72,25 +72,25 @@ Partial Public Class FrmAlbum
         If index = 11 Then WhichLabel = StTPage11
     End Function
     Public Sub AffichePages()
-        Dim Val As Integer
+        Dim Slot As Integer
         Dim gr As Graphics
         Dim fromim As Image
         If AlbumFirstOpened = True Then Exit Sub
-        For Val = 0 To 11
+        For Slot = 0 To 11
             '* - 2 creer la bitmap de la dimension picBox
             Dim s As New Bitmap(CanA0.Width, CanA0.Height)
-            WhichCan(Val).Image = s
+            WhichCan(Slot).Image = s
             gr = Graphics.FromImage(s)
             '* - 3 charger thumB dans bitmap
-            fromim = Image.FromFile(DocPath + "\MBAlbum\" + LastAlbum + "\" + "ThumB" + LTrim(Str(Val + 24 + 12 * (ScB.Value))) + ".BMP")
+            fromim = Image.FromFile(DocPath + "\MBAlbum\" + LastAlbum + "\" + "ThumB" + LTrim(Str(Slot + 24 + 12 * (ScB.Value))) + ".BMP")
             gr.DrawImage(fromim, New Rectangle(0, 0, CanA0.Width, CanA0.Height))
             ' Image.FromFile keeps the file locked until the image is disposed, so dispose it
             ' right after drawing.
             fromim.Dispose()
             ' The label shows a 1-based page number, and Str keeps its leading space as a
             ' separator.
-            WhichLabel(Val).Text = nthfield(LangRef(21), Sprooch + 1) + Str(Val + 1 + 12 * (ScB.Value))
-        Next Val
+            WhichLabel(Slot).Text = nthfield(LangRef(21), Sprooch + 1) + Str(Slot + 1 + 12 * (ScB.Value))
+        Next Slot
     End Sub
     Private Sub FrmAlbum_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Without AllowDrop the canvases never raise DragEnter or DragDrop.

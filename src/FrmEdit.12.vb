@@ -76,7 +76,7 @@ Partial Public Class FrmEdit
         DrawArea.Dispose()
     End Sub
 
-    Private Sub VectEdfPenSize_TextChanged1(ByVal sender As Object, ByVal e As System.EventArgs) Handles EdfPenSize.TextChanged
+    Private Sub EdfPenSize_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles EdfPenSize.TextChanged
         '  Modify pen size
 
         If NotFirstOpen1 = True Then 'Before all, execute Form_Load procedure

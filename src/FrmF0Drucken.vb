@@ -62,13 +62,13 @@ Public Class FrmF0Drucken
         End If
         If WhatMiniBook = 1 Then
             Dim I, J As Integer
-            Dim LangToto As String = nthfield(LangRef(122), 1 + Sprooch)
+            Dim SheetWord As String = nthfield(LangRef(122), 1 + Sprooch)
 
             ' Int floors while \ truncates. With MaxPage 0, Int(-0.25) is -1 and no sheet is
             ' listed, whereas (0 - 1) \ 12 above gives 0.
             If Int((MaxPage - 1) / 4) = 0 Then
-                BvBFeuille.Items.Add(LangToto + " 1")
-                BvBFeuille.Text = LangToto + " 1"
+                BvBFeuille.Items.Add(SheetWord + " 1")
+                BvBFeuille.Text = SheetWord + " 1"
                 MyFeuilles = 0
             End If
             ' The sheet count is I + 1 at four pages per sheet, up to 6 sheets (MaxPage 24). More
@@ -78,7 +78,7 @@ Public Class FrmF0Drucken
                     For J = 1 To I + 1
                         ' Str puts a leading space before a positive number, so this reads like
                         ' the literal " 1" items.
-                        BvBFeuille.Items.Add(LangToto + Str(J))
+                        BvBFeuille.Items.Add(SheetWord + Str(J))
                     Next
                     BvBFeuille.Items.Add(nthfield(LangRef(128), 1 + Sprooch) + " 1 -" + Str(I + 1))
                     BvBFeuille.Text = nthfield(LangRef(128), 1 + Sprooch) + " 1 -" + Str(I + 1)

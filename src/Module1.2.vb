@@ -10,7 +10,7 @@ Partial Module Module1
         Dim Maat As Long
         Dim Kind As Byte
         Dim atr As Integer
-        Dim ThisIsIt As Font
+        Dim BaseFont As Font
         Dim MyFso As New Scripting.FileSystemObject
 
         FileLength = FileLen(wou)
@@ -197,7 +197,7 @@ Partial Module Module1
                             FileGet(nF, G)
                             FileGet(nF, B)
                             MainForm.EdFM.SelectionColor = Color.FromArgb(R, G, B)
-                            ThisIsIt = MainForm.EdFM.SelectionFont
+                            BaseFont = MainForm.EdFM.SelectionFont
                             ' Bold, Italic and Underline are separate FontStyle bits, so adding
                             ' them combines the styles the same way Or would.
                             atr = FontStyle.Regular
@@ -215,7 +215,7 @@ Partial Module Module1
                             If What = 1 Then MainForm.EdFM.SelectionCharOffset = -5
                             ' Takes the name and size from the font set just above and applies
                             ' only the new style.
-                            MainForm.EdFM.SelectionFont = New Font(ThisIsIt, atr)
+                            MainForm.EdFM.SelectionFont = New Font(BaseFont, atr)
                             FileGet(nF, What)
                             MainForm.EdFM.SelectionAlignment = HorizontalAlignment.Left
                             If What = 3 Then MainForm.EdFM.SelectionAlignment = HorizontalAlignment.Right

@@ -55,7 +55,7 @@ Partial Module Module1
     ''' </summary>
     Public Sub GetDataArrays(ByVal wou As String, ByVal vuwou As Integer)
         Dim ii, nextfile As Integer
-        Dim oooo As Integer
+        Dim Slot As Integer
         nextfile = FreeFile()
         FileOpen(nextfile, wou & "PMB0001", OpenMode.Binary, OpenAccess.Default, OpenShare.Default)
         Try
@@ -66,13 +66,13 @@ Partial Module Module1
             FooterF(ii) = Val(LineInput(nextfile))
         Next
         For ii = vuwou To vuwou + 23
-            For oooo = 0 To 99
-                ObjX0(ii, oooo) = Val(LineInput(nextfile))
-                ObjY0(ii, oooo) = Val(LineInput(nextfile))
-                ObjX1(ii, oooo) = Val(LineInput(nextfile))
-                ObjY1(ii, oooo) = Val(LineInput(nextfile))
-                ObjIs(ii, oooo) = Val(LineInput(nextfile))
-                ObjDt(ii, oooo) = ExtractString(LineInput(nextfile))
+            For Slot = 0 To 99
+                ObjX0(ii, Slot) = Val(LineInput(nextfile))
+                ObjY0(ii, Slot) = Val(LineInput(nextfile))
+                ObjX1(ii, Slot) = Val(LineInput(nextfile))
+                ObjY1(ii, Slot) = Val(LineInput(nextfile))
+                ObjIs(ii, Slot) = Val(LineInput(nextfile))
+                ObjDt(ii, Slot) = ExtractString(LineInput(nextfile))
             Next
         Next
         If vuwou = 0 Then

@@ -20,10 +20,10 @@ Partial Module Module1
         Dim CalcPath As String = RTrim(Mid(Path, 4, Len(Path)))
         Dim Temp1 As Integer
         Dim TempStr As String
-        Dim YEP As Boolean
+        Dim HadSpace As Boolean
         While CalcPath <> ""
             PathCounter = PathCounter + 1
-            YEP = False
+            HadSpace = False
             For Temp1 = 1 To Len(CalcPath)
                 TempStr = ""
                 Folders(PathCounter) = Folders(PathCounter) & Mid(CalcPath, Temp1, 1)
@@ -47,12 +47,12 @@ Partial Module Module1
                 For I = 1 To Len(Folders(PathCounter))
                     TempStr = TempStr & Mid(Folders(PathCounter), I, 1)
                     If Right(TempStr, 1) = " " Then
-                        YEP = True
+                        HadSpace = True
                         TempStr = Left(TempStr, Len(TempStr) - 1)
                     End If
                 Next
                 ' A short name with a space is also shortened: "My Docs" becomes "MyDocs~1".
-                If YEP Then
+                If HadSpace Then
                     If Len(TempStr) > 6 Then
                         Folders(PathCounter) = Left(TempStr, 6) & "~1"
                     Else

@@ -8,7 +8,7 @@ Module PrintText
     ''' Converts hundredths of an inch to the twips EM_FORMATRANGE expects, e.g. 100 * 14.4 = 1440
     ''' twips (one inch).
     ''' </summary>
-    Private Const AnInch As Double = 14.4
+    Private Const TwipsPerHundredthInch As Double = 14.4
     Private Const WM_USER As Integer = &H400S
     Private Const EM_FORMATRANGE As Integer = WM_USER + 57
 
@@ -41,10 +41,10 @@ Module PrintText
         Dim rc As RECT
         Dim rcPage As RECT
         ' Option Strict Off lets the Double product be rounded into the Integer field.
-        rc.Top = t * AnInch
-        rc.Bottom = b * AnInch
-        rc.Left = l * AnInch
-        rc.Right = r * AnInch
+        rc.Top = t * TwipsPerHundredthInch
+        rc.Bottom = b * TwipsPerHundredthInch
+        rc.Left = l * TwipsPerHundredthInch
+        rc.Right = r * TwipsPerHundredthInch
         rcPage.Top = 0
         rcPage.Left = 0
         ' Every layout is two widths wide; only the height multiple differs. Any other
