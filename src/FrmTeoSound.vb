@@ -116,8 +116,8 @@ Public Class FrmTeoSound
         Dim nfiles As Integer
         Dim fs As New Scripting.FileSystemObject
         fs = CreateObject("Scripting.FileSystemObject")
-        ' Counts the files directly inside DocPath\Teo pictures.
-        folder = fs.GetFolder(DocPath & "\Teo pictures")
+        ' Counts the files of the selected library.
+        folder = fs.GetFolder(TeoPictsFolderPath)
         nfiles = folder.Files.Count()
         Dim scbmax As Integer
         scbmax = (nfiles - 16) \ 4 + 1
@@ -637,6 +637,8 @@ Public Class FrmTeoSound
                 If DragSource = "CanTeoBiller" Then
                     Departure = (e.X - CanSnd.Left - 3) \ 85
                     Destination = (e.Y - CanSnd.Top - 3) \ 85
+                    ' Tiles past the new sound hold no sound.
+                    If Departure + 4 * Destination < SndNb Then
                     SelectedSound = Departure + 4 * Destination
                     Dim BvbPict As Bitmap
                     BvbPict = Bitmap.FromFile(TeoPictsFolderPath & "\TP" & LTrim(Str(SelectedPicture)))
@@ -645,6 +647,7 @@ Public Class FrmTeoSound
                     BvbPict.Save(ItemsPath & "PMB" & LTrim(Str(SndObjPtr(SelectedSound) + (100 * (SelPage - 1)))) & "pict.bmp")
                     BvbPict.Dispose()
                     UpdateSnds()
+                    End If
                 End If
                 If DragSource = "CanSnd" Then
                     ' The sound is placed before the tile it is dropped on, so dropping on the
@@ -787,8 +790,9 @@ Public Class FrmTeoSound
     Private Sub BvbFinito_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BvbFinito.Click
         TextIsEdited = 0
         BvbFinito.Visible = False
-        ' Makes sure the caption ends with a carriage return before it is measured and saved.
-        If Microsoft.VisualBasic.Right(EdfSnd.Text, 1) <> Chr(13) Then
+        ' Makes sure the caption ends with a line break before it is measured and saved. The box
+        ' reports a line break as vbLf; Mono keeps an inserted Chr(13) as it is.
+        If Microsoft.VisualBasic.Right(EdfSnd.Text, 1) <> vbLf And Microsoft.VisualBasic.Right(EdfSnd.Text, 1) <> Chr(13) Then
             EdfSnd.SelectionStart = Len(EdfSnd.Text)
             EdfSnd.SelectionLength = 1 : EdfSnd.SelectedText = EdfSnd.SelectedText & Chr(13)
         End If

@@ -538,12 +538,11 @@ Module ModuleAnimation
                 FilePut(MbData, FNL)
                 'Filelen herausfinden
                 FNL = FileLen(ExportPath & "\" & testfile) 'filelen ist die Länge des TMP Files
-                outByte = 0
+                outByte = FNL \ 16777216
                 FilePut(MbData, outByte)
-                ' The length goes out as four big-endian bytes with the first fixed at 0; FNL \
-                ' 65536 must fit in a Byte, so a file of 16,777,216 bytes or more raises an
-                ' overflow. Example: 70,000 bytes gives 0, 1, 17, 112.
-                outByte = FNL \ 65536
+                ' The length goes out as four big-endian bytes, as Get4Bytes reads it. Example:
+                ' 70,000 bytes gives 0, 1, 17, 112.
+                outByte = (FNL \ 65536) And 255
                 FilePut(MbData, outByte)
                 outByte = (FNL \ 256) And 255
                 FilePut(MbData, outByte)

@@ -222,6 +222,10 @@ Public Class FileMenuTests
     Public Sub MacPCExportOpensAgainAndCancelWritesNothing()
         Dim Folder As String = Fresh("macpc")
         MakeBook("Mac")
+        ' A sound of 16 MB, whose length fills all four bytes of its entry.
+        Using Sound As FileStream = File.OpenWrite(Items & "/PMB101.WAV")
+            Sound.SetLength(1 << 24)
+        End Using
         Dim Exported As String = PageData()
         ' Cancel in the save dialog writes nothing, not even under the name the dialog proposed.
         Dim Proposed As String = Path.Combine(Environment.CurrentDirectory, Ui(Function() nthfield(LangRef(39), Sprooch + 1)))
@@ -242,6 +246,7 @@ Public Class FileMenuTests
         OpenBook(Folder & "/Mac.MPC")
         Assert.Equal(Exported, PageData())
         Assert.Equal(".WAV", Ui(Function() Suffix(1, 1)))
+        Assert.Equal(1 << 24, New FileInfo(Items & "/PMB101.WAV").Length)
         Assert.Equal(File.ReadAllBytes(Home & "/MiniBook files/Export data/PMB0.bmp"), File.ReadAllBytes(Items & "/PMB0.bmp"))
     End Sub
 

@@ -173,6 +173,19 @@ Public Class MainWindowTests
                MainForm.Selector(1)
                MainForm.mnuHPaste.PerformClick()
                Assert.Equal(1, Objects(2))
+               ' A Teo sound comes with its caption when the editor's page is another.
+               Module1.SelPage = 3
+               Module1.ObjIs(1, 0) = 14 : Module1.ObjDt(1, 0) = "1,1" : Module1.Suffix(1, 0) = ".wav"
+               Module1.ObjIs(1, 1) = 15 : Module1.ObjDt(1, 1) = "0"
+               File.WriteAllText(Module1.ItemsPath.Replace("\", "/") & "PMB100.wav", "")
+               File.WriteAllText(Module1.ItemsPath.Replace("\", "/") & "PMB101", "")
+               Block(Color.Blue).Save(Module1.ItemsPath.Replace("\", "/") & "PMB100pict.bmp")
+               MainForm.Selector(0)
+               MainForm.mnuCopy.PerformClick()
+               MainForm.Selector(1)
+               MainForm.mnuHPaste.PerformClick()
+               Assert.Equal(3, Objects(2))
+               Assert.Equal(15, Module1.ObjIs(2, CInt(nthfield(Module1.ObjDt(2, 1), 2))))
            End Sub)
     End Sub
 

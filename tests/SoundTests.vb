@@ -293,6 +293,10 @@ Public Class SoundTests
                End Sub)
             Assert.InRange(WavSeconds(ItemFile(0, 2, ".wav")), 0.25, 3)
             Assert.Contains("Teo  2", File.ReadAllText(ItemFile(0, 3, "")))
+            ' A picture dropped on an empty tile past the new sound gives no sound a picture.
+            File.Delete(ItemFile(0, 0, "pict.bmp"))
+            Drag(DlgTeoSound.CanTeoBiller, New Point(40, 40), DlgTeoSound.CanSnd, New Point(125, 125))
+            Assert.False(File.Exists(ItemFile(0, 0, "pict.bmp")))
             ' The first two library pictures dropped on the two tiles.
             Drag(DlgTeoSound.CanTeoBiller, New Point(40, 40), DlgTeoSound.CanSnd, New Point(40, 40))
             Drag(DlgTeoSound.CanTeoBiller, New Point(120, 40), DlgTeoSound.CanSnd, New Point(125, 40))
@@ -304,6 +308,12 @@ Public Class SoundTests
                    DlgTeoSound.BvbFinito.PerformClick()
                    Assert.Equal("1", Module1.ObjDt(0, 3))
                    Assert.True(Module1.ObjX1(0, 3) > Module1.ObjX0(0, 3) + 20)
+               End Sub)
+            ' Edited again, it gets no second line break.
+            Ui(Sub()
+                   DlgTeoSound.BvbSteft.PerformClick()
+                   DlgTeoSound.BvbFinito.PerformClick()
+                   Assert.Equal(4, DlgTeoSound.EdfSnd.TextLength)
                End Sub)
             Assert.Contains("Owl", File.ReadAllText(ItemFile(0, 3, "")))
             ' The second sound dragged onto the first tile plays first.
@@ -366,6 +376,8 @@ Public Class SoundTests
         Dim Libraries As String = Path.Combine(Home, "MiniBook files", "Teo pictures")
         OpenTeo()
         Try
+            ' The scroll bar reaches the last of Standard's 28 pictures.
+            Assert.Equal(4, Ui(Function() DlgTeoSound.ScbPicts.Maximum))
             LibraryButton(DlgTeoSound.BvbLibCreate, "")
             Assert.Equal("Standard", Ui(Function() DlgTeoSound.BvbTeoPictLib.Text))
             Assert.False(Ui(Function() DlgTeoSound.BvbLibDelete.Enabled))
@@ -373,6 +385,7 @@ Public Class SoundTests
             Assert.True(Directory.Exists(Path.Combine(Libraries, "Birds")))
             Assert.Contains("Birds", Ui(Function() DlgTeoSound.BvbTeoPictLib.Items.Cast(Of String)().ToArray()))
             Assert.Equal("Birds", Ui(Function() DlgTeoSound.BvbTeoPictLib.Text))
+            Assert.Equal(1, Ui(Function() DlgTeoSound.ScbPicts.Maximum))
             File.Copy(Path.Combine(Libraries, "Standard", "TP3"), Path.Combine(Libraries, "Birds", "TP0"))
             LibraryButton(DlgTeoSound.BvbLibRename, "")
             Assert.True(Directory.Exists(Path.Combine(Libraries, "Birds")))
